@@ -1,0 +1,50 @@
+' Stand-in for the host's security provider: the current user and his rights, as the start program
+' (stubs/Start) sets them from its settings. Every key gets the same rights.
+Namespace TORTERIO
+
+    Public Class DRARALIOUser
+        Public Sub New(id As Integer, name As String)
+            Me.ID = id
+            Me.Name = name
+        End Sub
+        Public ReadOnly Property ID As Integer
+        Public ReadOnly Property Name As String
+    End Class
+
+    Public Class DRARALIOSecurityPolicy
+        Public Property AllowRead As Boolean
+        Public Property AllowWrite As Boolean
+        Public Property GroupLevel As Integer
+    End Class
+
+    Public Class DRARALIOSecurityProvider
+        Public Shared Property CurrentUser As DRARALIOUser
+        ''' <summary>The current user's rights.</summary>
+        Public Shared Property Rights As New DRARALIOSecurityPolicy()
+
+        Public Shared Function GetInheritedSecPolicy(key As String) As DRARALIOSecurityPolicy
+            Return New DRARALIOSecurityPolicy With {.AllowRead = Rights.AllowRead, .AllowWrite = Rights.AllowWrite, .GroupLevel = Rights.GroupLevel}
+        End Function
+
+        Public Shared Function GetInheritedSecPolicyProjectDependend(key As String, project As String) As DRARALIOSecurityPolicy
+            Return GetInheritedSecPolicy(key)
+        End Function
+    End Class
+
+    ''' <summary>The provider as the plug-in manager hands it out.</summary>
+    Friend Class DRARALIOSecurityProviderInstance
+        Implements Global.Secure.Interface.ISecurityProvider
+        Public ReadOnly Property CurrentUser As DRARALIOUser Implements Global.Secure.Interface.ISecurityProvider.CurrentUser
+            Get
+                Return DRARALIOSecurityProvider.CurrentUser
+            End Get
+        End Property
+    End Class
+
+End Namespace
+
+Namespace Secure.[Interface]
+    Public Interface ISecurityProvider
+        ReadOnly Property CurrentUser As TORTERIO.DRARALIOUser
+    End Interface
+End Namespace
