@@ -354,7 +354,7 @@ Public Class Dblayer
         End Try
     End Function
 
-    Public Shared Function GetZaehlerdatenToEBB(ByVal ds As TORTERIODataSource, EBBID As Integer, AlleEBBs As Boolean, En_art As String, ShowOnlyMonatsZaehler As Boolean) As DataTable
+    Public Shared Function GetZaehlerdatenToEBB(ByVal ds As TORTERIODataSource, EBBID As Integer, AlleEBBs As Boolean, En_art As String, Optional ShowOnlyMonatsZaehler As Boolean = False) As DataTable
         Try
             Dim Sql As String = ""
             Sql += "select EBBTYP.TYPBEZEICHNUNG as ebbTyp,ebb.BEZEICHNUNG as ebbBezeichnung,zae.ZAEHLER_ID,zae.ZAEHLER_NR,zae.ZAEHLER_NAME,en.EN_ART, zae.DATUM_BEGINN as ZaeBeginn,zae.DATUM_ENDE as ZaeEnde" & vbNewLine

@@ -700,22 +700,6 @@ Partial Public Class Energietraeger
         End Try
     End Sub
 
-    ' Prüft, ob eine kommagetrennte ID-Liste nur aus Ganzzahlen besteht
-    Private Shared Function PruefeIdListe(ByVal ids As String) As String
-        ' A null or empty list is returned unchanged. Blank entries are allowed, so "1, 2,-3,"
-        ' passes; that matches the later TrimEnd(",") calls. "1;2" throws. Entries are trimmed
-        ' only for the check, and the original string is returned.
-        If String.IsNullOrEmpty(ids) Then Return ids
-        For Each teil As String In ids.Split(","c)
-            Dim t As String = teil.Trim()
-            Dim zahl As Long
-            If t <> String.Empty AndAlso Not Long.TryParse(t, System.Globalization.NumberStyles.AllowLeadingSign, System.Globalization.CultureInfo.InvariantCulture, zahl) Then
-                Throw New ArgumentException("Ungültige ID-Liste.")
-            End If
-        Next
-        Return ids
-    End Function
-
 
 #End Region
 

@@ -55,7 +55,7 @@ Public Class FModellAddArtikel
             ' so a fresh form has nothing to save.
             Me.cmdSave.Enabled = False
             Me.cmdAbschliessen.Enabled = False
-            AnpassungHoeheFormular(dgArtikel, Me)
+            EMMain.AnpassungHoeheFormular(dgArtikel, Me)
             ' SelectedRows(0) needs at least one row; with an empty model no prices are loaded.
             If (Me.dgArtikel.Rows.Count > 0) Then
                 Dim dvrow As DataRowView = CType(Me.dgArtikel.SelectedRows(0).DataBoundItem, DataRowView)
@@ -353,7 +353,7 @@ Public Class FModellAddArtikel
 
                 LoadStruktur()
                 loadDaten()
-                AnpassungHoeheFormular(dgArtikel, Me)
+                EMMain.AnpassungHoeheFormular(dgArtikel, Me)
 
                 RaiseEvent CloseForm(Me, Nothing)
             End If
@@ -501,7 +501,7 @@ Public Class FModellAddArtikel
 
                             m_datasource.ExcecuteNonQuery(sqlCmd)
 
-                            AnpassungHoeheFormular(dgArtikel, Me)
+                            EMMain.AnpassungHoeheFormular(dgArtikel, Me)
 
                             Me.cmdSave.Enabled = False
                             Me.cmdAbschliessen.Enabled = False
@@ -550,7 +550,7 @@ Public Class FModellAddArtikel
 
     Private Sub dgArtikel_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles dgArtikel.Resize
         Try
-            DGBreiteResize(Me.dgArtikel, MyBase.Width)
+            EMMain.DGBreiteResize(Me.dgArtikel, MyBase.Width)
         Catch ex As Exception
         End Try
     End Sub

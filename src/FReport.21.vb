@@ -2,7 +2,7 @@ Partial Public Class FReport
 	Inherits Form
 #Region "Deklaration"
 
-    Private Sub Spaltenberechnung(xlblatt, xlzelle, rowidx As Integer)
+    Private Sub Spaltenberechnung(xlblatt As Object, xlzelle As Object, rowidx As Integer)
 
 		Try
 			xlzelle = xlblatt.Range("A1")
@@ -31,7 +31,7 @@ Partial Public Class FReport
 
 	End Sub
 
-	Private Function Spaltenwertauslesen(rowidx As Integer, colidx As Integer, xlz, xlb) As Double
+	Private Function Spaltenwertauslesen(rowidx As Integer, colidx As Integer, xlz As Object, xlb As Object) As Double
 
 		Try
 			xlz = xlb.Range("A1")

@@ -438,7 +438,7 @@ Partial Public Class FVerbrauchEdit
     ''' </summary>
     Private Sub dtp1_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles dtp1.Leave
         tbZeitraumBis.Text = dtp1.Value.ToString("dd.MM.yyyy")
-        If DateToString(tbZeitraumBis.Text) < DateToString(tbZeitraumVon.Text) Then MsgBox("Achtung Zählerenddatum ist kleiner als das Beginndatum!", MsgBoxStyle.Exclamation)
+        If EMMain.DateToString(tbZeitraumBis.Text) < EMMain.DateToString(tbZeitraumVon.Text) Then MsgBox("Achtung Zählerenddatum ist kleiner als das Beginndatum!", MsgBoxStyle.Exclamation)
     End Sub
 
     Private Sub tbZeitraumBis_Keydown(sender As Object, e As KeyEventArgs) Handles tbZeitraumBis.KeyDown
@@ -450,7 +450,7 @@ Partial Public Class FVerbrauchEdit
         ZeitvonNeu = tbZeitraumVon.Text
         ' Only a complete 10-character valid date triggers the recalculation, so typing part of a
         ' date does nothing.
-        If DatumUeberprüfung(tbZeitraumBis.Text) = True AndAlso tbZeitraumBis.Text.Length = 10 Then
+        If EMMain.DatumUeberprüfung(tbZeitraumBis.Text) = True AndAlso tbZeitraumBis.Text.Length = 10 Then
             ZeitbisNeu = tbZeitraumBis.Text
             m_tagDIF = Microsoft.VisualBasic.DateDiff(DateInterval.Day, ZeitvonNeu, ZeitbisNeu.AddDays(1))
             ' With the extra day, 01.01 to 31.12 gives 12 months and 365 days.

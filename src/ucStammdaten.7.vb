@@ -137,12 +137,6 @@ Partial Public Class ucStammdaten
         End Try
     End Sub
 
-    Private Shared Function SqlText(ByVal value As Object) As String
-        ' Doubles single quotes so the value can sit inside a quoted SQL literal, e.g. O'Neil
-        ' becomes O''Neil. Nothing and DBNull both give an empty string.
-        Return Convert.ToString(value).Replace("'", "''")
-    End Function
-
 #End Region
 
 #Region "EbbTyp"

@@ -94,15 +94,6 @@ Partial Public Class ucStammdaten
         End Try
     End Sub
 
-    Private Shared Sub AddParameter(ByVal cmd As DbCommand, ByVal name As String, ByVal value As Object)
-        Dim p As DbParameter = cmd.CreateParameter()
-        p.ParameterName = name
-        ' Nothing becomes DBNull.Value so the provider writes NULL. DBNull values passed in are
-        ' kept as they are.
-        p.Value = If(value Is Nothing, DBNull.Value, value)
-        cmd.Parameters.Add(p)
-    End Sub
-
     Private Sub dgStamm_CellFormatting(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellFormattingEventArgs) Handles dgStamm.CellFormatting
 
         ' Any formatting error is swallowed, and the cell keeps its unformatted value.
