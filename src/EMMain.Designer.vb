@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
 Partial Class EMMain
-    Inherits ISH.PlugInLib.AbstractPlugInUC
+    Inherits TORTERIO.PlugInLib.AbstractPlugInUC
 
     'Das Formular überschreibt den Löschvorgang, um die Komponentenliste zu bereinigen.
     <System.Diagnostics.DebuggerNonUserCode()>
@@ -20,7 +20,7 @@ Partial Class EMMain
     <System.Diagnostics.DebuggerStepThrough()>
     Private Sub InitializeComponent()
         Me.components = New System.ComponentModel.Container()
-        Dim DefaultTheme1 As ISH.ISH_Theming.Themes.DefaultTheme = New ISH.ISH_Theming.Themes.DefaultTheme()
+        Dim DefaultTheme1 As TORTERIO.TORTERIO_Theming.Themes.DefaultTheme = New TORTERIO.TORTERIO_Theming.Themes.DefaultTheme()
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(EMMain))
         Me.panTop = New System.Windows.Forms.Panel()
         Me.cmdDummy = New System.Windows.Forms.Button()
@@ -30,7 +30,7 @@ Partial Class EMMain
         Me.panMain = New System.Windows.Forms.Panel()
         Me.panBrand = New System.Windows.Forms.Panel()
         Me.splMain = New System.Windows.Forms.SplitContainer()
-        Me.trv1 = New ISH.ISH_TreeView()
+        Me.trv1 = New TORTERIO.TORTERIO_TreeView()
         Me.imgDataTree32 = New System.Windows.Forms.ImageList(Me.components)
         Me.splEBB = New System.Windows.Forms.SplitContainer()
         Me.panHTrim_Filter = New System.Windows.Forms.Panel()
@@ -401,7 +401,7 @@ Partial Class EMMain
     Friend WithEvents cmnAnlegenPreise As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents tsmiImportStatistics As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents FlowLayoutPanel1 As System.Windows.Forms.FlowLayoutPanel
-    Friend WithEvents trv1 As ISH.ISH_TreeView
+    Friend WithEvents trv1 As TORTERIO.TORTERIO_TreeView
     Friend WithEvents imgDataTree32 As System.Windows.Forms.ImageList
     Friend WithEvents btnPreisCalc As System.Windows.Forms.Button
 End Class

@@ -1,9 +1,9 @@
-Imports ISH.PlugInLib
-Imports ISH.XMLStructure
-Imports ISH.BLL
-Imports ISH.ISH_Theming
-Imports ISH
-Imports ISH.ISH_Theming.Themes
+Imports TORTERIO.PlugInLib
+Imports TORTERIO.XMLStructure
+Imports TORTERIO.BLL
+Imports TORTERIO.TORTERIO_Theming
+Imports TORTERIO
+Imports TORTERIO.TORTERIO_Theming.Themes
 
 'Hauptformular der                       Energieverwaltung, 
 'wird initial aufgerufen, 
@@ -17,8 +17,8 @@ SecurityInfo(EMMain.ProvidedName)>
 Public Class EMMain
     Inherits AbstractPlugInUC
 
-    Private m_ds As ISHDataSource
-    Private m_SecPolicy As LROOESecurityPolicy    'Security Objekt 
+    Private m_ds As TORTERIODataSource
+    Private m_SecPolicy As DRARALIOSecurityPolicy    'Security Objekt 
 
     Dim m_dt As New DataTable               'daten für Treenodes-Struktur
     Dim m_dt_Daten As DataTable             ' tree daten anzeige, aktuell nicht benuzt
@@ -70,7 +70,7 @@ Public Class EMMain
         InitializeComponent()
         ' Fügen Sie Initialisierungen nach dem InitializeComponent()-Aufruf hinzu.
         ' Sicherheitsobjekt holen
-        m_SecPolicy = LROOESecurityProvider.GetInheritedSecPolicy(ProvidedName)
+        m_SecPolicy = DRARALIOSecurityProvider.GetInheritedSecPolicy(ProvidedName)
         ' Datenquelle ermitteln
         m_ds = XMLProject.ActiveProject.GetDataSource(My.Settings.DataSource)
 
@@ -117,15 +117,15 @@ Public Class EMMain
 
             ' Registers the document category DOC_CAT and one word per master-data area, keyed by
             ' the DOC_WID_ITEM constants.
-            ISH.BLL.FMDocuments.CreateCategory(m_ds, DOC_CAT, EMMain.ProvidedName, "DokumenteEnergietraeger", EMMain.ProvidedName)
-            ISH.BLL.FMDocuments.CreateWord(m_ds, DOC_CAT, DOC_WID_ITEM_Energietraeger, "Energietraeger")
-            ISH.BLL.FMDocuments.CreateWord(m_ds, DOC_CAT, DOC_WID_ITEM_Versorger, "Versorger")
-            ISH.BLL.FMDocuments.CreateWord(m_ds, DOC_CAT, DOC_WID_ITEM_Artikel, "Artikel")
-            ISH.BLL.FMDocuments.CreateWord(m_ds, DOC_CAT, DOC_WID_ITEM_Tarifmodell, "Tarifmodell")
-            ISH.BLL.FMDocuments.CreateWord(m_ds, DOC_CAT, DOC_WID_ITEM_Bezugsgroessen, "Bezugsgroessen")
-            ISH.BLL.FMDocuments.CreateWord(m_ds, DOC_CAT, Doc_WID_ITEM_EBB, "EBB")
-            ISH.BLL.FMDocuments.CreateWord(m_ds, DOC_CAT, Doc_WID_ITEM_Zaehler, "Zaehler")
-            ISH.BLL.FMDocuments.CreateWord(m_ds, DOC_CAT, Doc_WID_ITEM_VerbrauchJahr, "VerbrauchJahr")
+            TORTERIO.BLL.FMDocuments.CreateCategory(m_ds, DOC_CAT, EMMain.ProvidedName, "DokumenteEnergietraeger", EMMain.ProvidedName)
+            TORTERIO.BLL.FMDocuments.CreateWord(m_ds, DOC_CAT, DOC_WID_ITEM_Energietraeger, "Energietraeger")
+            TORTERIO.BLL.FMDocuments.CreateWord(m_ds, DOC_CAT, DOC_WID_ITEM_Versorger, "Versorger")
+            TORTERIO.BLL.FMDocuments.CreateWord(m_ds, DOC_CAT, DOC_WID_ITEM_Artikel, "Artikel")
+            TORTERIO.BLL.FMDocuments.CreateWord(m_ds, DOC_CAT, DOC_WID_ITEM_Tarifmodell, "Tarifmodell")
+            TORTERIO.BLL.FMDocuments.CreateWord(m_ds, DOC_CAT, DOC_WID_ITEM_Bezugsgroessen, "Bezugsgroessen")
+            TORTERIO.BLL.FMDocuments.CreateWord(m_ds, DOC_CAT, Doc_WID_ITEM_EBB, "EBB")
+            TORTERIO.BLL.FMDocuments.CreateWord(m_ds, DOC_CAT, Doc_WID_ITEM_Zaehler, "Zaehler")
+            TORTERIO.BLL.FMDocuments.CreateWord(m_ds, DOC_CAT, Doc_WID_ITEM_VerbrauchJahr, "VerbrauchJahr")
             ' MOD BASE-177 Es wird kontrolliert ob die Menüitems aktiviert werden können
             CheckStatisitcs()
         Catch ex As Exception
@@ -591,7 +591,7 @@ Public Class EMMain
     ''' <param name="e"></param>
     ''' <remarks></remarks>
     Private Sub cmdHelp_Click(sender As Object, e As EventArgs)
-        ISH.PlugInLib.PlugInManager.ShowHelp(Me, "ms-its:hilfesystem.chm::/Energiemanagement.chm::/Energiemanagement.htm#EnergieUeberschrift")
+        TORTERIO.PlugInLib.PlugInManager.ShowHelp(Me, "ms-its:hilfesystem.chm::/Energiemanagement.chm::/Energiemanagement.htm#EnergieUeberschrift")
     End Sub
 
     ''' <summary>
@@ -639,7 +639,7 @@ Public Class EMMain
         End Try
     End Function
 
-    Public Shared Function GetTLiegenschaftsDaten(tliegid As String, ds As ISHDataSource) As DataTable
+    Public Shared Function GetTLiegenschaftsDaten(tliegid As String, ds As TORTERIODataSource) As DataTable
         Try
             ' Doubling the apostrophes keeps tliegid inside the SQL string literal. On failure,
             ' Nothing is returned.
@@ -695,7 +695,7 @@ Public Class EMMain
         End If
     End Function
 
-    Public Shared Function GetZaehlerinfoByZaehlerID(ZaehlerID As Integer, ds As ISHDataSource) As DataTable
+    Public Shared Function GetZaehlerinfoByZaehlerID(ZaehlerID As Integer, ds As TORTERIODataSource) As DataTable
         Try
 
             ' -1 means no meter. Nothing is returned without a query, just as after an error, so
@@ -1119,7 +1119,7 @@ Public Class EMMain
                                     NewPL.AddDataParameter("zeit_bis", row("zeit_bis"))
                                     NewPL.AddDataParameter("preis", row("preis"))
                                     NewPL.AddDataParameter("preisfaktor", row("preisfaktor"))
-                                    NewPL.AddDataParameter("uid", LROOESecurityProvider.CurrentUser.ID)
+                                    NewPL.AddDataParameter("uid", DRARALIOSecurityProvider.CurrentUser.ID)
                                     NewPL.AddDataParameter("datum_erfassung", Now())
                                     NewPL.PerformInsert()
 
@@ -1140,14 +1140,14 @@ Public Class EMMain
 
     Private Sub tsmiImportStatistics_Click(sender As Object, e As EventArgs) Handles tsmiImportStatistics.Click
         ' MOD BASE-177 Es wird kontrolliert ob die angegebene Datenquelle einen Eintrag enthält/vorhanden ist
-        Dim ds As ISHDataSource = XMLStructure.XMLProject.ActiveProject.GetDataSource("ADE")
+        Dim ds As TORTERIODataSource = XMLStructure.XMLProject.ActiveProject.GetDataSource("ADE")
         If Not ds Is Nothing Then
-            ' DirectCast requires "ADE" to be an ISHSqlServerDS. Any other data source type throws
+            ' DirectCast requires "ADE" to be an TORTERIOSqlServerDS. Any other data source type throws
             ' here, outside the inner Try.
-            Dim sqlds As ISHSqlServerDS = DirectCast(ds, ISHSqlServerDS)
+            Dim sqlds As TORTERIOSqlServerDS = DirectCast(ds, TORTERIOSqlServerDS)
             LogHandler.LogDebug(GetType(EMMain), "Statistic Datasource: Name:" & ds.Name & ";ServerName:" & sqlds.ServerName & ";DataBase:" & sqlds.DefaultDatabase)
             Try
-                Dim testImport As New ISHStatistics.ImportStatisticsData
+                Dim testImport As New TORTERIOStatistics.ImportStatisticsData
                 testImport.ConnectServer(ds)
                 testImport.StartImport()
             Catch ex As Exception

@@ -2,10 +2,10 @@ Imports System.IO
 Imports System.Xml.Serialization
 Imports JALSAREN.Base.Kernel.Security.Security
 Imports System.Text.RegularExpressions
-Imports ISH.PlugInLib
+Imports TORTERIO.PlugInLib
 Imports ISH.Classes
 Imports JALSAREN.DocServer
-Imports ISH.XMLStructure
+Imports TORTERIO.XMLStructure
 Imports FormPrinting
 Imports FormPrinting.FormPrintingCommands
 Imports FormPrinting.FormPrintingClasses
@@ -19,7 +19,7 @@ Partial Public Class Energietraeger
     ''' Report Modul für Gebäudepool und EBBs 
     ''' </summary>
     Public Sub cmdReportGebaeudepool(ByVal Berichtstyp As String, _
-                                 ByVal ds As ISHDataSource, _
+                                 ByVal ds As TORTERIODataSource, _
                                  ByVal startjahr As Integer, _
                                  ByVal endjahr As Integer, _
                                  ByVal gruppenid As Integer, _

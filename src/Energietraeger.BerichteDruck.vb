@@ -1,7 +1,7 @@
 Option Strict Off
 Option Explicit On
 
-Imports ISH.XMLStructure
+Imports TORTERIO.XMLStructure
 Imports System.Data.SqlClient
 Imports ISHObjectLibrary
 
@@ -13,7 +13,7 @@ Partial Public Class Energietraeger
     ''' Returns True only when the query finds rows. With no rows, or after an error shown in a
     ''' message box, it returns False and leaves the empty workbook open.
     ''' </summary>
-    Public Function cmdReportEnergietraegerStatistik(ByVal ds As ISHDataSource, ByVal Startjahr As Integer, GruppenID As Integer, EinheitenID As Integer, EbbID As String, EmissionsID As Integer) As Boolean
+    Public Function cmdReportEnergietraegerStatistik(ByVal ds As TORTERIODataSource, ByVal Startjahr As Integer, GruppenID As Integer, EinheitenID As Integer, EbbID As String, EmissionsID As Integer) As Boolean
         Try
 
             m_ds = ds

@@ -183,7 +183,7 @@ Partial Class FAddEbbPool
         'Panel1
         '
         Me.Panel1.Anchor = CType((System.Windows.Forms.AnchorStyles.Left Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.Panel1.BackColor = ISH.ISH_Theming.Theming.CurrentTheme.AccentColor
+        Me.Panel1.BackColor = TORTERIO.TORTERIO_Theming.Theming.CurrentTheme.AccentColor
         Me.TableLayoutPanel1.SetColumnSpan(Me.Panel1, 3)
         Me.Panel1.Location = New System.Drawing.Point(3, 33)
         Me.Panel1.Name = "Panel1"

@@ -1,7 +1,7 @@
-Imports ISH.BLL
-Imports ISH.BLL.Persons
+Imports TORTERIO.BLL
+Imports TORTERIO.BLL.Persons
 Imports Secure.Interface
-Imports ISH.XMLStructure
+Imports TORTERIO.XMLStructure
 
 ''' <summary>
 ''' Dialog zur Anlage eines Ordners im EBB
@@ -12,14 +12,14 @@ Public Class FAddEbbPool
     ''' typ_id and is replaced by the inserted id after saving.
     ''' </summary>
     Dim m_ebbId As Integer
-    Dim m_datasource As ISHDataSource
+    Dim m_datasource As TORTERIODataSource
     ''' <summary>
     ''' This value decides both the load path (preselect or LoadDaten) and the save path (insert or
     ''' update).
     ''' </summary>
     Dim m_status As StatusEbbPool
 
-    Dim m_secPolicy As LROOESecurityPolicy
+    Dim m_secPolicy As DRARALIOSecurityPolicy
 
     ''' <summary>
     ''' Formularkonstruktor
@@ -27,7 +27,7 @@ Public Class FAddEbbPool
     ''' <param name="ds">Datenquelle</param>
     ''' <param name="ebb_id">EBB_ID der darunter anzulegenden Baugruppe</param>
     ''' <param name="status">Neuanlage oder Bearbeitung</param>
-    Sub New(ByVal ds As ISHDataSource, ByVal ebb_id As Integer, ByVal status As StatusEbbPool)
+    Sub New(ByVal ds As TORTERIODataSource, ByVal ebb_id As Integer, ByVal status As StatusEbbPool)
 
         MyBase.New()
 
@@ -35,7 +35,7 @@ Public Class FAddEbbPool
         InitializeComponent()
 
         ' This policy controls every place that enables saving.
-        Me.m_secPolicy = LROOESecurityProvider.GetInheritedSecPolicy("Energiemanagement")
+        Me.m_secPolicy = DRARALIOSecurityProvider.GetInheritedSecPolicy("Energiemanagement")
 
         m_datasource = ds
         EbbId = ebb_id
@@ -589,7 +589,7 @@ Public Class FAddEbbPool
                         End If
 
                         ' InsertUpateManager instanzieren: Sie übernimmt die Aufgabe der Erstellung und Verwaltung von SQL-Statements
-                        Dim iuManager As New ISH.BLL.InsertUpateManager(m_datasource, "t_em_ebb")
+                        Dim iuManager As New TORTERIO.BLL.InsertUpateManager(m_datasource, "t_em_ebb")
                         ' es können beliebig viele Datenfelder und Bedingungsfelder hinzugefügt werden
                         iuManager.AddDataParameter("liegid", cbLiegID.SelectedValue)
                         iuManager.AddDataParameter("objid", cbObjekt.SelectedValue)
@@ -679,7 +679,7 @@ Public Class FAddEbbPool
             cmdAbschliessen.Enabled = False
         Catch ex As Exception
             MsgBox(String.Format("Fehler beim Speichern: {0}", ex.Message), MsgBoxStyle.Critical)
-            ISH.LogHandler.LogError(GetType(FAddEbbPool), "Fehler beim Speichern: ", ex)
+            TORTERIO.LogHandler.LogError(GetType(FAddEbbPool), "Fehler beim Speichern: ", ex)
         End Try
 
     End Sub
@@ -984,7 +984,7 @@ Public Class FAddEbbPool
                 cbHgt.SelectedValue = frmHGT.pHGTOrt
             End If
         Catch ex As Exception
-            ISH.LogHandler.ShowError(GetType(FAddEbbPool), "Fehler beim Zuweisen " & ex.Message, ex)
+            TORTERIO.LogHandler.ShowError(GetType(FAddEbbPool), "Fehler beim Zuweisen " & ex.Message, ex)
         End Try
     End Sub
 

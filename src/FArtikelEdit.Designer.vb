@@ -146,7 +146,7 @@ Partial Class FArtikelEdit
         'Panel2
         '
         Me.Panel2.Anchor = CType((System.Windows.Forms.AnchorStyles.Left Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.Panel2.BackColor = ISH.ISH_Theming.Theming.CurrentTheme.AccentColor
+        Me.Panel2.BackColor = TORTERIO.TORTERIO_Theming.Theming.CurrentTheme.AccentColor
         Me.TableLayoutPanel1.SetColumnSpan(Me.Panel2, 4)
         Me.Panel2.Location = New System.Drawing.Point(3, 38)
         Me.Panel2.Name = "Panel2"
@@ -489,7 +489,7 @@ Partial Class FArtikelEdit
         'Panel1
         '
         Me.Panel1.Anchor = CType((System.Windows.Forms.AnchorStyles.Left Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.Panel1.BackColor = ISH.ISH_Theming.Theming.CurrentTheme.AccentColor
+        Me.Panel1.BackColor = TORTERIO.TORTERIO_Theming.Theming.CurrentTheme.AccentColor
         Me.TableLayoutPanel1.SetColumnSpan(Me.Panel1, 4)
         Me.Panel1.Location = New System.Drawing.Point(3, 410)
         Me.Panel1.Name = "Panel1"
@@ -527,7 +527,7 @@ Partial Class FArtikelEdit
         '
         'TextBox1
         '
-        Me.TextBox1.BackColor = ISH.ISH_Theming.Theming.CurrentTheme.InfoColor
+        Me.TextBox1.BackColor = TORTERIO.TORTERIO_Theming.Theming.CurrentTheme.InfoColor
         Me.TextBox1.Dock = System.Windows.Forms.DockStyle.Fill
         Me.TextBox1.Location = New System.Drawing.Point(313, 321)
         Me.TextBox1.Multiline = True

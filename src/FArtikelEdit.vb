@@ -1,18 +1,18 @@
-Imports ISH.XMLStructure
+Imports TORTERIO.XMLStructure
 Imports System.Windows.Forms
-Imports ISH.BLL
-Imports ISH_LROOESecure
+Imports TORTERIO.BLL
+Imports TORTERIO
 Public Class FArtikelEdit
     Dim m_ID As Integer
-    Dim m_datasource As ISHDataSource
+    Dim m_datasource As TORTERIODataSource
     Dim m_dt As DataTable
     ''' <summary>
     ''' Used only as the group of a duplicated article.
     ''' </summary>
     Dim m_grpID As Integer
-    Dim m_secPolicy As ISH_LROOESecure.LROOESecurityPolicy
+    Dim m_secPolicy As DRARALIOSecurityPolicy
 
-    Public Sub New(ByVal ds As ISHDataSource, ByVal id As Integer, ByVal grpID As Integer)
+    Public Sub New(ByVal ds As TORTERIODataSource, ByVal id As Integer, ByVal grpID As Integer)
 
         ' Dieser Aufruf ist für den Designer erforderlich.
         InitializeComponent()
@@ -23,7 +23,7 @@ Public Class FArtikelEdit
         m_ID = id
         m_grpID = grpID
         ' Rights come from the "Energiemanagement" policy and are read once per dialog.
-        m_secPolicy = LROOESecurityProvider.GetInheritedSecPolicy("Energiemanagement")
+        m_secPolicy = DRARALIOSecurityProvider.GetInheritedSecPolicy("Energiemanagement")
         ' The season lookup cannot be edited from this dialog; the icon is hidden before
         ' Berechtigung runs, which only changes Enabled.
         pbWinterSommer.Visible = False

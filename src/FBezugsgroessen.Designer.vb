@@ -28,7 +28,7 @@ Partial Class FBezugsgroessen
         Dim DataGridViewCellStyle3 As System.Windows.Forms.DataGridViewCellStyle = New System.Windows.Forms.DataGridViewCellStyle()
         Dim DataGridViewCellStyle4 As System.Windows.Forms.DataGridViewCellStyle = New System.Windows.Forms.DataGridViewCellStyle()
         Me.TableLayoutPanel1 = New System.Windows.Forms.TableLayoutPanel()
-        Me.dgBezug = New ISH.ISH_DataGridView()
+        Me.dgBezug = New TORTERIO.TORTERIO_DataGridView()
         Me.Panel2 = New System.Windows.Forms.Panel()
         Me.lbUeberschrift = New System.Windows.Forms.Label()
         Me.Label2 = New System.Windows.Forms.Label()
@@ -150,7 +150,7 @@ Partial Class FBezugsgroessen
         'Panel2
         '
         Me.Panel2.Anchor = CType((System.Windows.Forms.AnchorStyles.Left Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.Panel2.BackColor = Global.ISH.ISH_Theming.Theming.CurrentTheme.AccentColor
+        Me.Panel2.BackColor = Global.TORTERIO.TORTERIO_Theming.Theming.CurrentTheme.AccentColor
         Me.TableLayoutPanel1.SetColumnSpan(Me.Panel2, 8)
         Me.Panel2.Location = New System.Drawing.Point(3, 33)
         Me.Panel2.Name = "Panel2"
@@ -392,7 +392,7 @@ Partial Class FBezugsgroessen
 
     End Sub
     Friend WithEvents TableLayoutPanel1 As System.Windows.Forms.TableLayoutPanel
-    Friend WithEvents dgBezug As ISH.ISH_DataGridView
+    Friend WithEvents dgBezug As TORTERIO.TORTERIO_DataGridView
     Friend WithEvents Panel2 As System.Windows.Forms.Panel
     Friend WithEvents lbUeberschrift As System.Windows.Forms.Label
     Friend WithEvents Label2 As System.Windows.Forms.Label

@@ -1,20 +1,20 @@
-Imports ISH.BLL.FMCommon
-Imports ISH.XMLStructure
+Imports TORTERIO.BLL.FMCommon
+Imports TORTERIO.XMLStructure
 Imports LROOESecurity
 Imports CommonUIControls
 Imports ISH.BLL.XRaumbuch.FMSpecial
 Public Class FBezugsgroessen
     Dim m_EbbID As Integer
-    Dim m_datasource As ISHDataSource
+    Dim m_datasource As TORTERIODataSource
     Dim m_dt As DataTable
-    Dim m_secPolicy As LROOESecurityPolicy
+    Dim m_secPolicy As DRARALIOSecurityPolicy
     Dim m_sumBehFl As Double
     Dim m_SumBrutto As Double = 0
     Dim m_SumNetto As Double = 0
 
-    Public Sub New(ByVal ds As ISHDataSource, ByVal id As Integer)
+    Public Sub New(ByVal ds As TORTERIODataSource, ByVal id As Integer)
         InitializeComponent()
-        m_secPolicy = LROOESecurityProvider.GetInheritedSecPolicy("Energiemanagement")
+        m_secPolicy = DRARALIOSecurityProvider.GetInheritedSecPolicy("Energiemanagement")
         m_datasource = ds
         m_EbbID = id
     End Sub
@@ -40,7 +40,7 @@ Public Class FBezugsgroessen
             cmdAbschliessen.Enabled = m_secPolicy.AllowWrite
             cmdAdd.Enabled = m_secPolicy.AllowWrite
         Catch ex As Exception
-            ISH.LogHandler.ShowError(GetType(FBezugsgroessen), "Fehler bei Berechtigung" & vbCrLf & ex.Message, ex)
+            TORTERIO.LogHandler.ShowError(GetType(FBezugsgroessen), "Fehler bei Berechtigung" & vbCrLf & ex.Message, ex)
         End Try
     End Sub
     Private Sub LoadBezugsgr()
@@ -51,7 +51,7 @@ Public Class FBezugsgroessen
             cbBezug.DisplayMember = "bezgrname"
             cbBezug.DataSource = dt
         Catch ex As Exception
-            ISH.LogHandler.ShowError(GetType(FBezugsgroessen), "Fehler bei LoadBezugsGröße " & vbCrLf & ex.Message, ex)
+            TORTERIO.LogHandler.ShowError(GetType(FBezugsgroessen), "Fehler bei LoadBezugsGröße " & vbCrLf & ex.Message, ex)
         End Try
     End Sub
     Private Sub LoadDgStruktur()
@@ -85,7 +85,7 @@ Public Class FBezugsgroessen
             AddTextboxColumnToDG(dgBezug, "colEbbID", "ebb-id", "ebb_id", 10, 10, DataGridViewAutoSizeColumnsMode.None, True, False, "", DataGridViewContentAlignment.MiddleLeft)
 
         Catch ex As Exception
-            ISH.LogHandler.ShowError(GetType(FBezugsgroessen), "Fehler beim Laden der DGStruktur " & vbCrLf & ex.Message, ex)
+            TORTERIO.LogHandler.ShowError(GetType(FBezugsgroessen), "Fehler beim Laden der DGStruktur " & vbCrLf & ex.Message, ex)
         End Try
     End Sub
 
@@ -113,7 +113,7 @@ Public Class FBezugsgroessen
             cbEnergieflaechen.DataSource = dt
 
         Catch ex As Exception
-            ISH.LogHandler.ShowError(GetType(FBezugsgroessen), "Fehler beim Befüllen der Energieflächen" & vbCrLf & ex.Message, ex)
+            TORTERIO.LogHandler.ShowError(GetType(FBezugsgroessen), "Fehler beim Befüllen der Energieflächen" & vbCrLf & ex.Message, ex)
         End Try
     End Sub
     Private Sub cbEnergieflaechen_SelectedIndexChanged(sender As Object, e As EventArgs)
@@ -142,7 +142,7 @@ Public Class FBezugsgroessen
             cmdAbschliessen.Enabled = False
             Return True
         Catch ex As Exception
-            ISH.LogHandler.ShowError(GetType(FBezugsgroessen), "Fehler beim Speichern " & vbCrLf & ex.Message, ex)
+            TORTERIO.LogHandler.ShowError(GetType(FBezugsgroessen), "Fehler beim Speichern " & vbCrLf & ex.Message, ex)
             Return False
         End Try
     End Function
@@ -188,7 +188,7 @@ Public Class FBezugsgroessen
 
             End If
         Catch ex As Exception
-            ISH.LogHandler.ShowError(GetType(FBezugsgroessen), "Fehler beim Laden des Fensters" & vbCrLf & ex.Message, ex)
+            TORTERIO.LogHandler.ShowError(GetType(FBezugsgroessen), "Fehler beim Laden des Fensters" & vbCrLf & ex.Message, ex)
         End Try
     End Sub
 
@@ -261,7 +261,7 @@ Public Class FBezugsgroessen
                 LoadDG()
             End If
         Catch ex As Exception
-            ISH.LogHandler.ShowError(GetType(FBezugsgroessen), "Fehler beim Zuweisen einer Bezugsgröße " & vbCrLf & ex.Message, ex)
+            TORTERIO.LogHandler.ShowError(GetType(FBezugsgroessen), "Fehler beim Zuweisen einer Bezugsgröße " & vbCrLf & ex.Message, ex)
         End Try
     End Sub
     Private Function Errorprovider() As Boolean
@@ -387,7 +387,7 @@ Public Class FBezugsgroessen
             End If
 
         Catch ex As Exception
-            ISH.LogHandler.ShowError(GetType(FBezugsgroessen), "Fehler bei der Berechnung der beheizten Fläche. " & vbCrLf & ex.Message, ex)
+            TORTERIO.LogHandler.ShowError(GetType(FBezugsgroessen), "Fehler bei der Berechnung der beheizten Fläche. " & vbCrLf & ex.Message, ex)
         End Try
     End Sub
     ''' <summary>
@@ -396,7 +396,7 @@ Public Class FBezugsgroessen
     ''' <param name="ds">Datasource der Datenbank</param>
     ''' <param name="tliegid">Liegenschaftsrkvid</param>
     ''' <param name="dtBrutto">gibt die Datatable mit der eigentlichen Abfrage zurück</param>
-    Public Shared Function GetBruttoFlaeche(ByVal ds As ISHDataSource, ByVal tliegid As String, ByRef dtBrutto As DataTable) As Double
+    Public Shared Function GetBruttoFlaeche(ByVal ds As TORTERIODataSource, ByVal tliegid As String, ByRef dtBrutto As DataTable) As Double
         Try
             Dim DblGesBrutto As Double = 0
             Dim dt As New DataTable
@@ -416,7 +416,7 @@ Public Class FBezugsgroessen
             System.Threading.Thread.CurrentThread.CurrentCulture = tmpcult
             Return DblGesBrutto
         Catch ex As Exception
-            ISH.LogHandler.ShowError(GetType(FBezugsgroessen), "Fehler bei der Berechung der Brutto Fläche. " & vbCrLf & ex.Message, ex)
+            TORTERIO.LogHandler.ShowError(GetType(FBezugsgroessen), "Fehler bei der Berechung der Brutto Fläche. " & vbCrLf & ex.Message, ex)
         End Try
     End Function
     ''' <summary>
@@ -426,7 +426,7 @@ Public Class FBezugsgroessen
     ''' <param name="tliegid">Lieg Rkv Id</param>
     ''' <param name="dtNetto">Property DataTable (mit dtNetto.Rows(0)("Summe") kann die eigentliche Nettosumme der Liegenschaft erhalten werden</param>
     ''' <param name="Luftraum">True, wenn der Luftraum berücksichtigt werden soll.</param>
-    Public Shared Function GetNettoFlaeche(ByVal ds As ISHDataSource, ByVal tliegid As String, ByRef dtNetto As DataTable, ByVal Luftraum As Boolean) As Double
+    Public Shared Function GetNettoFlaeche(ByVal ds As TORTERIODataSource, ByVal tliegid As String, ByRef dtNetto As DataTable, ByVal Luftraum As Boolean) As Double
         Try
             Dim DblGesNetto As Double = 0
 
@@ -447,7 +447,7 @@ Public Class FBezugsgroessen
             Next
             Return DblGesNetto
         Catch ex As Exception
-            ISH.LogHandler.ShowError(GetType(FBezugsgroessen), "Fehler bei der Berechnung der Netto Fläche " & vbCrLf & ex.Message, ex)
+            TORTERIO.LogHandler.ShowError(GetType(FBezugsgroessen), "Fehler bei der Berechnung der Netto Fläche " & vbCrLf & ex.Message, ex)
         End Try
     End Function
     ''' <summary>
@@ -455,7 +455,7 @@ Public Class FBezugsgroessen
     ''' </summary>
     ''' <param name="ds">Datasource der DB</param>
     ''' <param name="bereichsid">Energieflächen-Bereiche Automatische PK</param>
-    Public Shared Function GetBeheizteFlaeche(ByVal ds As ISHDataSource, ByVal ebbID As Integer, ByVal bereichsid As Integer) As Double
+    Public Shared Function GetBeheizteFlaeche(ByVal ds As TORTERIODataSource, ByVal ebbID As Integer, ByVal bereichsid As Integer) As Double
         Try
             Dim DblGesBeheizteFlaeche As Double = 0
             Dim strSQL As String = "select embf.rkv_id,  [percent] from t_em_EnergieFlaechen embf where left(embf.rkv_id,6) in (select lieg_id from t_em_ebb_rkv where ebb_id =" & ebbID & ")" & vbCrLf
@@ -470,7 +470,7 @@ Public Class FBezugsgroessen
             Next
             Return DblGesBeheizteFlaeche
         Catch ex As Exception
-            ISH.LogHandler.ShowError(GetType(FBezugsgroessen), "Fehler bei der Berechnung von beheizter Fläche.  " & vbCrLf & ex.Message, ex)
+            TORTERIO.LogHandler.ShowError(GetType(FBezugsgroessen), "Fehler bei der Berechnung von beheizter Fläche.  " & vbCrLf & ex.Message, ex)
         End Try
     End Function
 

@@ -1,10 +1,10 @@
-Imports ISH.XMLStructure
-Imports ISH.RKVView.CommonUIControls
+Imports TORTERIO.XMLStructure
+Imports TORTERIO.RKVView.CommonUIControls
 
 
 Public Class FEmissionVersorger
-    Private m_datasource As ISHDataSource
-    Private m_secPolicy As LROOESecurityPolicy 'sec
+    Private m_datasource As TORTERIODataSource
+    Private m_secPolicy As DRARALIOSecurityPolicy 'sec
 
     Private m_EntID As Integer
     Private m_EmissionID As Integer
@@ -17,7 +17,7 @@ Public Class FEmissionVersorger
     ''' Only creates the dialog; the heading and grid are filled in Load. m_EntID is the energy
     ''' carrier that both the supplier list and the saved factors are keyed by.
     ''' </summary>
-    Public Sub New(ByVal ds As ISHDataSource, ByVal entid As Integer, ByVal jahr As Integer, ByVal EmissionID As Integer)
+    Public Sub New(ByVal ds As TORTERIODataSource, ByVal entid As Integer, ByVal jahr As Integer, ByVal EmissionID As Integer)
         ' Dieser Aufruf ist für den Designer erforderlich.
         InitializeComponent()
         m_datasource = ds
@@ -26,12 +26,12 @@ Public Class FEmissionVersorger
 
         m_jahr = jahr
 
-        ISH.RKVView.CommonUIControls.Tools.DataGridViewServiceProvider.Register(dgEnergietraeger)
+        TORTERIO.RKVView.CommonUIControls.Tools.DataGridViewServiceProvider.Register(dgEnergietraeger)
 
         ' Both save buttons stay off until a user with write access edits a cell.
         cmdSave.Enabled = False
         cmdAbschliessen.Enabled = False
-        m_secPolicy = LROOESecurityProvider.GetInheritedSecPolicy("Energiemanagement") 'sec
+        m_secPolicy = DRARALIOSecurityProvider.GetInheritedSecPolicy("Energiemanagement") 'sec
 
         ' Fügen Sie Initialisierungen nach dem InitializeComponent()-Aufruf hinzu.
     End Sub
@@ -76,7 +76,7 @@ Public Class FEmissionVersorger
             ' Saving reads row states from m_dt, so reloading replaces any unsaved edits.
             m_dt = dt
 
-            ISH.RKVView.CommonUIControls.Tools.DataGridViewServiceProvider.Fill(dgEnergietraeger, dt)
+            TORTERIO.RKVView.CommonUIControls.Tools.DataGridViewServiceProvider.Fill(dgEnergietraeger, dt)
 
         Catch ex As Exception
             MsgBox("Fehler beim befüllen der Tabelle. " & ex.Message, vbInformation)
@@ -247,7 +247,7 @@ Public Class FEmissionVersorger
                         If Not (m_dt Is Nothing) Then
                             strfilter = strfilter
                             Dim dv As DataView = New DataView(m_dt, strfilter, "", DataViewRowState.CurrentRows)
-                            ISH.RKVView.CommonUIControls.Tools.DataGridViewServiceProvider.Fill(dgEnergietraeger, dv)
+                            TORTERIO.RKVView.CommonUIControls.Tools.DataGridViewServiceProvider.Fill(dgEnergietraeger, dv)
                             lbFilter.Text = "Anzahl: " & dv.Count
                         End If
                     Else
@@ -256,7 +256,7 @@ Public Class FEmissionVersorger
                 End If
             Else
                 Dim dv As DataView = New DataView(m_dt, "", "", DataViewRowState.CurrentRows)
-                ISH.RKVView.CommonUIControls.Tools.DataGridViewServiceProvider.Fill(dgEnergietraeger, dv)
+                TORTERIO.RKVView.CommonUIControls.Tools.DataGridViewServiceProvider.Fill(dgEnergietraeger, dv)
                 lbFilter.Text = "Anzahl: " & m_dt.Rows.Count
             End If
         Catch ex As Exception

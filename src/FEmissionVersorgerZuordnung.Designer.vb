@@ -28,7 +28,7 @@ Partial Class FEmissionVersorger
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(FEmissionVersorger))
         Me.Label1 = New System.Windows.Forms.Label()
         Me.TableLayoutPanel1 = New System.Windows.Forms.TableLayoutPanel()
-        Me.dgEnergietraeger = New ISH.ISH_DataGridView()
+        Me.dgEnergietraeger = New TORTERIO.TORTERIO_DataGridView()
         Me.Panel2 = New System.Windows.Forms.Panel()
         Me.TableLayoutPanel2 = New System.Windows.Forms.TableLayoutPanel()
         Me.cmdAbschliessen = New System.Windows.Forms.Button()
@@ -124,7 +124,7 @@ Partial Class FEmissionVersorger
         'Panel2
         '
         Me.Panel2.Anchor = CType((System.Windows.Forms.AnchorStyles.Left Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.Panel2.BackColor = ISH.ISH_Theming.Theming.CurrentTheme.AccentColor
+        Me.Panel2.BackColor = TORTERIO.TORTERIO_Theming.Theming.CurrentTheme.AccentColor
         Me.TableLayoutPanel1.SetColumnSpan(Me.Panel2, 4)
         Me.Panel2.Location = New System.Drawing.Point(3, 33)
         Me.Panel2.Name = "Panel2"
@@ -187,7 +187,7 @@ Partial Class FEmissionVersorger
         'Panel1
         '
         Me.Panel1.Anchor = CType((System.Windows.Forms.AnchorStyles.Left Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.Panel1.BackColor = ISH.ISH_Theming.Theming.CurrentTheme.AccentColor
+        Me.Panel1.BackColor = TORTERIO.TORTERIO_Theming.Theming.CurrentTheme.AccentColor
         Me.TableLayoutPanel1.SetColumnSpan(Me.Panel1, 4)
         Me.Panel1.Location = New System.Drawing.Point(3, 333)
         Me.Panel1.Name = "Panel1"
@@ -262,7 +262,7 @@ Partial Class FEmissionVersorger
     End Sub
     Friend WithEvents Label1 As System.Windows.Forms.Label
     Friend WithEvents TableLayoutPanel1 As System.Windows.Forms.TableLayoutPanel
-    Friend WithEvents dgEnergietraeger As ISH.ISH_DataGridView
+    Friend WithEvents dgEnergietraeger As TORTERIO.TORTERIO_DataGridView
     Friend WithEvents Panel2 As System.Windows.Forms.Panel
     Friend WithEvents TableLayoutPanel2 As System.Windows.Forms.TableLayoutPanel
     Friend WithEvents cmdAbschliessen As System.Windows.Forms.Button

@@ -3,13 +3,13 @@
 ''' </summary>
 Public Class FHgtMonat
     Private m_ID As Integer
-    Private m_datasource As ISH.XMLStructure.ISHDataSource
+    Private m_datasource As TORTERIO.XMLStructure.TORTERIODataSource
 
-    Private m_secPolicy As LROOESecurityPolicy
+    Private m_secPolicy As DRARALIOSecurityPolicy
 
     Private m_jahr As Integer
     Private m_adresse As String
-    Public Sub New(ds As ISH.XMLStructure.ISHDataSource, id As Integer, Adresse As String, jahr As Integer)
+    Public Sub New(ds As TORTERIO.XMLStructure.TORTERIODataSource, id As Integer, Adresse As String, jahr As Integer)
 
         ' Dieser Aufruf ist für den Designer erforderlich.
         InitializeComponent()
@@ -21,7 +21,7 @@ Public Class FHgtMonat
         m_adresse = Adresse
         ' The policy is read once per dialog, so permission changes apply only to dialogs opened
         ' afterwards.
-        m_secPolicy = LROOESecurityProvider.GetInheritedSecPolicy("Energiemanagement")
+        m_secPolicy = DRARALIOSecurityProvider.GetInheritedSecPolicy("Energiemanagement")
 
     End Sub
 

@@ -1,18 +1,18 @@
-Imports ISH
-Imports ISH.XMLStructure
-Imports ISH.BLL
+Imports TORTERIO
+Imports TORTERIO.XMLStructure
+Imports TORTERIO.BLL
 
 ''' <summary>
 ''' Dialog that copies one location's heating degree-day rows, for a year range, to a new location
 ''' name.
 ''' </summary>
 Public Class FHgt_Copy
-    Dim m_ds As ISHDataSource
+    Dim m_ds As TORTERIODataSource
 
     ''' <summary>
     ''' HGTAdresse is the source location; it is shown read-only and used as the copy source.
     ''' </summary>
-    Sub New(ByVal ds As ISHDataSource, ByVal HGTAdresse As String)
+    Sub New(ByVal ds As TORTERIODataSource, ByVal HGTAdresse As String)
 
         ' Dieser Aufruf ist für den Designer erforderlich.
         InitializeComponent()

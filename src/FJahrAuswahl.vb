@@ -14,7 +14,7 @@ Public Class FJahrAuswahl
       cmbJahr.Items.AddRange(listeJahre.ToArray)
     Catch ex As Exception
       ' Errors are only logged. The window still opens, possibly with an empty list.
-      ISH.LogHandler.LogError(Me.GetType(), "Fehler beim öffnen des Fensters", ex)
+      TORTERIO.LogHandler.LogError(Me.GetType(), "Fehler beim öffnen des Fensters", ex)
     End Try
 
   End Sub

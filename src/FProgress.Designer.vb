@@ -29,7 +29,7 @@ Partial Class FProgress
         Me.lbJahresausgabe = New System.Windows.Forms.Label()
         Me.cmdClose = New System.Windows.Forms.Button()
         Me.tbAusgabe = New System.Windows.Forms.TextBox()
-        Me.dgWarnung = New ISH.ISH_DataGridView()
+        Me.dgWarnung = New TORTERIO.TORTERIO_DataGridView()
         Me.DataGridViewTextBoxColumn1 = New System.Windows.Forms.DataGridViewTextBoxColumn()
         Me.DataGridViewTextBoxColumn2 = New System.Windows.Forms.DataGridViewTextBoxColumn()
         CType(Me.dgWarnung, System.ComponentModel.ISupportInitialize).BeginInit()
@@ -143,7 +143,7 @@ Partial Class FProgress
     Friend WithEvents lbJahresausgabe As System.Windows.Forms.Label
     Friend WithEvents cmdClose As System.Windows.Forms.Button
     Friend WithEvents tbAusgabe As System.Windows.Forms.TextBox
-    Friend WithEvents dgWarnung As ISH.ISH_DataGridView
+    Friend WithEvents dgWarnung As TORTERIO.TORTERIO_DataGridView
     Friend WithEvents DataGridViewTextBoxColumn1 As System.Windows.Forms.DataGridViewTextBoxColumn
     Friend WithEvents DataGridViewTextBoxColumn2 As System.Windows.Forms.DataGridViewTextBoxColumn
 

@@ -1,4 +1,4 @@
-Imports ISH.XMLStructure
+Imports TORTERIO.XMLStructure
 
 Partial Public Class FReport
 	Inherits System.Windows.Forms.Form

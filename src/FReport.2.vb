@@ -18,7 +18,7 @@ Partial Public Class FReport
         End Get
     End Property
 
-    Sub New(ByVal ds As ISH.XMLStructure.ISHDataSource, ByVal EbbIDs As Dictionary(Of Integer, String), ByVal EbbTypIDs As Dictionary(Of Integer, String))
+    Sub New(ByVal ds As TORTERIO.XMLStructure.TORTERIODataSource, ByVal EbbIDs As Dictionary(Of Integer, String), ByVal EbbTypIDs As Dictionary(Of Integer, String))
         InitializeComponent()
 
         m_datasource = ds
@@ -48,7 +48,7 @@ Partial Public Class FReport
         LoadComboEinheit()
         LoadComboEmission()
         LoadFunktionenDataQuality()
-        m_UId = LROOESecure.LROOESecurityProvider.CurrentUser.ID
+        m_UId = DRARALIOSecurityProvider.CurrentUser.ID
     End Sub
 
     Private Sub LoadComboGruppe()
@@ -117,7 +117,7 @@ Partial Public Class FReport
 
             ' The request is logged before the selection check, so a click with nothing selected
             ' is logged too.
-            ISH.BLL.Trace.WriteLog(m_datasource, CInt(ISH.SessionService.Get("UID", 0)), "RKV-View", "Energiemanagement", "Report Show", "Energieträger EBB", "", True)
+            TORTERIO.BLL.Trace.WriteLog(m_datasource, CInt(TORTERIO.SessionService.Get("UID", 0)), "RKV-View", "Energiemanagement", "Report Show", "Energieträger EBB", "", True)
 
 
             m_EbbID = ""
@@ -155,7 +155,7 @@ Partial Public Class FReport
     Private Sub cmdReportTypen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdReportTypen.Click
         Try
 
-            ISH.BLL.Trace.WriteLog(m_datasource, CInt(ISH.SessionService.Get("UID", 0)), "RKV-View", "Energiemanagement", "Report Show", "Energieträger Knotenreport", "", True)
+            TORTERIO.BLL.Trace.WriteLog(m_datasource, CInt(TORTERIO.SessionService.Get("UID", 0)), "RKV-View", "Energiemanagement", "Report Show", "Energieträger Knotenreport", "", True)
 
             ' Runs only when at least one type is selected and type key 1 is not among them;
             ' selecting key 1 leads to the "Kein Knoten ausgewählt" message.
@@ -193,7 +193,7 @@ Partial Public Class FReport
     Private Sub cmdReportEnergietraegerStatistik_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdReportEnergietraegerStatistik.Click
         Try
 
-            ISH.BLL.Trace.WriteLog(m_datasource, CInt(ISH.SessionService.Get("UID", 0)), "RKV-View", "Energiemanagement", "Report Show", "Energieträger StatistikAustria", "", True)
+            TORTERIO.BLL.Trace.WriteLog(m_datasource, CInt(TORTERIO.SessionService.Get("UID", 0)), "RKV-View", "Energiemanagement", "Report Show", "Energieträger StatistikAustria", "", True)
 
             ' Uses the same selection rule as the node report: at least one type, and not key 1.
             If m_ebbTypIDs.Count > 0 AndAlso Not m_ebbTypIDs.ContainsKey(1) Then

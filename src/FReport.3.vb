@@ -3,7 +3,7 @@ Imports Microsoft.VisualBasic.FileIO
 Imports System.Text.RegularExpressions
 Imports ISHDynView.BLL.Struc
 Imports LROOESecure.Secure
-Imports ISH.XMLStructure
+Imports TORTERIO.XMLStructure
 Imports ISH.XMLStructure.ISHObject
 Imports System.Runtime.InteropServices
 

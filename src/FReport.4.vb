@@ -1,4 +1,4 @@
-Imports ISH.XMLStructure
+Imports TORTERIO.XMLStructure
 
 Partial Public Class FReport
     Inherits System.Windows.Forms.Form
@@ -295,7 +295,7 @@ Partial Public Class FReport
 
     Private Sub cmdReport2_Click(sender As Object, e As EventArgs) Handles cmdReportAlleBereiche.Click
         ' The report start is logged before the report is generated.
-        ISH.BLL.Trace.WriteLog(m_datasource, ISH.SessionService.Get("UID", 0), "RKV-View", "Energiemanagement", "Report Show", "Energieträger Gebäudepool", String.Empty, True)
+        TORTERIO.BLL.Trace.WriteLog(m_datasource, TORTERIO.SessionService.Get("UID", 0), "RKV-View", "Energiemanagement", "Report Show", "Energieträger Gebäudepool", String.Empty, True)
         Dim bereich As New Energietraeger
         bereich.cmdReportGebaeudepool("G", m_datasource, CInt(tbStartjahr.Value.ToString), CInt(tbendjahr.Value.ToString), cbgruppe.SelectedValue, cbEinheit.SelectedValue, CInt(tbhgtbasis.Value.ToString), m_EbbID, cbEmission.SelectedValue, "")
         TopMost = True

@@ -127,7 +127,7 @@ Partial Public Class FReport
             Return Nothing
         End Try
     End Function
-    Public Shared Function GetDicEbbTypen(ds As ISH.XMLStructure.ISHDataSource) As Dictionary(Of String, String)
+    Public Shared Function GetDicEbbTypen(ds As TORTERIO.XMLStructure.TORTERIODataSource) As Dictionary(Of String, String)
         Try
             Dim dicEbbTypen As Dictionary(Of String, String) = New Dictionary(Of String, String)
 

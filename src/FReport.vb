@@ -1,4 +1,4 @@
-Imports ISH.XMLStructure
+Imports TORTERIO.XMLStructure
 Imports System.Windows.Forms
 
 
@@ -43,7 +43,7 @@ Partial Public Class FReport
     ''' initializer, so the strings, dictionaries and lists are Nothing, and m_UId is 0, until
     ''' code assigns them.
     ''' </summary>
-    Private m_datasource As ISHDataSource
+    Private m_datasource As TORTERIODataSource
     Dim m_EbbID As String
     Dim m_EbbIDTyp As String
     Dim m_EbbTypID As String

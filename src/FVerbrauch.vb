@@ -49,8 +49,8 @@ Public Class FVerbrauch
 
         ' The policies are fetched once here, so permission changes take effect only when the
         ' screen is reopened.
-        m_secPolicy = TORTERIO.BLL.DRARALIO.DRARALIOSecurityProvider.GetInheritedSecPolicy("Energiemanagement")
-        m_secPolicyNurDokumente = TORTERIO.BLL.DRARALIO.DRARALIOSecurityProvider.GetInheritedSecPolicy("EnergiemanagementNurDokumente")
+        m_secPolicy = TORTERIO.DRARALIOSecurityProvider.GetInheritedSecPolicy("Energiemanagement")
+        m_secPolicyNurDokumente = TORTERIO.DRARALIOSecurityProvider.GetInheritedSecPolicy("EnergiemanagementNurDokumente")
 
     End Sub
 #End Region

@@ -1,4 +1,4 @@
-Imports ISH.XMLStructure
+Imports TORTERIO.XMLStructure
 Imports CommonUIControls
 Partial Public Class FVerbrauchEdit
         Inherits UserControlEx

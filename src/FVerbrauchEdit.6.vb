@@ -44,7 +44,7 @@ Partial Public Class FVerbrauchEdit
             End If
 
             ' If the setting is missing, the default False hides the connected-load panels.
-            If ISH.PropertyService.Get(Of Boolean)("RKVView.Energiemanagement.ShowAnschlussleistungVerbrauchseingabe", False) = True Then
+            If TORTERIO.PropertyService.Get(Of Boolean)("RKVView.Energiemanagement.ShowAnschlussleistungVerbrauchseingabe", False) = True Then
                 FlowLayoutPanel4.Visible = True
                 FlowLayoutPanel5.Visible = True
                 FlowLayoutPanel6.Visible = True

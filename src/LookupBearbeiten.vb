@@ -2,7 +2,7 @@ Imports TORTERIO.XMLStructure
 
 Public Class LookupBearbeiten
     Dim m_datasource As TORTERIO.XMLStructure.TORTERIODataSource
-    Dim m_SecPolicy As LROOESecurityPolicy
+    Dim m_SecPolicy As DRARALIOSecurityPolicy
     Dim m_EmType As String
     Dim m_LookupDatatable As DataTable
 

@@ -1,6 +1,6 @@
-Imports ISH
+Imports TORTERIO
 Imports ISH.LANG
-Imports ISH.XMLStructure
+Imports TORTERIO.XMLStructure
 Imports ISH.XMLStructure.RECORDS
 Imports LumenWorks.Framework.IO.Csv
 Imports System.Security
@@ -14,7 +14,7 @@ Partial Public Class Standardreports
 
 
 
-    Public Shared Sub ReportZaehlerRechts(ByVal m_ds As ISHDataSource, Startjahr As String, Endjahr As String, t_ebbTypIDs As Dictionary(Of Integer, String), t_ebbids As Dictionary(Of Integer, String))
+    Public Shared Sub ReportZaehlerRechts(ByVal m_ds As TORTERIODataSource, Startjahr As String, Endjahr As String, t_ebbTypIDs As Dictionary(Of Integer, String), t_ebbids As Dictionary(Of Integer, String))
         Try
             ' This field is Shared, so it is reset so that IDs from an earlier call do not carry
             ' over.

@@ -1,5 +1,5 @@
 Imports System.Data.OleDb
-Imports ISH.XMLStructure
+Imports TORTERIO.XMLStructure
 Imports ISH.Calculation
 Imports XMLStructure.Statistik
 
@@ -8,7 +8,7 @@ Partial Public Class Standardreports
     Private m_startjahr As Integer
     Private m_endjahr As Integer
     Private m_hgtbasisjahr As Integer
-    Private m_ds As ISHDataSource
+    Private m_ds As TORTERIODataSource
     Public Shared m_ebbID As String = ""
     Private m_gruppenID As Integer = -1
     Private m_einheitenID As Integer = -1
@@ -18,7 +18,7 @@ Partial Public Class Standardreports
 
 
 
-    Public Function Verrechnungsdatenreport(ds As ISHDataSource, Startjahr As Integer, Endjahr As Integer, GruppenID As Integer, EinheitenID As Integer, basisjahr As Integer, EbbID As String, EmissionsID As Integer) As Boolean
+    Public Function Verrechnungsdatenreport(ds As TORTERIODataSource, Startjahr As Integer, Endjahr As Integer, GruppenID As Integer, EinheitenID As Integer, basisjahr As Integer, EbbID As String, EmissionsID As Integer) As Boolean
         Try
             m_ds = ds
             m_startjahr = Startjahr
@@ -69,7 +69,7 @@ Partial Public Class Standardreports
 
             dsExcel.Tables.Add(dtDaten)
 
-            Dim eConfig As New ISH.BLL.Report.ExcelReportConfig("ExcelExport")
+            Dim eConfig As New TORTERIO.BLL.Report.ExcelReportConfig("ExcelExport")
             eConfig.TemplatePath = ""
             eConfig.WriteHeaders = True
             eConfig.DataStartCell = "A1"
@@ -77,7 +77,7 @@ Partial Public Class Standardreports
             eConfig.PreserveRowsBelowData = False
             eConfig.FilterHeaderActive = True
             eConfig.BoldHeader = True
-            ISH.BLL.Report.Excel.WriteExcel(m_ds, dsExcel, eConfig, False)
+            TORTERIO.BLL.Report.Excel.WriteExcel(m_ds, dsExcel, eConfig, False)
             System.Diagnostics.Process.Start(eConfig.OutPutPath)
 
 
@@ -153,7 +153,7 @@ Partial Public Class Standardreports
         End Try
     End Function
 
-    Public Shared Sub SetEbbID(m_ds As ISHDataSource, TypId As String)
+    Public Shared Sub SetEbbID(m_ds As TORTERIODataSource, TypId As String)
         Dim sql As String
         Dim dtMain As DataTable
         Dim dtTypes As DataTable

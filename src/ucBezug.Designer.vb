@@ -33,7 +33,7 @@ Partial Class ucBezug
         Me.cmdClose = New System.Windows.Forms.Button()
         Me.Panel1 = New System.Windows.Forms.Panel()
         Me.Label1 = New System.Windows.Forms.Label()
-        Me.dgBezug = New ISH.ISH_DataGridView()
+        Me.dgBezug = New TORTERIO.TORTERIO_DataGridView()
         Me.Label2 = New System.Windows.Forms.Label()
         Me.tbBezugsname = New System.Windows.Forms.TextBox()
         Me.cmdAdd = New System.Windows.Forms.Button()
@@ -120,7 +120,7 @@ Partial Class ucBezug
         'Panel1
         '
         Me.Panel1.Anchor = CType((System.Windows.Forms.AnchorStyles.Left Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.Panel1.BackColor = ISH.ISH_Theming.Theming.CurrentTheme.AccentColor
+        Me.Panel1.BackColor = TORTERIO.TORTERIO_Theming.Theming.CurrentTheme.AccentColor
         Me.TableLayoutPanel1.SetColumnSpan(Me.Panel1, 3)
         Me.Panel1.Location = New System.Drawing.Point(3, 43)
         Me.Panel1.Name = "Panel1"
@@ -207,7 +207,7 @@ Partial Class ucBezug
         'Panel2
         '
         Me.Panel2.Anchor = CType((System.Windows.Forms.AnchorStyles.Left Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.Panel2.BackColor = ISH.ISH_Theming.Theming.CurrentTheme.AccentColor
+        Me.Panel2.BackColor = TORTERIO.TORTERIO_Theming.Theming.CurrentTheme.AccentColor
         Me.TableLayoutPanel1.SetColumnSpan(Me.Panel2, 3)
         Me.Panel2.Location = New System.Drawing.Point(3, 81)
         Me.Panel2.Name = "Panel2"
@@ -335,7 +335,7 @@ Partial Class ucBezug
     Friend WithEvents cmdClose As Button
     Friend WithEvents Panel1 As Panel
     Friend WithEvents Label1 As Label
-    Friend WithEvents dgBezug As ISH.ISH_DataGridView
+    Friend WithEvents dgBezug As TORTERIO.TORTERIO_DataGridView
     Friend WithEvents Label2 As Label
     Friend WithEvents tbBezugsname As TextBox
     Friend WithEvents cmdAdd As Button

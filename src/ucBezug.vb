@@ -1,17 +1,17 @@
-Imports ISH.XMLStructure
+Imports TORTERIO.XMLStructure
 
 Public Class ucBezug
     Dim m_ID As Integer
-    Private m_datasource As ISHDataSource
+    Private m_datasource As TORTERIODataSource
     Dim m_dt As DataTable
-    Private m_secPolicy As LROOESecurityPolicy
+    Private m_secPolicy As DRARALIOSecurityPolicy
 
 
-    Sub New(ds As ISHDataSource, ID As Integer)
+    Sub New(ds As TORTERIODataSource, ID As Integer)
 
         ' Dieser Aufruf ist für den Designer erforderlich.
         InitializeComponent()
-        m_secPolicy = LROOESecurityProvider.GetInheritedSecPolicy("Energiemanagement")
+        m_secPolicy = DRARALIOSecurityProvider.GetInheritedSecPolicy("Energiemanagement")
         ' Fügen Sie Initialisierungen nach dem InitializeComponent()-Aufruf hinzu.
         m_datasource = ds
         m_ID = ID

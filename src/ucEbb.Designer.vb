@@ -33,7 +33,7 @@ Partial Class ucEbb
         Me.cmdClose = New System.Windows.Forms.Button()
         Me.Panel1 = New System.Windows.Forms.Panel()
         Me.Label1 = New System.Windows.Forms.Label()
-        Me.dgEbb = New ISH.ISH_DataGridView()
+        Me.dgEbb = New TORTERIO.TORTERIO_DataGridView()
         Me.colDelete = New System.Windows.Forms.DataGridViewImageColumn()
         Me.colID = New System.Windows.Forms.DataGridViewTextBoxColumn()
         Me.colGruppe = New System.Windows.Forms.DataGridViewTextBoxColumn()
@@ -127,7 +127,7 @@ Partial Class ucEbb
         'Panel1
         '
         Me.Panel1.Anchor = CType((System.Windows.Forms.AnchorStyles.Left Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.Panel1.BackColor = Global.ISH.ISH_Theming.Theming.CurrentTheme.AccentColor
+        Me.Panel1.BackColor = Global.TORTERIO.TORTERIO_Theming.Theming.CurrentTheme.AccentColor
         Me.TableLayoutPanel1.SetColumnSpan(Me.Panel1, 5)
         Me.Panel1.Location = New System.Drawing.Point(3, 43)
         Me.Panel1.Name = "Panel1"
@@ -272,7 +272,7 @@ Partial Class ucEbb
         'Panel2
         '
         Me.Panel2.Anchor = CType((System.Windows.Forms.AnchorStyles.Left Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.Panel2.BackColor = Global.ISH.ISH_Theming.Theming.CurrentTheme.AccentColor
+        Me.Panel2.BackColor = Global.TORTERIO.TORTERIO_Theming.Theming.CurrentTheme.AccentColor
         Me.TableLayoutPanel1.SetColumnSpan(Me.Panel2, 5)
         Me.Panel2.Location = New System.Drawing.Point(3, 81)
         Me.Panel2.Name = "Panel2"
@@ -363,7 +363,7 @@ Partial Class ucEbb
 
     End Sub
     Friend WithEvents TableLayoutPanel1 As System.Windows.Forms.TableLayoutPanel
-    Friend WithEvents dgEbb As ISH.ISH_DataGridView
+    Friend WithEvents dgEbb As TORTERIO.TORTERIO_DataGridView
     Friend WithEvents TableLayoutPanel2 As System.Windows.Forms.TableLayoutPanel
     Friend WithEvents cmdSave As System.Windows.Forms.Button
     Friend WithEvents cmdClose As System.Windows.Forms.Button

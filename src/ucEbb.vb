@@ -1,12 +1,12 @@
 Public Class ucEbb
     Private m_ID As Integer
-    Private m_datasource As ISH.XMLStructure.ISHDataSource
+    Private m_datasource As TORTERIO.XMLStructure.TORTERIODataSource
     Private m_dt As DataTable
-    Private m_secPolicy As LROOESecurityPolicy
+    Private m_secPolicy As DRARALIOSecurityPolicy
 
-    Public Sub New(ds As ISH.XMLStructure.ISHDataSource, ID As Integer)
+    Public Sub New(ds As TORTERIO.XMLStructure.TORTERIODataSource, ID As Integer)
         InitializeComponent()
-        m_secPolicy = LROOESecurityProvider.GetInheritedSecPolicy("Energiemanagement")
+        m_secPolicy = DRARALIOSecurityProvider.GetInheritedSecPolicy("Energiemanagement")
         m_datasource = ds
         m_ID = ID
     End Sub

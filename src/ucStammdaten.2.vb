@@ -1,7 +1,7 @@
 Imports System.Data.OleDb
 Imports System.text
-Imports ISH.XMLStructure
-Imports ISH.PlugInLib
+Imports TORTERIO.XMLStructure
+Imports TORTERIO.PlugInLib
 
 Partial Public Class ucStammdaten
     Inherits System.Windows.Forms.UserControl
@@ -11,12 +11,12 @@ Partial Public Class ucStammdaten
     Private m_timer As System.Windows.Forms.Timer = New System.Windows.Forms.Timer
 
 
-    Public Sub New(ByVal ds As ISHDataSource, ByVal ID As Integer, ByVal stammdaten As StammdatenLaden, ByVal PluginManager As ISH.PlugInLib.PlugInManager)
+    Public Sub New(ByVal ds As TORTERIODataSource, ByVal ID As Integer, ByVal stammdaten As StammdatenLaden, ByVal PluginManager As TORTERIO.PlugInLib.PlugInManager)
 
         ' Dieser Aufruf ist für den Designer erforderlich.
         InitializeComponent()
         ' Fügen Sie Initialisierungen nach dem InitializeComponent()-Aufruf hinzu.
-        m_SecPolicy = LROOESecurityProvider.GetInheritedSecPolicy("Energiemanagement")
+        m_SecPolicy = DRARALIOSecurityProvider.GetInheritedSecPolicy("Energiemanagement")
         m_datasource = ds
         m_ID = ID
         ' The cast mode only stands for IDs outside 9–14, 16–21 and 23–28; for those IDs the next

@@ -1,8 +1,8 @@
 Imports ISH.Model
 Imports ISH.Interfaces
 Imports ISH.Common
-Imports ISH.XMLStructure
-Imports ISH.BLL
+Imports TORTERIO.XMLStructure
+Imports TORTERIO.BLL
 
 Partial Public Class ucStammdaten
     Inherits System.Windows.Forms.UserControl
@@ -88,7 +88,7 @@ Partial Public Class ucStammdaten
         AddTextboxColumnToDG(dgStamm, "colName", "Name", "versorgername", 50, 180, DataGridViewAutoSizeColumnsMode.None, False, True, "", DataGridViewContentAlignment.MiddleLeft)
 
         AddTextboxColumnToDG(dgStamm, "colAdresse", "Adresse", "adresse", 50, 250, DataGridViewAutoSizeColumnsMode.None, True, True, "", DataGridViewContentAlignment.MiddleLeft)
-        Dim col As New ISH.ISH_LinkColumn
+        Dim col As New TORTERIO.TORTERIO_LinkColumn
         col.DataPropertyName = "cntArtikel"
         col.Name = "lnkSpalte"
         col.HeaderText = ""
@@ -173,7 +173,7 @@ Partial Public Class ucStammdaten
 
 
         ' Link column whose text comes from the row's "zugewiesen" value.
-        Dim col As New ISH.ISH_LinkColumn
+        Dim col As New TORTERIO.TORTERIO_LinkColumn
         col.DataPropertyName = "zugewiesen"
         col.Name = "lnkSpalte"
         col.HeaderText = ""

@@ -1,4 +1,4 @@
-Imports ISH.XMLStructure
+Imports TORTERIO.XMLStructure
 Imports ISH.XMLStructure.Commen
 Imports System.ComponentModel
 Imports System.Data.OleDb

@@ -1,4 +1,4 @@
-Imports ISH.XMLStructure
+Imports TORTERIO.XMLStructure
 Imports ISH.XMLStructure.GeneralRechtebene
 Imports ISH.XMLStructure.Klient
 Imports ISH.XMLStructure.StammDaten
