@@ -30,22 +30,7 @@ Partial Public Class FReport
 
 	End Function
 	Private Function LadenTelNr(pnr As String) As String
-		Try
-			Dim sSQL As String = "select * from ixtelefonbuch where pnr='" & Replace(pnr, "'", "''") & "'"
-			Dim dt As DataTable = m_datasource.RunQuery(sSQL)
-
-			If dt.Rows.Count > 0 Then
-				Dim dr As DataRow = dt.Rows(0)
-				' Only the first matching row is used, e.g. "12345 / 67".
-				Return dr.Item("hauptnummer").ToString & " / " & dr.Item("klappe")
-			Else
-				Return ""
-			End If
-		Catch ex As Exception
-			MsgBox("Fehler beim Laden der Telefonnummer. " & ex.Message, MsgBoxStyle.Exclamation)
-			Return ""
-		End Try
-
+		Return FZaehlerEdit.LadenTelNr(m_datasource, pnr)
 	End Function
 #End Region
 End Class
