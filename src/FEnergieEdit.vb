@@ -45,9 +45,9 @@ Public Class FEnergieEdit
                 MsgBox("Bezeichnung muss ausgefüllt werden!", MsgBoxStyle.Exclamation)
                 Exit Sub
             End If
-            ' An empty heating value is stored as NULL.
+            ' An empty heating value is stored as NULL; a decimal comma is read as a point.
             Dim heizwert As Object = DBNull.Value
-            If tbHeizwert.Text.Trim <> String.Empty Then heizwert = CDbl(tbHeizwert.Text)
+            If tbHeizwert.Text.Trim <> String.Empty Then heizwert = Double.Parse(tbHeizwert.Text.Replace(",", "."), Globalization.CultureInfo.InvariantCulture)
 
             Dim mng As New TORTERIO.BLL.InsertUpateManager(m_datasource, "t_em_energie")
             mng.AddDataParameter("name", tbName.Text)

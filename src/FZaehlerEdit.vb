@@ -109,9 +109,12 @@ Public Class FZaehlerEdit
         Return dtp.Value.ToString("yyyyMMdd") & "0000"
     End Function
 
+    ''' <summary>
+    ''' An empty box is stored as NULL; a decimal comma is read as a point.
+    ''' </summary>
     Private Shared Function ZahlWert(ByVal tb As TextBox) As Object
         If tb.Text.Trim = String.Empty Then Return DBNull.Value
-        Return CDbl(tb.Text)
+        Return Double.Parse(tb.Text.Replace(",", "."), Globalization.CultureInfo.InvariantCulture)
     End Function
 
     Private Sub cmdSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSave.Click
