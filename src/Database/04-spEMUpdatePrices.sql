@@ -9,10 +9,9 @@
 -- counted lines (vmenge = 1) times the tariff's fo_vergleich.
 CREATE PROCEDURE spemupdateprices(jahr integer) LANGUAGE plpgsql AS $$
 BEGIN
-    UPDATE t_em_verbrauch_detail d SET preis = p.preis
-    FROM t_em_verbrauch v, LATERAL (
+    UPDATE t_em_verbrauch_detail d SET preis = coalesce((
         SELECT CASE WHEN tp.preisfaktor IS NULL OR tp.preisfaktor = 0 THEN tp.preis
-                    ELSE tp.preis * tp.preisfaktor END AS preis
+                    ELSE tp.preis * tp.preisfaktor END
         FROM t_em_tarif_preise tp
         WHERE tp.artikel_id = d.artikel_id
           AND tp.versorger_id IN (0, v.versorger_id)
@@ -26,7 +25,8 @@ BEGIN
             OR left(d.zeit_bis, 8) BETWEEN left(coalesce(tp.zeit_von, ''), 8) AND
                   CASE WHEN length(coalesce(tp.zeit_bis, '')) < 8 THEN '99999999' ELSE left(tp.zeit_bis, 8) END)
         ORDER BY tp.zaehler_id = v.zaehler_id DESC, tp.versorger_id = v.versorger_id DESC, tp.zeit_von DESC
-        LIMIT 1) p
+        LIMIT 1), d.preis)
+    FROM t_em_verbrauch v
     WHERE d.vb_id = v.vb_id AND v.jahr = spemupdateprices.jahr;
 
     UPDATE t_em_verbrauch v

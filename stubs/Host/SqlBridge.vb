@@ -21,8 +21,6 @@ Namespace TORTERIO.XMLStructure
             If String.IsNullOrWhiteSpace(sql) Then Return sql
             Dim kept As New List(Of String)
             Dim s = Protect(sql, kept)
-            ' SEEHÖHE: PostgreSQL folds only ASCII letters of unquoted names.
-            s = Regex.Replace(s, "\w*[^\x00-\x7F]\w*", Function(m) m.Value.ToLowerInvariant())
             s = Regex.Replace(s, "\[dbo\]\s*\.\s*|\bdbo\s*\.\s*", "", Opt)
             ' (select x + ',' as [text()] from … for xml path('')) concatenates the rows.
             s = Regex.Replace(s, "\(\s*select\s+(distinct\s+)?((?:(?!\bselect\b).)+?)\s+as\s+\[text\(\)\]\s+from\s+(.+?)\s+for\s+xml\s+path\s*\(\s*" & Token & "\s*\)",
@@ -32,10 +30,17 @@ Namespace TORTERIO.XMLStructure
             s = Regex.Replace(s, "\bAS\s+" & Token, Function(m) "AS """ & Unquote(kept(CInt(m.Groups(1).Value))) & """", Opt)
             s = Calls(s, "convert", AddressOf Convert)
             s = Calls(s, "try_cast", Function(a) "try_date(" & Regex.Replace(a(0), "\s+AS\s+date\s*$", "", Opt) & ")")
-            s = Regex.Replace(s, "\bdateadd\s*\(\s*(\w+)\s*,", "dateadd('$1',", Opt)
+            s = Regex.Replace(s, "\b(dateadd|datepart)\s*\(\s*(\w+)\s*,", "$1('$2',", Opt)
             s = Top(s)
             ' CASE … THEN '' ELSE round(…): SQL Server turns the '' into the number 0.
             s = Regex.Replace(s, "\bTHEN\s+" & Token & "(\s+ELSE\s+round\s*\()", Function(m) If(kept(CInt(m.Groups(1).Value)) = "''", "THEN 0" & m.Groups(2).Value, m.Value), Opt)
+            ' AS Wirtschaftseinheit: the alias keeps its case, as on SQL Server (report headers), where the
+            ' statement names it nowhere else.
+            Dim names = Regex.Replace(s, """[^""]*""", "")
+            s = Regex.Replace(s, "\bAS\s+([^\W\d]\w*)\b(?!\s*\()", Function(m) If(m.Groups(1).Value = m.Groups(1).Value.ToLowerInvariant() OrElse
+                                  Regex.Matches(names, "(?<!\w)" & m.Groups(1).Value & "(?!\w)", RegexOptions.IgnoreCase).Count > 1, m.Value, "AS """ & m.Groups(1).Value & """"), Opt)
+            ' SEEHÖHE: PostgreSQL folds only ASCII letters of unquoted names.
+            s = Regex.Replace(s, """[^""]*""|\w*[^\x00-\x7F]\w*", Function(m) If(m.Value.StartsWith(""""), m.Value, m.Value.ToLowerInvariant()))
             ' "where gruppe=10order by": a number directly followed by a word.
             s = Regex.Replace(s, "(?<![\w.@" & Mark & "])(\d+(?:\.\d+)?)(?=[A-Za-z_])", "$1 ")
             Return Restore(s, kept)

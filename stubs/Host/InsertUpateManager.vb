@@ -1,0 +1,54 @@
+' Stand-in for the host's insert/update helper (TORTERIO.BLL.InsertUpateManager): collects values by
+' column name and writes them to its table with one parameterised INSERT or UPDATE.
+Imports System.Data.Common
+Imports TORTERIO.XMLStructure
+
+Namespace TORTERIO.BLL
+
+    Public Class InsertUpateManager
+        Private ReadOnly m_ds As TORTERIODataSource
+        Private ReadOnly m_table As String
+        Private ReadOnly m_data As New List(Of KeyValuePair(Of String, Object))
+        Private ReadOnly m_where As New List(Of KeyValuePair(Of String, Object))
+
+        Public Sub New(ds As TORTERIODataSource, table As String)
+            m_ds = ds
+            m_table = table
+        End Sub
+
+        ''' <summary>A column to write and its value (Nothing writes NULL).</summary>
+        Public Sub AddDataParameter(column As String, value As Object)
+            m_data.Add(New KeyValuePair(Of String, Object)(column, value))
+        End Sub
+
+        ''' <summary>A column the UPDATE selects its rows by (column = value, all of them).</summary>
+        Public Sub AddWhereParameter(column As String, value As Object)
+            m_where.Add(New KeyValuePair(Of String, Object)(column, value))
+        End Sub
+
+        Public Sub PerformInsert()
+            Dim params = Parameters()
+            Dim sql = "insert into " & m_table & " (" & String.Join(", ", m_data.Select(Function(d) d.Key)) & ") values (" &
+                      String.Join(", ", m_data.Select(Function(d, i) "@d" & i)) & ")"
+            m_ds.ExcecuteNonQuery(sql, params)
+        End Sub
+
+        Public Sub PerformUpdate()
+            Dim sql = "update " & m_table & " set " & String.Join(", ", m_data.Select(Function(d, i) d.Key & " = @d" & i))
+            If m_where.Count > 0 Then sql &= " where " & String.Join(" and ", m_where.Select(Function(w, i) w.Key & " = @w" & i))
+            m_ds.ExcecuteNonQuery(sql, Parameters())
+        End Sub
+
+        ''' <summary>The highest value of the column in the table (0 when it is empty).</summary>
+        Public Function SelectMaxId(column As String) As Integer
+            Dim value = m_ds.GetValue("select max(" & column & ") as maxid from " & m_table, "maxid")
+            Return If(value Is Nothing OrElse IsDBNull(value), 0, CInt(value))
+        End Function
+
+        Private Function Parameters() As DbParameter()
+            Return m_data.Select(Function(d, i) m_ds.GetNewParameter("d" & i, d.Value)).Concat(
+                   m_where.Select(Function(w, i) m_ds.GetNewParameter("w" & i, w.Value))).ToArray()
+        End Function
+    End Class
+
+End Namespace
