@@ -180,6 +180,7 @@ Namespace TORTERIO.XMLStructure
             If value Is Nothing OrElse TypeOf value Is DBNull Then Return DBNull.Value
             If TypeOf value Is Date Then Return CDate(value).ToString("yyyy-MM-dd HH:mm:ss.FFFFFFF", CultureInfo.InvariantCulture)
             If TypeOf value Is Boolean Then Return If(CBool(value), "true", "false")
+            If TypeOf value Is Double Then Return CDbl(value).ToString("R", CultureInfo.InvariantCulture)
             If TypeOf value Is IFormattable Then Return CType(value, IFormattable).ToString(Nothing, CultureInfo.InvariantCulture)
             Return value.ToString()
         End Function
