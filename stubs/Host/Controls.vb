@@ -1,0 +1,91 @@
+' Stand-in for the host's themed WinForms controls (TORTERIO_DataGridView, TORTERIO_TreeView,
+' TORTERIO_LinkColumn, the *CellStyleDG cell styles) and the plug-in header (TORTERIO.PlugInLib.ucHeader):
+' the WinForms base classes plus the Theme the designers assign.
+Imports System.ComponentModel
+Imports TORTERIO.TORTERIO_Theming.Themes
+
+Namespace TORTERIO
+
+    Public Class TORTERIO_DataGridView
+        Inherits DataGridView
+        <DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)>
+        Public Property Theme As DefaultTheme
+    End Class
+
+    Public Class TORTERIO_TreeView
+        Inherits TreeView
+        <DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)>
+        Public Property Theme As DefaultTheme
+    End Class
+
+    Public Class TORTERIO_LinkColumn
+        Inherits DataGridViewLinkColumn
+    End Class
+
+    Public Class TORTERIO_DefaultCellStyleDG
+        Inherits DataGridViewCellStyle
+        Public Property Theme As DefaultTheme
+    End Class
+
+    Public Class TORTERIO_AlternatingRowsDefaultCellStyleDG
+        Inherits DataGridViewCellStyle
+        Public Property Theme As DefaultTheme
+    End Class
+
+    Public Class TORTERIO_ColumnHeadersDefaultCellStyleDG
+        Inherits DataGridViewCellStyle
+        Public Property Theme As DefaultTheme
+    End Class
+
+    Public Class TORTERIO_RowHeadersDefaultCellStyleDG
+        Inherits DataGridViewCellStyle
+        Public Property Theme As DefaultTheme
+    End Class
+
+End Namespace
+
+Namespace TORTERIO.PlugInLib
+
+    ''' <summary>The header strip of a plug-in: its title and a help button.</summary>
+    Public Class ucHeader
+        Inherits UserControl
+
+        Private ReadOnly m_title As New Label With {.Dock = DockStyle.Fill, .TextAlign = ContentAlignment.MiddleLeft,
+            .Font = New Font("Arial", 12, FontStyle.Bold), .ForeColor = Color.White}
+        Private ReadOnly m_help As New Button With {.Text = "Hilfe", .Dock = DockStyle.Right, .Width = 70, .Visible = False,
+            .BackColor = SystemColors.Control}
+
+        Public Event HelpClicked As EventHandler
+
+        Public Sub New()
+            BackColor = TORTERIO_Theming.Theming.CurrentTheme.AccentColor
+            Controls.Add(m_title)
+            Controls.Add(m_help)
+            AddHandler m_help.Click, Sub(s, e) RaiseEvent HelpClicked(Me, e)
+        End Sub
+
+        Public Property Title As String
+            Get
+                Return m_title.Text
+            End Get
+            Set(value As String)
+                m_title.Text = value
+            End Set
+        End Property
+
+        ''' <summary>The host's reports button; this header has none to show.</summary>
+        Public Property ShowReports As Boolean
+
+        Private m_showHelp As Boolean
+        Public Property ShowHelp As Boolean
+            Get
+                Return m_showHelp
+            End Get
+            Set(value As Boolean)
+                m_showHelp = value
+                m_help.Visible = value
+            End Set
+        End Property
+    End Class
+
+End Namespace
