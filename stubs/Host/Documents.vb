@@ -40,8 +40,10 @@ Namespace TORTERIO.BLL.DRARALIO
             m_grid.Columns.Add(New DataGridViewTextBoxColumn With {.Name = "colExt", .HeaderText = "Typ", .DataPropertyName = "ext", .Width = 50})
             m_grid.Columns.Add(New DataGridViewTextBoxColumn With {.Name = "colPath", .HeaderText = "Ablage", .DataPropertyName = "path",
                 .AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill})
-            m_grid.Columns.Add(New DataGridViewLinkColumn With {.Name = "colEntfernen", .HeaderText = "", .Text = "Entfernen",
-                .UseColumnTextForLinkValue = True, .Width = 80})
+            Dim remove As New DataGridViewLinkColumn With {.Name = "colEntfernen", .HeaderText = "", .Width = 80}
+            m_grid.Columns.Add(remove)
+            remove.Text = "Entfernen"
+            remove.UseColumnTextForLinkValue = True
             m_addPanel.Controls.AddRange({m_path, m_add})
             Controls.AddRange({m_grid, m_addPanel})
             AddHandler m_add.LinkClicked, Sub() AddDocument()

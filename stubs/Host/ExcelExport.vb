@@ -61,7 +61,8 @@ Namespace TORTERIO.BLL.Report
                     Dim cell = sheet.Cells(row, start.Column + c)
                     Dim value = dataRow(c)
                     If TypeOf value Is Byte() Then
-                        Using image = System.Drawing.Image.FromStream(New MemoryStream(DirectCast(value, Byte())))
+                        Using image As New System.Drawing.Bitmap(New MemoryStream(DirectCast(value, Byte())))
+                            image.SetResolution(96, 96) ' EPPlus sizes pictures by their resolution, which Mono may leave at 0
                             Dim picture = sheet.Drawings.AddPicture("Bild_" & row & "_" & c, image)
                             picture.SetPosition(row - 1, 2, start.Column + c - 1, 2)
                             sheet.Row(row).Height = Math.Max(sheet.Row(row).Height, image.Height * 0.75 + 4)

@@ -83,7 +83,8 @@ Namespace TORTERIO.RKVView.CommonUIControls
                 y += 6
                 DrawLine(e.Graphics, columns.Select(Function(c) c.HeaderText), columns, scale, boldFont, area.Left, y)
                 y += lineHeight
-                While m_row < m_grid.Rows.Count AndAlso y + lineHeight <= area.Bottom
+                Dim first = m_row
+                While m_row < m_grid.Rows.Count AndAlso (m_row = first OrElse y + lineHeight <= area.Bottom)
                     Dim row = m_grid.Rows(m_row)
                     m_row += 1
                     If row.IsNewRow OrElse Not row.Visible Then Continue While
