@@ -1,20 +1,17 @@
 ' Stand-in for the host's themed WinForms controls (TORTERIO_DataGridView, TORTERIO_TreeView,
 ' TORTERIO_LinkColumn, the *CellStyleDG cell styles) and the plug-in header (TORTERIO.PlugInLib.ucHeader):
 ' the WinForms base classes plus the Theme the designers assign.
-Imports System.ComponentModel
 Imports TORTERIO.TORTERIO_Theming.Themes
 
 Namespace TORTERIO
 
     Public Class TORTERIO_DataGridView
         Inherits DataGridView
-        <DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)>
         Public Property Theme As DefaultTheme
     End Class
 
     Public Class TORTERIO_TreeView
         Inherits TreeView
-        <DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)>
         Public Property Theme As DefaultTheme
     End Class
 

@@ -4,8 +4,6 @@
 ' rows to FilterLabel. A bound grid is filtered through its DataView's RowFilter, so FilterPrefix and
 ' ManualFilter are further RowFilter conditions, joined to the text search with AND (OR when
 ' FilterPrefixOr / ManualFilterOr is set); an unbound grid gets its rows hidden.
-Imports System.ComponentModel
-
 Namespace TORTERIO
 
     Public Class DataGridFilterBox
@@ -17,7 +15,6 @@ Namespace TORTERIO
         Private m_showsPlaceholder As Boolean
         Private m_applying As Boolean
 
-        <DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)>
         Public Property Datagrid As DataGridView
             Get
                 Return m_grid
