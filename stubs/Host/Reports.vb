@@ -70,7 +70,13 @@ Namespace TORTERIO.BLL.DRARALIO
                                                                SelectedReport = CStr(m_reports.SelectedItem)
                                                                RunReport()
                                                            End Sub
-            AddHandler m_workbook.LinkClicked, Sub() Process.Start(m_workbook.Text)
+            AddHandler m_workbook.LinkClicked, Sub()
+                                                   Try
+                                                       Process.Start(m_workbook.Text)
+                                                   Catch ex As Exception
+                                                       LogHandler.ShowError(GetType(FReports), "Die Arbeitsmappe kann nicht geöffnet werden: " & m_workbook.Text, ex)
+                                                   End Try
+                                               End Sub
         End Sub
 
         Public Property Filter As FilterScope
