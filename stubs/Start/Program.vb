@@ -29,6 +29,7 @@ Public Module Program
         XMLProject.ActiveProject = project
 
         DRARALIOSecurityProvider.CurrentUser = New DRARALIOUser(CInt(Setting("GARLAREN_USER_ID", "1")), Setting("GARLAREN_USER_NAME", "Administrator"))
+        SessionService.Values("UID") = DRARALIOSecurityProvider.CurrentUser.ID
         DRARALIOSecurityProvider.Rights = New DRARALIOSecurityPolicy With {
             .AllowRead = CBool(Setting("GARLAREN_ALLOW_READ", "True")),
             .AllowWrite = CBool(Setting("GARLAREN_ALLOW_WRITE", "True")),
