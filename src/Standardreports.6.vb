@@ -22,7 +22,7 @@ Partial Public Class Standardreports
 
             Dim templatefile_ As String 'Vorlagedatei
             Dim objWorksheet_, objApp_ As Object
-            templatefile_ = Path.Combine(PlugInManager.AppDataPath, "templates\EnergieStatistikBenchmark.xlt")
+            templatefile_ = Path.Combine(PlugInManager.AppDataPath, "Templates\EnergieStatistikBenchmark.xlt")
             ' Without the template only a message is shown and Excel is not started.
             If IO.File.Exists(templatefile_) Then 'Check if template file exists
                 objApp_ = CreateObject("Excel.Application")
