@@ -77,6 +77,21 @@ Public Module TestHost
         Return DirectCast(root.Controls.Find(name, True).First(), T)
     End Function
 
+    ''' <summary>Every control of that type under root.</summary>
+    Public Function All(Of T As Control)(root As Control) As List(Of T)
+        Dim found As New List(Of T)
+        For Each c As Control In root.Controls
+            If TypeOf c Is T Then found.Add(DirectCast(c, T))
+            found.AddRange(All(Of T)(c))
+        Next
+        Return found
+    End Function
+
+    ''' <summary>The newest open window of that type (a form a job opened with Show).</summary>
+    Public Function OpenForm(Of T As Form)() As T
+        Return Application.OpenForms.OfType(Of T)().Last()
+    End Function
+
     ''' <summary>A unique text for the rows a test creates.</summary>
     Public Function Unique(prefix As String) As String
         Return prefix & " " & Guid.NewGuid().ToString("N").Substring(0, 8)
