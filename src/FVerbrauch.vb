@@ -140,7 +140,8 @@ Public Class FVerbrauch
         dg.Columns("colKennNr").Tag = 9
         dg.Columns("colZeitVon").Tag = 9
         dg.Columns("colZeitBis").Tag = 9
-        dg.Columns("colTarif").Tag = 18
+        ' Levels between 100 and 500 (120, the MA Bearbeiter) get no tariff column.
+        If dg.Columns.Contains("colTarif") Then dg.Columns("colTarif").Tag = 18
         dg.Columns("colVBEingabe").Tag = 9
         dg.Columns("colVBEingabeEinheit").Tag = 4
         dg.Columns("colVB").Tag = 9

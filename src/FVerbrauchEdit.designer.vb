@@ -41,7 +41,7 @@ Partial Class FVerbrauchEdit
         Me.FlowLayoutPanel6 = New System.Windows.Forms.FlowLayoutPanel()
         Me.Label18 = New System.Windows.Forms.Label()
         Me.tbBemerkung = New System.Windows.Forms.TextBox()
-        Me.dgVerbrauch = New System.Windows.Forms.DataGridView()
+        Me.dgVerbrauch = New TORTERIO.TORTERIO_DataGridView()
         Me.tpDetail = New System.Windows.Forms.TableLayoutPanel()
         Me.Label12 = New System.Windows.Forms.Label()
         Me.Label13 = New System.Windows.Forms.Label()

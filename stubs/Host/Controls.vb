@@ -8,6 +8,43 @@ Namespace TORTERIO
     Public Class TORTERIO_DataGridView
         Inherits DataGridView
         Public Property Theme As DefaultTheme
+
+        ' The plug-in puts icons (My.Resources.blank) into image cells; WinForms on Windows draws them,
+        ' Mono's image cell draws images only, so an icon is handed on as its bitmap.
+        Protected Overrides Sub OnCellFormatting(e As DataGridViewCellFormattingEventArgs)
+            MyBase.OnCellFormatting(e)
+            If TypeOf e.Value Is Icon Then e.Value = DirectCast(e.Value, Icon).ToBitmap()
+        End Sub
+
+        ' The plug-in opens single cells of read-only columns for input (cell.ReadOnly = False). WinForms on
+        ' Windows then opens the column and keeps its other cells read-only; Mono leaves the column closed,
+        ' so text columns get cells that do as Windows does.
+        Protected Overrides Sub OnColumnAdded(e As DataGridViewColumnEventArgs)
+            If e.Column.CellTemplate IsNot Nothing AndAlso e.Column.CellTemplate.GetType() Is GetType(DataGridViewTextBoxCell) Then
+                e.Column.CellTemplate = New TextBoxCell()
+            End If
+            MyBase.OnColumnAdded(e)
+        End Sub
+
+        Private Class TextBoxCell
+            Inherits DataGridViewTextBoxCell
+
+            Public Overrides Property [ReadOnly] As Boolean
+                Get
+                    Return MyBase.ReadOnly
+                End Get
+                Set(value As Boolean)
+                    Dim column = OwningColumn
+                    If Not value AndAlso column IsNot Nothing AndAlso column.ReadOnly AndAlso DataGridView IsNot Nothing Then
+                        For Each row As DataGridViewRow In DataGridView.Rows
+                            If row.Index <> RowIndex Then row.Cells(column.Index).ReadOnly = True
+                        Next
+                        column.ReadOnly = False
+                    End If
+                    MyBase.ReadOnly = value
+                End Set
+            End Property
+        End Class
     End Class
 
     Public Class TORTERIO_TreeView

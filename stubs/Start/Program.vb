@@ -22,6 +22,11 @@ Public Module Program
     ''' <summary>Sets up what the host hands a plug-in.</summary>
     Public Sub Configure()
         Dim here = AppDomain.CurrentDomain.BaseDirectory
+        ' The host runs on a German Windows: the plug-in reads and writes dates as dd.MM.yyyy and
+        ' numbers with a decimal comma in that culture.
+        Dim culture As New Globalization.CultureInfo(Setting("GARLAREN_CULTURE", "de-AT"))
+        Globalization.CultureInfo.DefaultThreadCurrentCulture = culture
+        Threading.Thread.CurrentThread.CurrentCulture = culture
         Dim project As New XMLProject()
         project.DataSources.Add(New TORTERIOSqlServerDS(DataSourceName, Setting("GARLAREN_DB", DefaultConnection)))
         Dim ade = Setting("GARLAREN_ADE_DB", "")

@@ -1,0 +1,310 @@
+Imports GarlaRen
+
+' Consumption entry (V jobs): from a meter's "Verbrauch bis" link in the building's meter list to
+' FVerbrauch and FVerbrauchEdit, on a tariff of the test's own with prices.
+Public Module ConsumptionHost
+
+    ''' <summary>The meter list of a building, opened from the pool tree as a user opens it.</summary>
+    Public Function OpenMeterList(ebbId As Integer, Optional allowWrite As Boolean = True, Optional groupLevel As Integer = 100) As ucZaehler
+        Dim main = Plugin.Open(allowWrite, groupLevel)
+        If All(Of ucEBBMain)(main).Count = 0 Then Find(Of Button)(main, "cmdPoolUC").PerformClick()
+        Dim pool = All(Of ucEBBMain)(main).Single()
+        Dim tree = Field(Of TreeView)(pool, "trvPool")
+        tree.SelectedNode = Nodes(tree.Nodes).OfType(Of EbbNode)().First(Function(n) n.ID = ebbId)
+        Application.DoEvents()
+        Return All(Of ucZaehler)(pool).Last()
+    End Function
+
+    ''' <summary>The meter's consumption view, opened with its "Verbrauch bis" link.</summary>
+    Public Function OpenVerbrauch(list As ucZaehler, zaehlerId As Integer) As FVerbrauch
+        ClickCell(Field(Of DataGridView)(list, "dgZaehler"), "colDatum", "colZaehlerID", zaehlerId)
+        Return All(Of FVerbrauch)(list).Single()
+    End Function
+
+    ''' <summary>The consumption view of a meter of a new building, in a shown main window.</summary>
+    Public Function OpenVerbrauch(zaehlerId As Integer, Optional groupLevel As Integer = 100) As FVerbrauch
+        Dim ebb = CInt(Scalar("select ebb_id from t_em_zaehler where zaehler_id = " & zaehlerId))
+        Return OpenVerbrauch(OpenMeterList(ebb, True, groupLevel), zaehlerId)
+    End Function
+
+    ''' <summary>"+": the next period of the meter, in its editor.</summary>
+    Public Function AddPeriod(v As FVerbrauch) As FVerbrauchEdit
+        Field(Of Button)(v, "cmdAdd").PerformClick()
+        Application.DoEvents()
+        Return All(Of FVerbrauchEdit)(v).Single()
+    End Function
+
+    ''' <summary>The editor of a record, opened with its "VB von" link.</summary>
+    Public Function EditRecord(v As FVerbrauch, vbId As Integer) As FVerbrauchEdit
+        ClickCell(Field(Of DataGridView)(v, "dgVerbrauch"), "colZeitVon", "colVBID", vbId)
+        Return All(Of FVerbrauchEdit)(v).Single()
+    End Function
+
+    ''' <summary>Clicks a grid cell's content (a link or image) in the row whose keyColumn holds key.</summary>
+    Public Sub ClickCell(grid As DataGridView, column As String, Optional keyColumn As String = Nothing, Optional key As Object = Nothing, Optional rowIndex As Integer = -1)
+        If keyColumn IsNot Nothing Then rowIndex = RowOf(grid, keyColumn, key).Index
+        Invoke(grid, "OnCellContentClick", New DataGridViewCellEventArgs(grid.Columns(column).Index, rowIndex))
+        Application.DoEvents()
+    End Sub
+
+    Public Function RowOf(grid As DataGridView, keyColumn As String, key As Object) As DataGridViewRow
+        Return grid.Rows.Cast(Of DataGridViewRow)().First(Function(r) Convert.ToString(r.Cells(keyColumn).Value) = Convert.ToString(key))
+    End Function
+
+    ''' <summary>Types text into a cell of the row as a user does, and leaves it with Enter (which ends the row's edit).</summary>
+    Public Sub EnterCell(row As DataGridViewRow, column As String, text As String)
+        Dim grid = row.DataGridView
+        grid.CurrentCell = row.Cells(column)
+        Assert.True(grid.BeginEdit(True), column & " is read-only")
+        grid.EditingControl.Text = text
+        grid.EndEdit()
+        grid.BindingContext(grid.DataSource, grid.DataMember).EndCurrentEdit()
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>The grid row of the detail line with that position.</summary>
+    Public Function Pos(edit As FVerbrauchEdit, posnr As Integer) As DataGridViewRow
+        Return RowOf(Field(Of DataGridView)(edit, "dgVerbrauch"), "colPosNR", posnr)
+    End Function
+
+    ''' <summary>
+    ''' A tariff of group 10 (kWh) with a reading-difference article (posnr 10, 0.20 €/kWh, the
+    ''' quantity that counts) and a monthly base price (posnr 20, 5 €/month), both 20 % VAT, priced
+    ''' from preisVon on for every supplier and meter.
+    ''' </summary>
+    Public Function NewTarif(Optional preisVon As String = "201001010000") As Integer
+        Dim tarif = Insert("t_em_tarif", "tarif_id", "gruppe", 10, "bezeichnung", Unique("Tarif"), "tarifabkuerz", Unique("T"),
+                           "mengeneinheit", "kWh", "me_vergleich", "kWh", "fo_vergleich", 1.0, "issubmodell", False)
+        Dim arbeit = NewArtikel("AP", "Arbeitspreis", "kWh", "ZD")
+        Dim grund = NewArtikel("GP", "Grundpreis", "Monat", "MO")
+        AddArtikel(tarif, arbeit, 10, 1, 0.2, preisVon)
+        AddArtikel(tarif, grund, 20, 0, 5.0, preisVon)
+        Return tarif
+    End Function
+
+    Public Function NewArtikel(kurzname As String, name As String, einheit As String, art As String) As Integer
+        Return Insert("t_em_artikel", "artikel_id", "gruppe", 10, "kurzname", kurzname, "name", name, "mengeneinheit", einheit,
+                      "art", art, "mwst", 20.0, "wiso", "")
+    End Function
+
+    ''' <summary>Puts the article into the tariff at posnr with one general price from preisVon on.</summary>
+    Public Sub AddArtikel(tarif As Integer, artikel As Integer, posnr As Integer, vmenge As Integer, preis As Double, Optional preisVon As String = "201001010000")
+        Execute("insert into t_em_tarif_artikel (tarif_id, artikel_id, posnr, mefaktor, vmenge, vartikel) values (@p0, @p1, @p2, 1, @p3, 0)", tarif, artikel, posnr, vmenge)
+        Insert("t_em_tarif_preise", "preis_id", "gruppe", 10, "artikel_id", artikel, "versorger_id", 0, "tarif_id", tarif, "zaehler_id", 0,
+               "zeit_von", preisVon, "zeit_bis", "", "preis", preis)
+    End Sub
+
+    ''' <summary>The article of a tariff at posnr.</summary>
+    Public Function ArtikelAt(tarif As Integer, posnr As Integer) As Integer
+        Return CInt(Scalar("select artikel_id from t_em_tarif_artikel where tarif_id = " & tarif & " and posnr = " & posnr))
+    End Function
+
+    ''' <summary>A yearly meter (periode 365 from 1.1.2020, electricity) of a new building on the tariff.</summary>
+    Public Function NewMeter(tarif As Integer, Optional ebbId As Integer = 0) As Integer
+        Dim z = NewZaehler(If(ebbId = 0, NewEbb(), ebbId), 10, tarif)
+        Execute("update t_em_zaehler set energietraeger = 10 where zaehler_id = @p0", z)
+        Return z
+    End Function
+
+    ''' <summary>A consumption record of the meter as the editor saves it, without detail lines.</summary>
+    Public Function NewRecord(zaehlerId As Integer, von As String, bis As String, gmeh As Double, gmko As Double) As Integer
+        Dim z = Query("select * from t_em_zaehler where zaehler_id = " & zaehlerId).Rows(0)
+        Return Insert("t_em_verbrauch", "vb_id", "zaehler_id", zaehlerId, "ebb_id", z("ebb_id"), "tarif_id", z("tarif_id"), "versorger_id", 2,
+                      "jahr", CInt(von.Substring(0, 4)), "zeit_von", von, "zeit_bis", bis, "gmeh", gmeh, "gmko", gmko, "gmkonetto", gmko / 1.2,
+                      "tage", 365, "uid", 1)
+    End Function
+
+    Public Function Verbrauch(vbId As Integer) As DataRow
+        Return Query("select * from t_em_verbrauch where vb_id = " & vbId).Rows(0)
+    End Function
+
+    Public Function Detail(vbId As Integer, posnr As Integer) As DataRow
+        Return Query("select * from t_em_verbrauch_detail where vb_id = " & vbId & " and posnr = " & posnr).Rows(0)
+    End Function
+
+    Public Function LastRecord(zaehlerId As Integer) As Integer
+        Return CInt(Scalar("select max(vb_id) from t_em_verbrauch where zaehler_id = " & zaehlerId))
+    End Function
+
+    ''' <summary>Closes the main window the view sits in.</summary>
+    Public Sub CloseAll(ctrl As Control)
+        ctrl.FindForm().Close()
+        Application.DoEvents()
+    End Sub
+
+
+End Module
+
+Public Class ConsumptionTests
+
+    <Fact>
+    Public Sub V1_ViewConsumptionAndYears()
+        Dim z = NewMeter(NewTarif())
+        NewRecord(z, "202101010000", "202112310000", 1000, 240)
+        NewRecord(z, "202201010000", "202212310000", 1200, 300)
+        Dim v = OpenVerbrauch(z)
+        Try
+            Dim grid = Field(Of DataGridView)(v, "dgVerbrauch")
+            Assert.Equal(3, grid.Rows.Count)
+            Assert.Equal("01.01.2021", grid.Rows(0).Cells("colZeitVon").Value)
+            Assert.Equal("Gesamt", grid.Rows(2).Cells("colZeitBis").Value)
+            Assert.Equal(2200.0, CDbl(grid.Rows(2).Cells("colVB").Value))
+            Dim years = Field(Of DataGridView)(v, "dgUebersicht")
+            Assert.Equal({2021, 2022}, years.Rows.Cast(Of DataGridViewRow).Select(Function(r) CInt(r.Cells("colJahr").Value)))
+            Assert.Equal("20,00", years.Rows(1).Cells("colAbw").FormattedValue)
+            Assert.Equal("25,00", years.Rows(1).Cells("colAbwKo").FormattedValue)
+        Finally
+            CloseAll(v)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub V1_MaBearbeiterSeesConsumption()
+        ' Group level 120 comes straight into the pool and enters consumption.
+        Dim z = NewMeter(NewTarif())
+        NewRecord(z, "202101010000", "202112310000", 1000, 240)
+        ' Above level 100 the pool lists only buildings of a property (liegid) the user may read.
+        Dim ebb = CInt(Scalar("select ebb_id from t_em_zaehler where zaehler_id = " & z))
+        Execute("update t_em_ebb set liegid = '000901' where ebb_id = @p0", ebb)
+        Execute("insert into t_em_ebb_rkv (ebb_id, lieg_id) values (@p0, '000901')", ebb)
+        Dim v = OpenVerbrauch(z, groupLevel:=120)
+        Try
+            Assert.Equal(2, Field(Of DataGridView)(v, "dgVerbrauch").Rows.Count)
+            Assert.Equal(1, Field(Of DataGridView)(v, "dgUebersicht").Rows.Count)
+        Finally
+            CloseAll(v)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub V2_CreateFirstPeriodWithTariffPrices()
+        Dim tarif = NewTarif()
+        Dim z = NewMeter(tarif)
+        Dim v = OpenVerbrauch(z)
+        Try
+            Dim edit = AddPeriod(v)
+            Dim vb = LastRecord(z)
+            Dim r = Verbrauch(vb)
+            Assert.Equal("202001010000", r("zeit_von"))
+            Assert.Equal("202012310000", r("zeit_bis"))
+            Assert.Equal(2020, CInt(r("jahr")))
+            Assert.Equal(0.2, CDbl(Detail(vb, 10)("preis")))
+            Assert.Equal(5.0, CDbl(Detail(vb, 20)("preis")))
+            Assert.Equal("202012310000", Scalar("select datum_lverbrauch from t_em_zaehler where zaehler_id = " & z))
+            Assert.Equal("31.12.2020", Field(Of TextBox)(edit, "tbZeitraumBis").Text)
+            Assert.Equal("366", Field(Of TextBox)(edit, "tbTag").Text)
+        Finally
+            CloseAll(v)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub V2_ManualEndDate()
+        Dim z = NewMeter(NewTarif())
+        Execute("update t_em_zaehler set manuelleendeeingabe = true where zaehler_id = @p0", z)
+        Dim v = OpenVerbrauch(z)
+        Try
+            Using d As New Dialogs(DialogResult.OK, Sub(f)
+                                                        Assert.Equal(#12/31/2020#, Field(Of DateTimePicker)(f, "dtpDatum").Value.Date)
+                                                        Field(Of DateTimePicker)(f, "dtpDatum").Value = #6/30/2020#
+                                                        Field(Of Button)(f, "cmdSave").PerformClick()
+                                                    End Sub)
+                AddPeriod(v)
+                Assert.IsType(Of FManuelleEingabe)(d.Forms.Single())
+            End Using
+            Assert.Equal("202006300000", Verbrauch(LastRecord(z))("zeit_bis"))
+        Finally
+            CloseAll(v)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub V2_MeterWithoutPeriod()
+        Dim z = NewMeter(NewTarif())
+        Execute("update t_em_zaehler set zaehler_periode = 0 where zaehler_id = @p0", z)
+        Dim v = OpenVerbrauch(z)
+        Try
+            Using d As New Dialogs(DialogResult.OK)
+                AddPeriod(v)
+                Assert.Contains("Dem Zähler wurde keine Periode zugeordnet. ", d.Messages)
+            End Using
+            Assert.Equal(0L, Scalar("select count(*) from t_em_verbrauch where zaehler_id = " & z))
+        Finally
+            CloseAll(v)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub V3_EnterReadingAndSave()
+        Dim z = NewMeter(NewTarif())
+        Dim anderer = Insert("t_em_versorger", "versorger_id", "name", Unique("Versorger"))
+        Dim v = OpenVerbrauch(z)
+        Try
+            Dim edit = AddPeriod(v)
+            Dim vb = LastRecord(z)
+            EnterCell(Pos(edit, 10), "colMengeE", "1500")
+            Field(Of ToolStripMenuItem)(edit, "cmsVerbrauchBerrechnen").PerformClick()
+            Field(Of ComboBox)(edit, "cbEnergieversorger").SelectedValue = anderer
+            Field(Of TextBox)(edit, "tbAnmerkung").Text = "abgelesen"
+            Field(Of Button)(edit, "cmdSave").PerformClick()
+            Dim r = Verbrauch(vb)
+            Assert.Equal(1500.0, CDbl(r("gmeh")))
+            Assert.Equal(360.0, CDbl(r("gmkonetto")))
+            Assert.Equal(432.0, CDbl(r("gmko")))
+            Assert.Equal(366, CInt(r("tage")))
+            Assert.Equal("abgelesen", r("anmerkung"))
+            Assert.Equal(anderer, CInt(r("versorger_id")))
+            Assert.Equal(1500.0, CDbl(Detail(vb, 10)("menge_e")))
+            Assert.Equal(1500.0, CDbl(Detail(vb, 10)("menge")))
+            Assert.Equal(12.0, CDbl(Detail(vb, 20)("menge")))
+            Field(Of Button)(edit, "cmdExit").PerformClick()
+            Assert.Equal("432,00", Field(Of DataGridView)(v, "dgVerbrauch").Rows(0).Cells("colGesamtkosten").FormattedValue)
+        Finally
+            CloseAll(v)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub V4_ChangeEndDateAndRecalculate()
+        Dim z = NewMeter(NewTarif())
+        Dim v = OpenVerbrauch(z)
+        Try
+            Dim edit = AddPeriod(v)
+            Dim vb = LastRecord(z)
+            Field(Of TextBox)(edit, "tbZeitraumBis").Text = "30.06.2020"
+            Assert.Equal("182", Field(Of TextBox)(edit, "tbTag").Text)
+            Assert.Equal("6", Field(Of TextBox)(edit, "tbMonat").Text)
+            Assert.Equal("202006300000", Verbrauch(vb)("zeit_bis"))
+            Assert.Equal("202006300000", Detail(vb, 20)("zeit_bis"))
+            Assert.Equal(6.0, CDbl(Pos(edit, 20).Cells("colMenge").Value))
+            Field(Of Button)(edit, "cmdSave").PerformClick()
+            Assert.Equal(6.0, CDbl(Detail(vb, 20)("menge")))
+            Assert.Equal(182, CInt(Verbrauch(vb)("tage")))
+            Assert.Equal("202006300000", Scalar("select datum_lverbrauch from t_em_zaehler where zaehler_id = " & z))
+        Finally
+            CloseAll(v)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub V6_DeleteLatestRecord()
+        Dim z = NewMeter(NewTarif())
+        Dim first = NewRecord(z, "202101010000", "202112310000", 1000, 240)
+        Dim second = NewRecord(z, "202201010000", "202212310000", 1200, 300)
+        Execute("insert into t_em_verbrauch_detail (vb_id, posnr, zaehler_id) values (@p0, 10, @p1)", second, z)
+        Dim v = OpenVerbrauch(z)
+        Try
+            Using d As New Dialogs(DialogResult.Yes)
+                ClickCell(Field(Of DataGridView)(v, "dgVerbrauch"), "colDelete", "colVBID", second)
+                Assert.Contains("Wollen Sie den Eintrag wirklich löschen?", d.Messages)
+            End Using
+            Assert.Equal(0L, Scalar("select count(*) from t_em_verbrauch_detail where vb_id = " & second))
+            Assert.Equal(first, LastRecord(z))
+            Assert.Equal("202112310000", Scalar("select datum_lverbrauch from t_em_zaehler where zaehler_id = " & z))
+            Assert.Equal(2, Field(Of DataGridView)(v, "dgVerbrauch").Rows.Count)
+        Finally
+            CloseAll(v)
+        End Try
+    End Sub
+
+End Class
