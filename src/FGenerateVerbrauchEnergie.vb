@@ -171,7 +171,7 @@ Public Class FGenerateVerbrauchEnergie
 
     Private Function VerbrauchExists(dateFrom As DateTime, dateTo As DateTime, verbraeuche As DataTable) As Boolean
         For Each row As DataRow In verbraeuche.Rows
-            If AreIntersectingDates(dateFrom, dateTo, DateTime.ParseExact(row("ZEIT_VON"), "yyyyMMdd", Globalization.CultureInfo.CurrentCulture), DateTime.ParseExact(row("ZEIT_BIS"), "yyyyMMdd", Globalization.CultureInfo.CurrentCulture)) Then
+            If AreIntersectingDates(dateFrom, dateTo, DateTime.ParseExact(Strings.Left(row("ZEIT_VON"), 8), "yyyyMMdd", Globalization.CultureInfo.CurrentCulture), DateTime.ParseExact(Strings.Left(row("ZEIT_BIS"), 8), "yyyyMMdd", Globalization.CultureInfo.CurrentCulture)) Then
                 ' Eintrag schon vorhanden
                 Return True
             End If

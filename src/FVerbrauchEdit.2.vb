@@ -76,8 +76,8 @@ Partial Public Class FVerbrauchEdit
                 tbPeriode.Text = myRow("jahr").ToString
 
                 tbAnmerkung.Text = myRow("anmerkung").ToString
-                tbAnschlusskosten.Text = myRow("anschlussleistung").ToString
-                tbAnschlussleistung.Text = myRow("anschlusskosten").ToString
+                tbAnschlussleistung.Text = myRow("anschlussleistung").ToString
+                tbAnschlusskosten.Text = myRow("anschlusskosten").ToString
                 tbBemerkung.Text = myRow("bemerkung").ToString
 
                 m_zaehlkonstante = CDbl(myRow("konstante").ToString)

@@ -47,6 +47,13 @@ Public Module ConsumptionHost
         Application.DoEvents()
     End Sub
 
+    ''' <summary>Clicks a cell (CellClick) in the row whose bound field holds value.</summary>
+    Public Sub ClickBoundCell(grid As DataGridView, column As String, field As String, value As Object)
+        Dim row = grid.Rows.Cast(Of DataGridViewRow)().First(Function(r) Convert.ToString(DirectCast(r.DataBoundItem, DataRowView)(field)) = Convert.ToString(value))
+        Invoke(grid, "OnCellClick", New DataGridViewCellEventArgs(grid.Columns(column).Index, row.Index))
+        Application.DoEvents()
+    End Sub
+
     Public Function RowOf(grid As DataGridView, keyColumn As String, key As Object) As DataGridViewRow
         Return grid.Rows.Cast(Of DataGridViewRow)().First(Function(r) Convert.ToString(r.Cells(keyColumn).Value) = Convert.ToString(key))
     End Function
@@ -287,6 +294,81 @@ Public Class ConsumptionTests
     End Sub
 
     <Fact>
+    Public Sub V3_ConnectedLoadKeepsItsFields()
+        Const setting = "RKVView.Energiemanagement.ShowAnschlussleistungVerbrauchseingabe"
+        TORTERIO.PropertyService.Values(setting) = True
+        Dim z = NewMeter(NewTarif())
+        Dim v = OpenVerbrauch(z)
+        Try
+            Dim edit = AddPeriod(v)
+            Dim vb = LastRecord(z)
+            Assert.True(Field(Of Control)(edit, "tbAnschlussleistung").Visible)
+            Field(Of TextBox)(edit, "tbAnschlussleistung").Text = "50"
+            Field(Of TextBox)(edit, "tbAnschlusskosten").Text = "1200"
+            Field(Of Button)(edit, "cmdSave").PerformClick()
+            Field(Of Button)(edit, "cmdExit").PerformClick()
+            edit = EditRecord(v, vb)
+            Assert.Equal("50", Field(Of TextBox)(edit, "tbAnschlussleistung").Text)
+            Assert.Equal("1200", Field(Of TextBox)(edit, "tbAnschlusskosten").Text)
+            Field(Of Button)(edit, "cmdAbschliessen").PerformClick()
+            Assert.Equal("50", Verbrauch(vb)("anschlussleistung"))
+            Assert.Equal("1200", Verbrauch(vb)("anschlusskosten"))
+        Finally
+            TORTERIO.PropertyService.Values.Remove(setting)
+            CloseAll(v)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub V5_RecalculateCleansReversedLines()
+        Dim tarif = NewTarif()
+        Dim z = NewMeter(tarif)
+        Dim v = OpenVerbrauch(z)
+        Try
+            AddPeriod(v)
+            Dim vb = LastRecord(z)
+            Field(Of Button)(All(Of FVerbrauchEdit)(v).Single(), "cmdExit").PerformClick()
+            Execute("insert into t_em_verbrauch_detail (vb_id, posnr, ebb_id, artikel_id, tarif_id, versorger_id, zaehler_id, zeit_von, zeit_bis, menge, menge_a, menge_e, preis, preis_a, preis_e, mefaktor, vmenge) " &
+                    "select vb_id, 21, ebb_id, artikel_id, tarif_id, versorger_id, zaehler_id, '202012310000', '202006300000', 3, 0, 0, preis, 0, 0, 1, 0 from t_em_verbrauch_detail where vb_id = @p0 and posnr = 20", vb)
+            Dim edit = EditRecord(v, vb)
+            Assert.Equal(3, Field(Of DataGridView)(edit, "dgVerbrauch").Rows.Count)
+            Field(Of ToolStripMenuItem)(edit, "cmsVerbrauchBerrechnen").PerformClick()
+            Assert.Equal(2, Field(Of DataGridView)(edit, "dgVerbrauch").Rows.Count)
+            Assert.Equal(0L, Scalar("select count(*) from t_em_verbrauch_detail where posnr = 21 and vb_id = " & vb))
+            Field(Of CheckBox)(edit, "chkSpaltenEinblenden").Checked = True
+            Assert.True(Field(Of DataGridView)(edit, "dgVerbrauch").Columns("colZaehlerkonstante").Visible)
+        Finally
+            CloseAll(v)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub V5_SumArticles()
+        Dim tarif = NewTarif()
+        Dim summe = NewArtikel("SU", "Summe Arbeit", "kWh", "ME")
+        AddArtikel(tarif, summe, 30, 0, 0.01)
+        Insert("t_em_artikelaufsummierungen", "autoid", "tarifrefid", tarif, "artikelrefid", summe, "zugewartikelid", ArtikelAt(tarif, 10), "mengekosten", "Menge")
+        Dim z = NewMeter(tarif)
+        Dim v = OpenVerbrauch(z)
+        Try
+            AddPeriod(v)
+            Dim vb = LastRecord(z)
+            Field(Of Button)(All(Of FVerbrauchEdit)(v).Single(), "cmdExit").PerformClick()
+            Dim edit = EditRecord(v, vb)
+            EnterCell(Pos(edit, 10), "colMengeE", "1500")
+            Field(Of ToolStripMenuItem)(edit, "cmsVerbrauchBerrechnen").PerformClick()
+            Assert.True(Field(Of Button)(edit, "cmdBerechnen").Visible)
+            Field(Of Button)(edit, "cmdBerechnen").PerformClick()
+            Assert.Equal(1500.0, CDbl(Pos(edit, 30).Cells("colMenge").Value))
+            Field(Of Button)(edit, "cmdSave").PerformClick()
+            Assert.Equal(1500.0, CDbl(Detail(vb, 30)("menge")))
+            Assert.Equal(375.0, CDbl(Verbrauch(vb)("gmkonetto")))
+        Finally
+            CloseAll(v)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub V6_DeleteLatestRecord()
         Dim z = NewMeter(NewTarif())
         Dim first = NewRecord(z, "202101010000", "202112310000", 1000, 240)
@@ -304,6 +386,88 @@ Public Class ConsumptionTests
             Assert.Equal(2, Field(Of DataGridView)(v, "dgVerbrauch").Rows.Count)
         Finally
             CloseAll(v)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub V7_CopyRecordToAnotherMeter()
+        Dim tarif = NewTarif()
+        Dim z = NewMeter(tarif)
+        Dim ziel = NewMeter(tarif)
+        Dim zielEbb = CInt(Scalar("select ebb_id from t_em_zaehler where zaehler_id = " & ziel))
+        Dim v = OpenVerbrauch(z)
+        Try
+            Dim edit = AddPeriod(v)
+            Dim vb = LastRecord(z)
+            Field(Of Button)(edit, "cmdCopyVerbrauch").PerformClick()
+            Dim copy = OpenForm(Of FZaehlerAutomAnlegen)()
+            Try
+                ClickBoundCell(Field(Of DataGridView)(copy, "dgEBB"), "colEBB", "ebb_id", zielEbb)
+                Using d As New Dialogs(DialogResult.Yes)
+                    ClickBoundCell(Field(Of DataGridView)(copy, "dgZaehler"), "colZuw", "zaehler_id", ziel)
+                    Assert.Equal({"Wollen Sie den Verbrauch wirklich kopieren?", "Daten angelegt"}, d.Messages)
+                End Using
+            Finally
+                copy.Close()
+            End Try
+            Dim kopie = Verbrauch(LastRecord(ziel))
+            Assert.Equal(zielEbb, CInt(kopie("ebb_id")))
+            Assert.Equal("202001010000", kopie("zeit_von"))
+            Assert.Equal(0.2, CDbl(Detail(CInt(kopie("vb_id")), 10)("preis")))
+            Assert.Equal(2L, Scalar("select count(*) from t_em_verbrauch_detail where zaehler_id = " & ziel))
+        Finally
+            CloseAll(v)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub V8_GenerateMonthlyWaterRecords()
+        Dim ebb = NewEbb()
+        Dim z = NewZaehler(ebb, 20)
+        Execute("update t_em_zaehler set jahreswert_geschaetzt = 1200 where zaehler_id = @p0", z)
+        ' A record the consumption entry made (12-character dates) lies before the generated years.
+        NewRecord(z, "202001010000", "202012310000", 50, 10)
+        Dim list = OpenMeterList(ebb)
+        Try
+            ClickCell(Field(Of DataGridView)(list, "dgZaehler"), "colGenerateVerbrauch", "colZaehlerID", z)
+            Dim gen = OpenForm(Of FGenerateVerbrauchEnergie)()
+            Dim jahr = Now.Year
+            Field(Of ComboBox)(gen, "cmbVon").SelectedItem = jahr
+            Field(Of ComboBox)(gen, "cmbBis").SelectedItem = jahr + 1
+            Using d As New Dialogs(DialogResult.OK)
+                Field(Of Button)(gen, "btnErstellen").PerformClick()
+                Assert.Equal({"Die Verbräuche wurden erfolgreich generiert"}, d.Messages)
+            End Using
+            Dim rows = Query("select * from t_em_verbrauch where jahr = " & jahr & " and zaehler_id = " & z & " order by zeit_von")
+            Assert.Equal(12, rows.Rows.Count)
+            Assert.Equal(100.0, CDbl(rows.Rows(0)("gmeh")))
+            Assert.Equal(jahr & "0131", rows.Rows(0)("zeit_bis"))
+            Assert.Equal(12L, Scalar("select count(*) from t_em_verbrauch_detail d join t_em_verbrauch v on v.vb_id = d.vb_id where v.jahr = " & jahr & " and v.zaehler_id = " & z))
+        Finally
+            CloseAll(list)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub V8_ExistingMonthsAreNotGeneratedAgain()
+        Dim ebb = NewEbb()
+        Dim z = NewZaehler(ebb, 20)
+        Execute("update t_em_zaehler set jahreswert_geschaetzt = 1200 where zaehler_id = @p0", z)
+        Dim jahr = Now.Year
+        NewRecord(z, jahr & "03010000", jahr & "03310000", 100, 0)
+        Dim list = OpenMeterList(ebb)
+        Try
+            ClickCell(Field(Of DataGridView)(list, "dgZaehler"), "colGenerateVerbrauch", "colZaehlerID", z)
+            Dim gen = OpenForm(Of FGenerateVerbrauchEnergie)()
+            Field(Of ComboBox)(gen, "cmbVon").SelectedItem = jahr
+            Field(Of ComboBox)(gen, "cmbBis").SelectedItem = jahr + 1
+            Using d As New Dialogs(DialogResult.OK)
+                Field(Of Button)(gen, "btnErstellen").PerformClick()
+                Assert.Equal({"Die Verbräuche existieren schon"}, d.Messages)
+            End Using
+            gen.Close()
+        Finally
+            CloseAll(list)
         End Try
     End Sub
 
