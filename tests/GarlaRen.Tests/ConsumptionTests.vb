@@ -471,4 +471,105 @@ Public Class ConsumptionTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub V10_DocumentsPerYear()
+        Dim z = NewMeter(NewTarif())
+        NewRecord(z, "202101010000", "202112310000", 1000, 240)
+        Dim ebb = CInt(Scalar("select ebb_id from t_em_zaehler where zaehler_id = " & z))
+        Dim v = OpenVerbrauch(z)
+        Try
+            Using d As New Dialogs(DialogResult.Cancel)
+                ClickCell(Field(Of DataGridView)(v, "dgUebersicht"), "colDokumente", rowIndex:=0)
+                Dim doc = Assert.IsType(Of TORTERIO.BLL.DRARALIO.FDoc)(d.Forms.Single())
+                Assert.Equal("Dokumente " & ebb & "-2021-" & z, doc.Text)
+            End Using
+        Finally
+            CloseAll(v)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub V11_EditTariffFromConsumption()
+        Dim tarif = NewTarif()
+        Dim z = NewMeter(tarif)
+        Dim v = OpenVerbrauch(z)
+        Try
+            AddPeriod(v)
+            Dim edit = All(Of FVerbrauchEdit)(v).Single()
+            Using d As New Dialogs(DialogResult.OK, Sub(f)
+                                                        Assert.Equal(2, Field(Of DataGridView)(f, "dgArtikel").Rows.Count)
+                                                        Field(Of Button)(f, "cmdExit").PerformClick()
+                                                    End Sub)
+                Invoke(Field(Of LinkLabel)(edit, "llbTarif"), "OnLinkClicked", New LinkLabelLinkClickedEventArgs(Nothing))
+                Assert.IsType(Of FModellAddArtikel)(d.Forms.Single())
+            End Using
+            Field(Of Button)(edit, "cmdExit").PerformClick()
+            Dim kurz = Unique("K")
+            Using d As New Dialogs(DialogResult.OK, Sub(f)
+                                                        Field(Of TextBox)(f, "tbKurzcode").Text = kurz
+                                                        Field(Of Button)(f, "cmdAbschliessen").PerformClick()
+                                                    End Sub)
+                ClickCell(Field(Of DataGridView)(v, "dgVerbrauch"), "colTarif", rowIndex:=0)
+                Assert.IsType(Of FModellEdit)(d.Forms.Single())
+            End Using
+            Assert.Equal(kurz, Scalar("select tarifabkuerz from t_em_tarif where tarif_id = " & tarif))
+            Assert.Equal(kurz, Field(Of DataGridView)(v, "dgVerbrauch").Rows(0).Cells("colTarif").Value)
+        Finally
+            CloseAll(v)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub V12_PrintConsumptionEntry()
+        Dim z = NewMeter(NewTarif())
+        Dim v = OpenVerbrauch(z)
+        Try
+            Dim edit = AddPeriod(v)
+            Dim vb = LastRecord(z)
+            EnterCell(Pos(edit, 10), "colMengeE", "1500")
+            Field(Of ToolStripMenuItem)(edit, "cmsVerbrauchBerrechnen").PerformClick()
+            Field(Of Button)(edit, "cmdPrint").PerformClick()
+            Dim rep = OpenForm(Of TORTERIO.BLL.DRARALIO.FReports)()
+            Try
+                Assert.Equal("Verbrauchseingabe", rep.SelectedReport)
+                Assert.Equal(vb, rep.SQLParameters("@vb_id"))
+                Dim rows = DirectCast(Field(Of DataGridView)(rep, "m_grid").DataSource, DataTable)
+                Assert.Equal(2, rows.Rows.Count)
+                Assert.Equal(300.0, CDbl(rows.Rows(0)("betrag")))
+                Dim p = rep.ReportParameters.ToDictionary(Function(x) x.Name, Function(x) x.Value)
+                Assert.Equal("12", p("Monat"))
+                Assert.Equal("360,00", p("PreisNetto"))
+                Assert.Equal("432,00", p("PreisBrutto"))
+            Finally
+                rep.Close()
+            End Try
+            Assert.Equal(432.0, CDbl(Verbrauch(vb)("gmko")))
+        Finally
+            CloseAll(v)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub V13_ColourSettings()
+        Dim z = NewMeter(NewTarif())
+        Dim v = OpenVerbrauch(z)
+        Try
+            Dim edit = AddPeriod(v)
+            Using d As New Dialogs(DialogResult.OK, Sub(f)
+                                                        Assert.Equal("Farbauswahl", f.Text)
+                                                        Dim farben = All(Of ucColor)(f).Single()
+                                                        Field(Of Button)(farben, "cmdDefaultColorSetzen").PerformClick()
+                                                        Field(Of Button)(farben, "cmdSave").PerformClick()
+                                                        ' Closed from the window's own loop: its FormClosed shows a message box.
+                                                        f.BeginInvoke(New Action(Sub() Field(Of Button)(farben, "cmdExit").PerformClick()))
+                                                    End Sub)
+                Field(Of Button)(edit, "cmdColorDlg").PerformClick()
+                Assert.Equal({"Formular muss neu geladen werden."}, d.Messages)
+            End Using
+            Assert.Equal("PaleGoldenrod", Scalar("select color1 from t_em_color where uid = 1"))
+        Finally
+            CloseAll(v)
+        End Try
+    End Sub
+
 End Class
