@@ -342,7 +342,7 @@ Namespace Microsoft.Office.Interop.Excel
         End Sub
 
         ''' <summary>Nothing or DBNull empties the cell; "=…" is a formula; with convert, text that reads as a number in
-        ''' the current culture becomes that number unless the cell is formatted as text ("@"), as Excel does.</summary>
+        ''' the current culture becomes that number (a short date that date) unless the cell is formatted as text ("@"), as Excel does.</summary>
         Private Sub SetCell(r As Integer, c As Integer, v As Object, convert As Boolean)
             Dim cell = Sheet.Data.Cells(r, c)
             If v Is Nothing OrElse TypeOf v Is DBNull Then
@@ -355,7 +355,11 @@ Namespace Microsoft.Office.Interop.Excel
                 Return
             End If
             Dim number As Double
+            Dim datum As Date
             If convert AndAlso s IsNot Nothing AndAlso cell.Style.Numberformat.Format <> "@" AndAlso
+                Date.TryParseExact(s, CultureInfo.CurrentCulture.DateTimeFormat.GetAllDateTimePatterns("d"), CultureInfo.CurrentCulture, DateTimeStyles.None, datum) Then
+                v = datum
+            ElseIf convert AndAlso s IsNot Nothing AndAlso cell.Style.Numberformat.Format <> "@" AndAlso
                 Double.TryParse(s, NumberStyles.Float Or NumberStyles.AllowThousands, CultureInfo.CurrentCulture, number) Then
                 v = number
             End If

@@ -1,0 +1,216 @@
+Imports GarlaRen
+Imports Excel = Microsoft.Office.Interop.Excel
+
+' The building's and the meter's own reports (R jobs): the "Berichte" box of the meter list and the
+' report buttons of the consumption view.
+Public Class MeterReportTests
+
+    ''' <summary>
+    ''' A building with 1000 m² and heating degree days 3000 (2021) and 3300 (2022) at its own
+    ''' place, and an electricity meter with yearly records 120000 kWh / 24000 € (2021) and
+    ''' 132000 kWh / 26400 € (2022).
+    ''' </summary>
+    Private Function NewReportMeter(ByRef ebb As Integer) As Integer
+        Dim ort = Unique("Ort")
+        ebb = NewEbb()
+        Execute("update t_em_ebb set adrhg = @p0 where ebb_id = @p1", ort, ebb)
+        Insert("t_em_hgt", "id", "adrhg", ort, "ort", ort, "jahr", 2021, "hgt", 3000.0)
+        Insert("t_em_hgt", "id", "adrhg", ort, "ort", ort, "jahr", 2022, "hgt", 3300.0)
+        Insert("t_em_zuw_bezgr_ebb", "id", "bezgr_id", 1, "ebb_id", ebb, "menge", 1000.0, "datumvon", "201001010000", "datumbis", "")
+        Dim z = NewMeter(NewTarif(), ebb)
+        NewRecord(z, "202101010000", "202112310000", 120000, 24000)
+        NewRecord(z, "202201010000", "202212310000", 132000, 26400)
+        Return z
+    End Function
+
+    Private Function ReportRows(list As ucZaehler) As List(Of DataGridViewRow)
+        Return Field(Of DataGridView)(list, "dgReport").Rows.Cast(Of DataGridViewRow).Where(Function(r) Not IsDBNull(r.Cells("colEnArt").Value)).ToList()
+    End Function
+
+    <Fact>
+    Public Sub R1_RecordingYearsInTheGrid()
+        Dim ebb As Integer
+        NewReportMeter(ebb)
+        ' A second meter that does not count for the key figures.
+        Dim nebenzaehler = NewMeter(NewTarif(), ebb)
+        Execute("update t_em_zaehler set zaehl_ja = 'N' where zaehler_id = @p0", nebenzaehler)
+        NewRecord(nebenzaehler, "202101010000", "202112310000", 1000, 200)
+        Dim list = OpenMeterList(ebb)
+        Try
+            Field(Of TextBox)(list, "tbStartjahr").Text = "2021"
+            Field(Of Button)(list, "cmdReportEJ").PerformClick()
+            Dim rows = ReportRows(list)
+            Assert.Equal({"2021", "2022"}, rows.Select(Function(r) Convert.ToString(r.Cells("colJahr").Value)))
+            Assert.Equal(121000.0, CDbl(rows(0).Cells("colSgmeh").Value))
+            Assert.Equal("9,09", rows(1).Cells("colAgmeh").Value)
+            Assert.Equal(3000.0, CDbl(rows(0).Cells("colHGT").Value))
+            Assert.Equal(1000.0, CDbl(rows(0).Cells("colM2").Value))
+            Assert.Equal("121,00", rows(0).Cells("colKZ").Value)
+            Assert.Equal(365.0, CDbl(rows(0).Cells("colSTage").Value))
+            Assert.False(Field(Of Button)(list, "cmdReportEKZ").Enabled)
+            Field(Of Button)(list, "cmdReportEJ").PerformClick()
+            Assert.True(Field(Of Button)(list, "cmdReportEKZ").Enabled)
+        Finally
+            CloseAll(list)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub R2_KeyFiguresOnlyForCountingMeters()
+        Dim ebb As Integer
+        NewReportMeter(ebb)
+        Dim nebenzaehler = NewMeter(NewTarif(), ebb)
+        Execute("update t_em_zaehler set zaehl_ja = 'N' where zaehler_id = @p0", nebenzaehler)
+        NewRecord(nebenzaehler, "202101010000", "202112310000", 1000, 200)
+        Dim list = OpenMeterList(ebb)
+        Try
+            Field(Of TextBox)(list, "tbStartjahr").Text = "2021"
+            Field(Of Button)(list, "cmdReportEKZ").PerformClick()
+            Dim rows = ReportRows(list)
+            Assert.Equal(2, rows.Count)
+            Assert.Equal(120000.0, CDbl(rows(0).Cells("colSgmeh").Value))
+            Assert.Equal("0,200000", rows(0).Cells("colKosten").Value)
+            Assert.Equal("40,00", rows(0).Cells("colKZK").Value)
+            Assert.True(Field(Of DataGridView)(list, "dgReport").Columns("colKZK").Visible)
+        Finally
+            CloseAll(list)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub R3_KeyFiguresToExcel()
+        Dim ebb As Integer
+        NewReportMeter(ebb)
+        Dim list = OpenMeterList(ebb)
+        Try
+            Field(Of TextBox)(list, "tbStartjahr").Text = "2021"
+            Using d As New Dialogs(DialogResult.OK)
+                Field(Of Button)(list, "cmdReportPVAExcel").PerformClick()
+                Assert.Equal({"Bericht wurde erfolgreich ausgegeben"}, d.Messages)
+            End Using
+            Dim xl = Excel.Application.Last
+            Try
+                Dim strom = xl.Workbooks(1).Worksheets("Strom")
+                Assert.Equal("Jahr", strom.Range("A2").Value)
+                Assert.Equal("2021", strom.Range("A3").Value)
+                Assert.Equal("120000", strom.Range("B3").Value)
+                Assert.Equal(20.0, CDbl(strom.Range("B" & (2 + 2 + 10 + 2 + 10 + 1)).Value))
+                Assert.Equal(3300.0, CDbl(strom.Range("B" & (2 + 2 + 10 + 2 + 10 + 2 + 10 + 2)).Value))
+                strom.ChartObjects("Diagramm 1").Activate()
+                Dim chart = xl.Workbooks(1).ActiveChart
+                Assert.Equal("Gesamtverbrauch von 2021 - 2022", chart.ChartTitle.Text)
+                Assert.Equal({120000.0, 132000.0}, DirectCast(chart.SeriesCollection(1).Values, Object()).Select(Function(x) CDbl(x)))
+            Finally
+                xl.Quit()
+            End Try
+        Finally
+            CloseAll(list)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub R4_QuickOverviewOfRecordingYears()
+        Dim ebb As Integer
+        NewReportMeter(ebb)
+        Dim list = OpenMeterList(ebb)
+        Try
+            Field(Of TextBox)(list, "tbStartjahr").Text = "2022"
+            Field(Of Button)(list, "cmdZaehleruebersichtErfassungs").PerformClick()
+            Dim rep = OpenForm(Of TORTERIO.BLL.DRARALIO.FReports)()
+            Try
+                Assert.Equal("Zählerübersicht", rep.SelectedReport)
+                Dim rows = DirectCast(Field(Of DataGridView)(rep, "m_grid").DataSource, DataTable)
+                Assert.Equal(1, rows.Rows.Count)
+                Assert.Equal(132000.0, CDbl(rows.Rows(0)("verbrauch")))
+            Finally
+                rep.Close()
+            End Try
+        Finally
+            CloseAll(list)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub R5_MeterReportForOneYear()
+        Dim ebb As Integer
+        Dim z = NewReportMeter(ebb)
+        Dim list = OpenMeterList(ebb)
+        Try
+            Using d As New Dialogs(DialogResult.OK, Sub(f)
+                                                        Field(Of CheckBox)(f, "chkNurMonatszaehler").Checked = False
+                                                        Dim grid = Field(Of DataGridView)(f, "dgZaehler")
+                                                        grid.Rows.Cast(Of DataGridViewRow).First(Function(r) CInt(DirectCast(r.DataBoundItem, DataRowView)("zaehler_id")) = z).Cells("colCHK").Value = True
+                                                        Field(Of NumericUpDown)(f, "tbJahr").Value = 2022
+                                                        ' The report ends with a message box, so it runs from the window's own loop.
+                                                        f.BeginInvoke(New Action(Sub()
+                                                                                     Field(Of Button)(f, "cmdReport").PerformClick()
+                                                                                     f.Close()
+                                                                                 End Sub))
+                                                    End Sub)
+                Field(Of Button)(list, "cmdPrintZaehler").PerformClick()
+                Assert.Equal({"Bericht erfolgreich durchgeführt"}, d.Messages)
+            End Using
+            Dim xl = Excel.Application.Last
+            Try
+                Dim sheet = xl.Workbooks(1).Worksheets(1)
+                Assert.Equal(z, CInt(sheet.Range("B30").Value))
+                Assert.Equal(#1/1/2022#, sheet.Range("D30").Value)
+                Assert.Equal(12, CInt(sheet.Range("F30").Value))
+                Assert.Equal(132000.0, CDbl(sheet.Range("I30").Value))
+                sheet.ChartObjects("Diagramm 1").Activate()
+                Assert.Equal("Mengenverbrauch für das Jahr 2022", xl.Workbooks(1).ActiveChart.ChartTitle.Text)
+            Finally
+                xl.Quit()
+            End Try
+        Finally
+            CloseAll(list)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub R5_NoMeterTicked()
+        Dim ebb As Integer
+        NewReportMeter(ebb)
+        Dim list = OpenMeterList(ebb)
+        Try
+            Using d As New Dialogs(DialogResult.OK, Sub(f) f.BeginInvoke(New Action(Sub()
+                                                                                        Field(Of Button)(f, "cmdReport").PerformClick()
+                                                                                        f.Close()
+                                                                                    End Sub)))
+                Field(Of Button)(list, "cmdPrintZaehler").PerformClick()
+                Assert.Equal({"Bitte wählen Sie einen Zähler aus."}, d.Messages)
+            End Using
+        Finally
+            CloseAll(list)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub R6_CostComparison()
+        Dim ebb As Integer
+        Dim z = NewReportMeter(ebb)
+        Dim v = OpenVerbrauch(z)
+        Try
+            Field(Of NumericUpDown)(v, "tbVonJahr").Value = 2021
+            Field(Of NumericUpDown)(v, "tbBisJahr").Value = 2022
+            Using d As New Dialogs(DialogResult.OK)
+                Field(Of Button)(v, "cmdReportStromKostenvergleich").PerformClick()
+                Assert.Equal({"Bericht erfolgreich."}, d.Messages)
+            End Using
+            Dim xl = Excel.Application.Last
+            Try
+                Dim sheet = xl.Workbooks(1).Worksheets(1)
+                Assert.Equal("E", sheet.Range("B1").Value)
+                Assert.Equal("kWh 2021", sheet.Range("B3").Value)
+                Assert.Equal(10000.0, CDbl(sheet.Range("B4").Value))
+                Assert.Equal(120000.0, CDbl(sheet.Range("B16").Value))
+                Assert.Equal(10.0, CDbl(sheet.Range("C4").Value))
+            Finally
+                xl.Quit()
+            End Try
+        Finally
+            CloseAll(v)
+        End Try
+    End Sub
+
+End Class
