@@ -213,4 +213,70 @@ Public Class MeterReportTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' The "ADE" load-profile data source for the length of a test: the setting's, else the
+    ''' database beside the plug-in's (garlaren, garlaren_ade), as start-db makes them.
+    ''' </summary>
+    Private Function AddAde() As TORTERIO.XMLStructure.TORTERIODataSource
+        Setup()
+        Dim db = Start.Program.Setting("GARLAREN_DB", Start.Program.DefaultConnection)
+        Dim connection = Start.Program.Setting("GARLAREN_ADE_DB", Text.RegularExpressions.Regex.Replace(db, "(Database=[^;]+)", "$1_ade"))
+        Dim ade As New TORTERIO.XMLStructure.TORTERIOSqlServerDS("ADE", connection)
+        TORTERIO.XMLStructure.XMLProject.ActiveProject.DataSources.Add(ade)
+        Return ade
+    End Function
+
+    <Fact>
+    Public Sub R7_StatisticsNeedAnAdeSource()
+        Dim ebb As Integer
+        Dim z = NewReportMeter(ebb)
+        Dim v = OpenVerbrauch(z)
+        Try
+            Assert.False(Field(Of Button)(v, "bShowStatistics").Enabled)
+            Assert.Equal("Es wurde keine Datenquelle mit dem Namen ""ADE"" gefunden", Field(Of ToolTip)(v, "ttStatistics").GetToolTip(Field(Of Button)(v, "bShowStatistics")))
+        Finally
+            CloseAll(v)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub R7_Benchmark()
+        Dim ade = AddAde()
+        Try
+            Dim ebb As Integer
+            Dim z = NewReportMeter(ebb)
+            Dim punkt = Unique("AT0010")
+            Execute("update t_em_zaehler set zaehlpunkt = @p0 where zaehler_id = @p1", punkt, z)
+            Dim node = CInt(ade.GetValue("select coalesce(max(nodeid), 0) + 1 from nodes"))
+            ade.ExcecuteNonQuery("insert into nodes (nodeid, sourceid, name) values (@p0, 7, @p1)", {ade.GetNewParameter("@p0", node), ade.GetNewParameter("@p1", punkt)})
+            For Each wert In {Tuple.Create("2021-03-01 10:00", 40.0), Tuple.Create("2021-03-01 10:15", 60.0), Tuple.Create("2021-03-02 08:00", 20.0)}
+                ade.ExcecuteNonQuery("insert into logvalues (sourceid, nodeid, logtime, valuefloat) values (7, @p0, cast(@p1 as timestamp), @p2)",
+                                     {ade.GetNewParameter("@p0", node), ade.GetNewParameter("@p1", wert.Item1), ade.GetNewParameter("@p2", wert.Item2)})
+            Next
+            Dim v = OpenVerbrauch(z)
+            Try
+                Assert.True(Field(Of Button)(v, "bShowStatistics").Enabled)
+                Field(Of NumericUpDown)(v, "tbVonJahr").Value = 2021
+                Using d As New Dialogs(DialogResult.OK)
+                    Field(Of ToolStripMenuItem)(v, "AuswertungBenchmarkToolStripMenuItem").PerformClick()
+                    Assert.Equal({"Bericht erfolgreich."}, d.Messages)
+                End Using
+                Dim xl = Excel.Application.Last
+                Try
+                    Dim sheet = xl.Workbooks(1).Worksheets(1)
+                    Assert.Equal(punkt, sheet.Range("D2").Value)
+                    Assert.Equal(60.0, CDbl(sheet.Range("A8").Value))
+                    Assert.Equal(25.0, CDbl(sheet.Range("F8").Value))
+                    Assert.Equal(30.0, CDbl(sheet.Range("K8").Value))
+                Finally
+                    xl.Quit()
+                End Try
+            Finally
+                CloseAll(v)
+            End Try
+        Finally
+            TORTERIO.XMLStructure.XMLProject.ActiveProject.DataSources.Remove(ade)
+        End Try
+    End Sub
+
 End Class
