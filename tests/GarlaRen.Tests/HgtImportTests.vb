@@ -1,0 +1,34 @@
+Imports GarlaRen
+
+' The heating-degree-day imports (I1, I2) from the report window's tab "Zusatzliche Funktionen". They read
+' ImportEnergiemanagement.mdb through the Jet OLE DB provider, a Windows DLL; here they run up to the
+' template file, which is not shipped.
+Public Class HgtImportTests
+
+    Private Sub Import(button As String, ParamArray expected As String())
+        Dim report = ReportHost.OpenReport({NewEbb()})
+        Try
+            Dim tabs = All(Of TabControl)(report).First(Function(t) t.TabPages.Cast(Of TabPage).Any(Function(p) p.Text = "Zusatzliche Funktionen"))
+            tabs.SelectedTab = tabs.TabPages.Cast(Of TabPage).First(Function(p) p.Text = "Zusatzliche Funktionen")
+            Using d As New Dialogs(DialogResult.Yes)
+                Field(Of Button)(report, button).PerformClick()
+                Assert.Equal(expected, d.Messages)
+            End Using
+        Finally
+            report.Close()
+            CloseAll(Application.OpenForms.OfType(Of Form)().Last(Function(f) All(Of EMMain)(f).Any()))
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub I1_MonthlyValuesNeedTheTemplateDatabase()
+        Import("cmdImportHgtMonat", "Wollen Sie die Daten wirklich neu importieren?", "Importfile nicht vorhanden (Templates Ordner). ")
+    End Sub
+
+    <Fact>
+    Public Sub I2_YearlyValuesNeedTheTemplateDatabase()
+        ' The report window reports success whatever the import did (left as it is).
+        Import("cmdImportHGTJahreswerte", "Wollen Sie die Daten wirklich neu Importieren?", "Keine Vorlage vorhanden (Templates Ordner).", "Import erfolgreich.")
+    End Sub
+
+End Class
