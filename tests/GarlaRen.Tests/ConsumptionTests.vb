@@ -6,6 +6,11 @@ Public Module ConsumptionHost
 
     ''' <summary>The meter list of a building, opened from the pool tree as a user opens it.</summary>
     Public Function OpenMeterList(ebbId As Integer, Optional allowWrite As Boolean = True, Optional groupLevel As Integer = 100) As ucZaehler
+        If groupLevel > 100 Then
+            ' Above level 100 the pool lists only buildings of a property (liegid) the user may read.
+            Execute("update t_em_ebb set liegid = '000901' where ebb_id = @p0", ebbId)
+            Execute("insert into t_em_ebb_rkv (ebb_id, lieg_id) values (@p0, '000901')", ebbId)
+        End If
         Dim main = Plugin.Open(allowWrite, groupLevel)
         If All(Of ucEBBMain)(main).Count = 0 Then Find(Of Button)(main, "cmdPoolUC").PerformClick()
         Dim pool = All(Of ucEBBMain)(main).Single()
@@ -170,10 +175,6 @@ Public Class ConsumptionTests
         ' Group level 120 comes straight into the pool and enters consumption.
         Dim z = NewMeter(NewTarif())
         NewRecord(z, "202101010000", "202112310000", 1000, 240)
-        ' Above level 100 the pool lists only buildings of a property (liegid) the user may read.
-        Dim ebb = CInt(Scalar("select ebb_id from t_em_zaehler where zaehler_id = " & z))
-        Execute("update t_em_ebb set liegid = '000901' where ebb_id = @p0", ebb)
-        Execute("insert into t_em_ebb_rkv (ebb_id, lieg_id) values (@p0, '000901')", ebb)
         Dim v = OpenVerbrauch(z, groupLevel:=120)
         Try
             Assert.Equal(2, Field(Of DataGridView)(v, "dgVerbrauch").Rows.Count)
