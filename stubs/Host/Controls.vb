@@ -5,9 +5,71 @@ Imports TORTERIO.TORTERIO_Theming.Themes
 
 Namespace TORTERIO
 
+    ''' <summary>
+    ''' The host's grid is a .NET DataGridView: it finds columns by name whatever their case, and shows an
+    ''' Icon set into an image cell as its bitmap. Mono's grid does neither, so this one does both.
+    ''' </summary>
     Public Class TORTERIO_DataGridView
         Inherits DataGridView
         Public Property Theme As DefaultTheme
+
+        Protected Overrides Function CreateColumnsInstance() As DataGridViewColumnCollection
+            Return New ColumnCollection(Me)
+        End Function
+
+        Public Shadows ReadOnly Property Columns As ColumnCollection
+            Get
+                Return DirectCast(MyBase.Columns, ColumnCollection)
+            End Get
+        End Property
+
+        Default Public Shadows Property Item(columnIndex As Integer, rowIndex As Integer) As DataGridViewCell
+            Get
+                Return MyBase.Item(columnIndex, rowIndex)
+            End Get
+            Set(value As DataGridViewCell)
+                MyBase.Item(columnIndex, rowIndex) = value
+            End Set
+        End Property
+
+        Default Public Shadows Property Item(columnName As String, rowIndex As Integer) As DataGridViewCell
+            Get
+                Return MyBase.Item(Columns(columnName).Index, rowIndex)
+            End Get
+            Set(value As DataGridViewCell)
+                MyBase.Item(Columns(columnName).Index, rowIndex) = value
+            End Set
+        End Property
+
+        Protected Overrides Sub OnCellFormatting(e As DataGridViewCellFormattingEventArgs)
+            MyBase.OnCellFormatting(e)
+            Dim column = TryCast(MyBase.Columns(e.ColumnIndex), DataGridViewImageColumn)
+            If column IsNot Nothing AndAlso Not column.ValuesAreIcons AndAlso TypeOf e.Value Is Icon Then e.Value = DirectCast(e.Value, Icon).ToBitmap()
+        End Sub
+
+        Public Class ColumnCollection
+            Inherits DataGridViewColumnCollection
+
+            Public Sub New(grid As DataGridView)
+                MyBase.New(grid)
+            End Sub
+
+            Default Public Shadows ReadOnly Property Item(index As Integer) As DataGridViewColumn
+                Get
+                    Return MyBase.Item(index)
+                End Get
+            End Property
+
+            Default Public Shadows ReadOnly Property Item(columnName As String) As DataGridViewColumn
+                Get
+                    Return If(MyBase.Item(columnName), Me.Cast(Of DataGridViewColumn)().FirstOrDefault(Function(c) String.Equals(c.Name, columnName, StringComparison.OrdinalIgnoreCase)))
+                End Get
+            End Property
+
+            Public Overrides Function Contains(columnName As String) As Boolean
+                Return Item(columnName) IsNot Nothing
+            End Function
+        End Class
     End Class
 
     Public Class TORTERIO_TreeView
