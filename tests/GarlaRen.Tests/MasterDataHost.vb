@@ -51,14 +51,39 @@ Public Module MasterData
         Application.DoEvents()
     End Sub
 
-    ''' <summary>Types a value into a cell and leaves the row, as a user does.</summary>
-    Public Sub EditCell(g As DataGridView, row As Integer, column As String, value As Object)
+    ''' <summary>Types a value into a cell and leaves the row, as a user does; False when the grid refused it.</summary>
+    Public Function EditCell(g As DataGridView, row As Integer, column As String, value As Object) As Boolean
         g.CurrentCell = g.Rows(row).Cells(column)
-        g.BeginEdit(False)
-        g.Rows(row).Cells(column).Value = value
-        g.EndEdit()
-        Dim item = TryCast(g.Rows(row).DataBoundItem, DataRowView)
-        If item IsNot Nothing Then item.EndEdit()
+        Dim ok As Boolean
+        If TypeOf g.CurrentCell Is DataGridViewTextBoxCell AndAlso g.BeginEdit(True) Then
+            g.EditingControl.Text = Convert.ToString(value)
+            ok = g.EndEdit()
+        Else
+            g.CurrentCell.Value = value
+            ok = True
+        End If
+        If ok Then
+            Dim item = TryCast(g.Rows(row).DataBoundItem, DataRowView)
+            If item IsNot Nothing Then item.EndEdit()
+        Else
+            g.CancelEdit()
+            g.EndEdit()
+        End If
+        Application.DoEvents()
+        Return ok
+    End Function
+
+    ''' <summary>Fills the view's entry boxes (tbAdd, tbZweiteTb, tbAbk) and clicks "hinzufügen".</summary>
+    Public Sub Add(view As ucStammdaten, Optional text As String = Nothing, Optional second As String = Nothing, Optional abk As String = Nothing)
+        If text IsNot Nothing Then Field(Of TextBox)(view, "tbAdd").Text = text
+        If second IsNot Nothing Then Field(Of TextBox)(view, "tbZweiteTb").Text = second
+        If abk IsNot Nothing Then Field(Of TextBox)(view, "tbAbk").Text = abk
+        Field(Of Button)(view, "cmdAdd").PerformClick()
+        Application.DoEvents()
+    End Sub
+
+    Public Sub Save(view As ucStammdaten)
+        Field(Of Button)(view, "cmdSave").PerformClick()
         Application.DoEvents()
     End Sub
 
