@@ -143,4 +143,326 @@ Public Class MasterDataTests
         CloseMain(main)
     End Sub
 
+    <Fact>
+    Public Sub S04_EnergietraegerAddEditDelete()
+        Dim main As EMMain = Nothing
+        Dim view = OpenNode(4, main)
+        Dim g = Grid(view)
+        Dim name = Unique("Träger")
+        Using d As New Dialogs()
+            Add(view, name)
+            Assert.Equal({"Bitte wählen Sie eine Tarifgruppe aus!"}, d.Messages)
+            Field(Of ComboBox)(view, "cbGruppe").SelectedValue = 10
+            Add(view, name)
+            Assert.Equal("Speicherung erfolgreich.", d.Messages.Last())
+        End Using
+        Dim id = CInt(Scalar("select ent_id from t_em_energie where name = '" & name & "'"))
+        Assert.Equal(10, CInt(Scalar("select gruppe from t_em_energie where ent_id = " & id)))
+
+        For Each column In {"colEdit", "colImgGr"}
+            Using d As New Dialogs(DialogResult.OK, Sub(f)
+                                                        Field(Of TextBox)(f, "tbKurzbez").Text = column
+                                                        Field(Of Button)(f, "cmdSave").PerformClick()
+                                                    End Sub)
+                ClickCell(g, RowOf(g, "colID", id), column)
+                Assert.IsType(Of FEnergieEdit)(d.Forms.Single())
+            End Using
+            Assert.Equal(column, g.Rows(RowOf(g, "colID", id)).Cells("colKurzBez").Value)
+        Next
+
+        Using d As New Dialogs(DialogResult.OK, Sub(f) f.Close())
+            ClickCell(g, RowOf(g, "colID", id), "colDokEnergietraeger")
+            Assert.Equal("Dokumente Energie-Energietraeger-" & id, d.Forms.Single().Text)
+        End Using
+        Using d As New Dialogs(DialogResult.Yes)
+            ClickCell(g, RowOf(g, "colID", id), "colDelete")
+        End Using
+        Assert.Equal(-1, RowOf(g, "colID", id))
+        Assert.Equal(0L, Scalar("select count(*) from t_em_energie where ent_id = " & id))
+        CloseMain(main)
+    End Sub
+
+    <Fact>
+    Public Sub S05_HeizgradtageAddEditMonthsDelete()
+        Dim main As EMMain = Nothing
+        Dim view = OpenNode(5, main)
+        Dim g = Grid(view)
+        Dim adresse = Unique("HGT")
+        Dim adr = Field(Of ComboBox)(view, "cbAdresse")
+        Dim jahr = Field(Of ComboBox)(view, "cbGruppe")
+        Using d As New Dialogs()
+            adr.Text = adresse
+            jahr.Text = "20x"
+            Add(view)
+            Assert.Equal({"Adresse muss ausgefüllt werden.  " & vbNewLine & "Jahr muss ein gültiger Wert sein!"}, d.Messages)
+            adr.Text = adresse
+            jahr.Text = "2015"
+            Add(view)
+            Assert.Equal("Speicherung erfolgreich.", d.Messages.Last())
+            adr.Text = adresse
+            jahr.Text = "2015"
+            Add(view)
+            Assert.Equal("Dieser Eintrag ist bereits vorhanden(Adresse + Jahr)!", d.Messages.Last())
+        End Using
+        Assert.Equal(adresse, Scalar("select ort from t_em_hgt where adrhg = '" & adresse & "' and jahr = 2015"))
+        Assert.Contains(adresse, adr.Items.Cast(Of DataRowView).Select(Function(r) CStr(r("adresse"))))
+
+        adr.SelectedValue = adresse
+        Assert.Equal(1, g.Rows.Count)
+        EditCell(g, 0, "colHGT", "3200")
+        EditCell(g, 0, "colHoehe", "450")
+        Save(view)
+        Assert.Equal(3200.0, CDbl(Scalar("select hgt from t_em_hgt where adrhg = '" & adresse & "'")))
+        Assert.Equal(450.0, CDbl(Scalar("select seehöhe from t_em_hgt where adrhg = '" & adresse & "'")))
+
+        Using d As New Dialogs(DialogResult.OK, Sub(f)
+                                                    Assert.IsType(Of FHgtMonat)(f)
+                                                    Field(Of TextBox)(f, "tbJan").Text = "600"
+                                                    Field(Of TextBox)(f, "tbDezember").Text = "550"
+                                                    Field(Of Button)(f, "cmdAbschliessen").PerformClick()
+                                                End Sub)
+            ClickCell(g, 0, "colEdit")
+        End Using
+        Assert.Equal(600.0, CDbl(Scalar("select jan from t_em_hgt where adrhg = '" & adresse & "'")))
+        Assert.Equal(550.0, CDbl(Scalar("select dez from t_em_hgt where adrhg = '" & adresse & "'")))
+        Assert.Equal(0.0, CDbl(Scalar("select feb from t_em_hgt where adrhg = '" & adresse & "'")))
+
+        Using d As New Dialogs(DialogResult.Yes)
+            ClickCell(g, 0, "colDelete")
+        End Using
+        Assert.Equal(0L, Scalar("select count(*) from t_em_hgt where adrhg = '" & adresse & "'"))
+        CloseMain(main)
+    End Sub
+
+    <Fact>
+    Public Sub S06_VersorgerAddEditOpenDelete()
+        Dim main As EMMain = Nothing
+        Dim view = OpenNode(6, main)
+        Dim g = Grid(view)
+        Dim name = Unique("Versorger")
+        Using d As New Dialogs()
+            Add(view, name)
+            Assert.Equal({"Speicherung erfolgreich."}, d.Messages)
+        End Using
+        Dim id = CInt(Scalar("select versorger_id from t_em_versorger where name = '" & name & "'"))
+        EditCell(g, RowOf(g, "colID", id), "colName", name & " AG")
+        Save(view)
+        Assert.Equal(name & " AG", Scalar("select name from t_em_versorger where versorger_id = " & id))
+
+        For Each column In {"colEdit", "lnkSpalte"}
+            Using d As New Dialogs(DialogResult.OK, Sub(f)
+                                                        Field(Of TextBox)(f, "tbKundenNr").Text = column
+                                                        Field(Of Button)(f, "cmdAbschliessen").PerformClick()
+                                                    End Sub)
+                ClickCell(g, RowOf(g, "colID", id), column)
+                Assert.IsType(Of FVersorgerEdit)(d.Forms.Single())
+            End Using
+            Assert.Equal(column, g.Rows(RowOf(g, "colID", id)).Cells("colKundennr").Value)
+        Next
+
+        Dim zaehler = TestData.NewZaehler(TestData.NewEbb())
+        TestData.Execute("update t_em_zaehler set versorger_id = @p0 where zaehler_id = @p1", id, zaehler)
+        Invoke(view, "LoadDG")
+        Assert.Equal(1, CInt(g.Rows(RowOf(g, "colID", id)).Cells("colCnt").Value))
+        TestData.Execute("update t_em_zaehler set versorger_id = 2 where zaehler_id = @p0", zaehler)
+        Invoke(view, "LoadDG")
+        Using d As New Dialogs(DialogResult.Yes)
+            ClickCell(g, RowOf(g, "colID", id), "colDelete")
+        End Using
+        Assert.Equal(0L, Scalar("select count(*) from t_em_versorger where versorger_id = " & id))
+        CloseMain(main)
+    End Sub
+
+    <Fact>
+    Public Sub S07_EnergietraegerGruppenAddEditOpenDelete()
+        Dim main As EMMain = Nothing
+        Dim view = OpenNode(29, main)
+        Dim g = Grid(view)
+        Dim name = Unique("Obergruppe")
+        Using d As New Dialogs()
+            Add(view, name, "Beschreibung")
+            Assert.Equal({"Bitte füllen Sie alle Textboxen aus."}, d.Messages)
+            Add(view, name, "Beschreibung", "A")
+            Assert.Equal("Speicherung erfolgreich.", d.Messages.Last())
+            Add(view, name, "andere", "C")
+            Assert.Equal("Name bereits vorhanden. ", d.Messages.Last())
+        End Using
+        Dim id = CInt(Scalar("select id from t_em_energie_gruppe_def where name = '" & name & "'"))
+        Assert.Equal("A", Scalar("select kbez from t_em_energie_gruppe_def where id = " & id))
+        EditCell(g, RowOf(g, "colID", id), "colBeschr", "neu beschrieben")
+        Save(view)
+        Assert.Equal("neu beschrieben", Scalar("select beschr from t_em_energie_gruppe_def where id = " & id))
+
+        Using d As New Dialogs(DialogResult.OK, Sub(f) Field(Of Button)(f, "cmdExit").PerformClick())
+            ClickCell(g, RowOf(g, "colID", id), "colEdit")
+            Assert.IsType(Of FGrpZuw)(d.Forms.Single())
+        End Using
+        Using d As New Dialogs(DialogResult.Yes)
+            ClickCell(g, RowOf(g, "colID", id), "colDelete")
+        End Using
+        Assert.Equal(0L, Scalar("select count(*) from t_em_energie_gruppe_def where id = " & id))
+        CloseMain(main)
+    End Sub
+
+    <Fact>
+    Public Sub S08_EnergietraegerGruppenZuweisen()
+        Dim gid = TestData.Insert("t_em_energie_gruppe_def", "id", "name", Unique("Obergruppe"), "beschr", "S08", "kbez", "FW,ST")
+        Dim main As EMMain = Nothing
+        Dim view = OpenNode(30, main)
+        Dim g = Grid(view)
+        Field(Of ComboBox)(view, "cbGruppe").SelectedValue = gid
+        Application.DoEvents()
+        Dim strom = RowOf(g, "colID", 10)
+        Assert.Equal({"FW", "ST"}, DirectCast(g.Columns("colZuweisen"), DataGridViewComboBoxColumn).Items.Cast(Of String))
+
+        EditCell(g, strom, "colZuweisen", "FW")
+        EditCell(g, strom, "colZuweisen", "ST")
+        Assert.Equal("ST", Scalar("select kbez from t_em_energie_gruppe where gid = " & gid & " and ent_id = 10"))
+        Assert.Equal(1L, Scalar("select count(*) from t_em_energie_gruppe where gid = " & gid))
+        Assert.False(Field(Of Button)(view, "cmdSave").Enabled)
+
+        Invoke(view, "LoadDG")
+        Assert.Equal("ST", g.Rows(RowOf(g, "colID", 10)).Cells("colZuweisen").Value)
+        Using d As New Dialogs(DialogResult.Yes)
+            ClickCell(g, RowOf(g, "colID", 10), "colDelete")
+            Assert.Equal({"Wollen Sie die Zuweisung wirklich löschen? "}, d.Messages)
+        End Using
+        Assert.Equal(0L, Scalar("select count(*) from t_em_energie_gruppe where gid = " & gid))
+        CloseMain(main)
+    End Sub
+
+    <Fact>
+    Public Sub S09_EnergietraegerEinheitenAddEditOpenDelete()
+        Dim main As EMMain = Nothing
+        Dim view = OpenNode(31, main)
+        Dim g = Grid(view)
+        Dim name = Unique("Einheit")
+        Using d As New Dialogs()
+            Add(view, name, "Beschreibung", "kWh,MWh")
+            Assert.Equal({"Speicherung erfolgreich."}, d.Messages)
+            Add(view, name, "Beschreibung", "GJ")
+            Assert.Equal("Einheit bereits vorhanden. ", d.Messages.Last())
+        End Using
+        Dim id = CInt(Scalar("select id from t_em_energie_einheiten_def where name = '" & name & "'"))
+        EditCell(g, RowOf(g, "colID", id), "colName", name & "2")
+        Save(view)
+        Assert.Equal(name & "2", Scalar("select name from t_em_energie_einheiten_def where id = " & id))
+
+        Using d As New Dialogs(DialogResult.OK, Sub(f) Field(Of Button)(f, "cmdExit").PerformClick())
+            ClickCell(g, RowOf(g, "colID", id), "colEdit")
+            Assert.IsType(Of FGrpZuw)(d.Forms.Single())
+        End Using
+        Using d As New Dialogs(DialogResult.Yes)
+            ClickCell(g, RowOf(g, "colID", id), "colDelete")
+        End Using
+        Assert.Equal(0L, Scalar("select count(*) from t_em_energie_einheiten_def where id = " & id))
+        CloseMain(main)
+    End Sub
+
+    <Fact>
+    Public Sub S10_EnergietraegerEinheitenZuweisen()
+        Dim eid = TestData.Insert("t_em_energie_einheiten_def", "id", "name", Unique("Einheit"), "beschr", "S10", "einheit", "kWh,MWh")
+        Dim main As EMMain = Nothing
+        Dim view = OpenNode(32, main)
+        Dim g = Grid(view)
+        Field(Of ComboBox)(view, "cbGruppe").SelectedValue = eid
+        Application.DoEvents()
+
+        EditCell(g, RowOf(g, "colID", 1), "colZuweisen", "MWh")
+        Assert.Equal(1.0, CDbl(Scalar("select faktor from t_em_energie_einheiten where eid = " & eid & " and ent_id = 1")))
+        EditCell(g, RowOf(g, "colID", 1), "colFaktor", "0.001")
+        Assert.Equal(0.001, CDbl(Scalar("select faktor from t_em_energie_einheiten where eid = " & eid & " and ent_id = 1")))
+        Assert.Equal("MWh", Scalar("select einheit from t_em_energie_einheiten where eid = " & eid & " and ent_id = 1"))
+        Assert.False(Field(Of Button)(view, "cmdSave").Enabled)
+
+        ' A factor without a unit writes nothing and waits for "Änderungen verwerfen".
+        EditCell(g, RowOf(g, "colID", 2), "colFaktor", "5")
+        Assert.Equal(0L, Scalar("select count(*) from t_em_energie_einheiten where eid = " & eid & " and ent_id = 2"))
+        Assert.True(Field(Of Button)(view, "cmdSave").Enabled)
+        Field(Of Button)(view, "cmdClose").PerformClick()
+
+        Using d As New Dialogs(DialogResult.Yes)
+            ClickCell(g, RowOf(g, "colID", 1), "colDelete")
+        End Using
+        Assert.Equal(0L, Scalar("select count(*) from t_em_energie_einheiten where eid = " & eid))
+        CloseMain(main)
+    End Sub
+
+    <Fact>
+    Public Sub S11_EmissionenAddEditDelete()
+        Dim main As EMMain = Nothing
+        Dim view = OpenNode(33, main)
+        Dim g = Grid(view)
+        Dim name = Unique("Emission")
+        Using d As New Dialogs()
+            Add(view, name, "", "g/kWh")
+            Assert.Equal({"Bitte füllen Sie alle Textboxen aus."}, d.Messages)
+            Add(view, name, "Stickoxide", "g/kWh")
+            Assert.Equal("Speicherung erfolgreich.", d.Messages.Last())
+            Add(view, name, "Stickoxide", "g/kWh")
+            Assert.Equal("Emission bereits vorhanden. ", d.Messages.Last())
+        End Using
+        Dim id = CInt(Scalar("select id from t_em_emission_def where name = '" & name & "'"))
+        EditCell(g, RowOf(g, "colID", id), "colEinheit", "mg/kWh")
+        Save(view)
+        Assert.Equal("mg/kWh", Scalar("select einheit from t_em_emission_def where id = " & id))
+
+        Using d As New Dialogs(DialogResult.Yes)
+            ClickCell(g, RowOf(g, "colID", id), "colDelete")
+        End Using
+        Assert.Equal(0L, Scalar("select count(*) from t_em_emission_def where id = " & id))
+        CloseMain(main)
+    End Sub
+
+    <Fact>
+    Public Sub S12a_EmissionsfaktorProTraegerUndJahr()
+        Dim em = TestData.Insert("t_em_emission_def", "id", "name", Unique("Emission"), "beschr", "S12", "einheit", "kg/kWh")
+        Dim main As EMMain = Nothing
+        Dim view = OpenNode(34, main)
+        Dim g = Grid(view)
+        Field(Of ComboBox)(view, "cbGruppe").SelectedValue = em
+        Field(Of ComboBox)(view, "cbAdresse").SelectedItem = 2010
+        Application.DoEvents()
+
+        EditCell(g, RowOf(g, "colID", 6), "colFaktor", "0.2")
+        EditCell(g, RowOf(g, "colID", 6), "colFaktor", "0.25")
+        Assert.Equal(0.25, CDbl(Scalar("select faktor from t_em_emission where em_id = " & em & " and ent_id = 6 and jahr = 2010")))
+        Assert.Equal(1L, Scalar("select count(*) from t_em_emission where em_id = " & em))
+
+        Using d As New Dialogs(DialogResult.OK, Sub(f) Field(Of Button)(f, "cmdExit").PerformClick())
+            ClickCell(g, RowOf(g, "colID", 6), "colEdit")
+            Assert.IsType(Of FEmissionVersorger)(d.Forms.Single())
+        End Using
+        Using d As New Dialogs(DialogResult.Yes)
+            ClickCell(g, RowOf(g, "colID", 6), "colDelete")
+        End Using
+        Assert.Equal(0L, Scalar("select count(*) from t_em_emission where em_id = " & em))
+        CloseMain(main)
+    End Sub
+
+    <Fact>
+    Public Sub S12b_EmissionsjahrKopieren()
+        Dim em = TestData.Insert("t_em_emission_def", "id", "name", Unique("Emission"), "beschr", "S12", "einheit", "kg/kWh")
+        Dim source = 1996, target = 1997
+        TestData.Execute("delete from t_em_emission where jahr in (@p0, @p1)", source, target)
+        TestData.Execute("delete from t_em_emission_versorger where jahr in (@p0, @p1)", source, target)
+        TestData.Insert("t_em_emission", "id", "em_id", em, "ent_id", 6, "jahr", source, "faktor", 0.2)
+        TestData.Insert("t_em_emission", "id", "em_id", em, "ent_id", 6, "jahr", target, "faktor", 0.9)
+        TestData.Insert("t_em_emission_versorger", "id", "em_id", em, "ent_id", 6, "versorger_id", 2, "jahr", source, "faktor", 0.21)
+        Dim main As EMMain = Nothing
+        Dim view = OpenNode(34, main)
+        Field(Of ComboBox)(view, "cbGruppe").SelectedValue = em
+        Field(Of ComboBox)(view, "cbAdresse").SelectedItem = source
+        Using d As New Dialogs(DialogResult.Yes)
+            Add(view, CStr(source))
+            Assert.Equal("Ausgewähltes Jahr und Kopiejahr dürfen nicht gleich sein.", d.Messages.Last())
+            Add(view, CStr(target))
+            Assert.Equal("Daten vom Jahr 1997 werden gelöscht und durch die Werte aus dem Jahr 1996 ersetzt", d.Messages.Last())
+        End Using
+        Assert.Equal(0.2, CDbl(Scalar("select faktor from t_em_emission where em_id = " & em & " and jahr = " & target)))
+        Assert.Equal(0.21, CDbl(Scalar("select faktor from t_em_emission_versorger where em_id = " & em & " and jahr = " & target)))
+        Assert.Equal(1L, Scalar("select count(*) from t_em_emission where em_id = " & em & " and jahr = " & target))
+        CloseMain(main)
+    End Sub
+
 End Class
