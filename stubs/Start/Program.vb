@@ -22,6 +22,10 @@ Public Module Program
     ''' <summary>Sets up what the host hands a plug-in.</summary>
     Public Sub Configure()
         Dim here = AppDomain.CurrentDomain.BaseDirectory
+        ' The host runs under the user's regional settings, which the plug-in's number and date texts assume.
+        Dim culture = Globalization.CultureInfo.GetCultureInfo(Setting("GARLAREN_CULTURE", "de-AT"))
+        Globalization.CultureInfo.DefaultThreadCurrentCulture = culture
+        Threading.Thread.CurrentThread.CurrentCulture = culture
         Dim project As New XMLProject()
         project.DataSources.Add(New TORTERIOSqlServerDS(DataSourceName, Setting("GARLAREN_DB", DefaultConnection)))
         Dim ade = Setting("GARLAREN_ADE_DB", "")

@@ -370,7 +370,7 @@ Public Class MasterDataTests
 
         EditCell(g, RowOf(g, "colID", 1), "colZuweisen", "MWh")
         Assert.Equal(1.0, CDbl(Scalar("select faktor from t_em_energie_einheiten where eid = " & eid & " and ent_id = 1")))
-        EditCell(g, RowOf(g, "colID", 1), "colFaktor", "0.001")
+        EditCell(g, RowOf(g, "colID", 1), "colFaktor", "0,001")
         Assert.Equal(0.001, CDbl(Scalar("select faktor from t_em_energie_einheiten where eid = " & eid & " and ent_id = 1")))
         Assert.Equal("MWh", Scalar("select einheit from t_em_energie_einheiten where eid = " & eid & " and ent_id = 1"))
         Assert.False(Field(Of Button)(view, "cmdSave").Enabled)
@@ -424,8 +424,8 @@ Public Class MasterDataTests
         Field(Of ComboBox)(view, "cbAdresse").SelectedItem = 2010
         Application.DoEvents()
 
-        EditCell(g, RowOf(g, "colID", 6), "colFaktor", "0.2")
-        EditCell(g, RowOf(g, "colID", 6), "colFaktor", "0.25")
+        EditCell(g, RowOf(g, "colID", 6), "colFaktor", "0,2")
+        EditCell(g, RowOf(g, "colID", 6), "colFaktor", "0,25")
         Assert.Equal(0.25, CDbl(Scalar("select faktor from t_em_emission where em_id = " & em & " and ent_id = 6 and jahr = 2010")))
         Assert.Equal(1L, Scalar("select count(*) from t_em_emission where em_id = " & em))
 
