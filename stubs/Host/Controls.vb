@@ -6,8 +6,9 @@ Imports TORTERIO.TORTERIO_Theming.Themes
 Namespace TORTERIO
 
     ''' <summary>
-    ''' The host's grid is a .NET DataGridView: it finds columns by name whatever their case, and shows an
-    ''' Icon set into an image cell as its bitmap. Mono's grid does neither, so this one does both.
+    ''' The host's grid is a .NET DataGridView: it finds columns by name whatever their case, shows an
+    ''' Icon set into an image cell as its bitmap and deletes a removed bound row from its data. Mono's
+    ''' grid does none of these, so this one does them.
     ''' </summary>
     Public Class TORTERIO_DataGridView
         Inherits DataGridView
@@ -15,6 +16,10 @@ Namespace TORTERIO
 
         Protected Overrides Function CreateColumnsInstance() As DataGridViewColumnCollection
             Return New ColumnCollection(Me)
+        End Function
+
+        Protected Overrides Function CreateRowsInstance() As DataGridViewRowCollection
+            Return New RowCollection(Me)
         End Function
 
         Public Shadows ReadOnly Property Columns As ColumnCollection
@@ -46,6 +51,24 @@ Namespace TORTERIO
             Dim column = TryCast(MyBase.Columns(e.ColumnIndex), DataGridViewImageColumn)
             If column IsNot Nothing AndAlso Not column.ValuesAreIcons AndAlso TypeOf e.Value Is Icon Then e.Value = DirectCast(e.Value, Icon).ToBitmap()
         End Sub
+
+        Public Class RowCollection
+            Inherits DataGridViewRowCollection
+
+            Public Sub New(grid As DataGridView)
+                MyBase.New(grid)
+            End Sub
+
+            Public Overrides Sub Remove(row As DataGridViewRow)
+                Dim item = TryCast(row.DataBoundItem, DataRowView)
+                If item Is Nothing Then MyBase.Remove(row) Else item.Delete()
+            End Sub
+
+            Public Overrides Sub RemoveAt(index As Integer)
+                Dim item = TryCast(MyBase.Item(index).DataBoundItem, DataRowView)
+                If item Is Nothing Then MyBase.RemoveAt(index) Else item.Delete()
+            End Sub
+        End Class
 
         Public Class ColumnCollection
             Inherits DataGridViewColumnCollection

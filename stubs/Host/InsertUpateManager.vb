@@ -1,6 +1,7 @@
 ' Stand-in for the host's insert/update helper (TORTERIO.BLL.InsertUpateManager): collects values by
 ' column name and writes them to its table with one parameterised INSERT or UPDATE.
 Imports System.Data.Common
+Imports System.Globalization
 Imports TORTERIO.XMLStructure
 
 Namespace TORTERIO.BLL
@@ -10,6 +11,7 @@ Namespace TORTERIO.BLL
         Private ReadOnly m_table As String
         Private ReadOnly m_data As New List(Of KeyValuePair(Of String, Object))
         Private ReadOnly m_where As New List(Of KeyValuePair(Of String, Object))
+        Private Shared ReadOnly s_columns As New Dictionary(Of String, DataColumnCollection)(StringComparer.OrdinalIgnoreCase)
 
         Public Sub New(ds As TORTERIODataSource, table As String)
             m_ds = ds
@@ -45,8 +47,27 @@ Namespace TORTERIO.BLL
             Return If(value Is Nothing OrElse IsDBNull(value), 0, CInt(value))
         End Function
 
+        ''' <summary>
+        ''' A number the plug-in hands over as text, with a decimal point or, formatted by the user's
+        ''' culture, a decimal comma, is written to a numeric column as that number.
+        ''' </summary>
+        Private Function ColumnValue(column As String, value As Object) As Object
+            Dim text = TryCast(value, String)
+            If text Is Nothing Then Return value
+            Dim columns As DataColumnCollection = Nothing
+            If Not s_columns.TryGetValue(m_table, columns) Then
+                columns = m_ds.RunQuery("select * from " & m_table & " where 1 = 0").Columns
+                s_columns(m_table) = columns
+            End If
+            Dim type = If(columns.Contains(column), columns(column).DataType, Nothing)
+            Dim number As Double
+            If (type Is GetType(Double) OrElse type Is GetType(Single) OrElse type Is GetType(Decimal)) AndAlso
+               Double.TryParse(text.Replace(",", "."), NumberStyles.Float, CultureInfo.InvariantCulture, number) Then Return number
+            Return value
+        End Function
+
         Private Function Parameters() As DbParameter()
-            Return m_data.Select(Function(d, i) m_ds.GetNewParameter("d" & i, d.Value)).Concat(
+            Return m_data.Select(Function(d, i) m_ds.GetNewParameter("d" & i, ColumnValue(d.Key, d.Value))).Concat(
                    m_where.Select(Function(w, i) m_ds.GetNewParameter("w" & i, w.Value))).ToArray()
         End Function
     End Class
