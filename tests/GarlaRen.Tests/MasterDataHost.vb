@@ -87,6 +87,36 @@ Public Module MasterData
         Application.DoEvents()
     End Sub
 
+    ''' <summary>
+    ''' Dialogs whose handler may fail without leaving its window open: the failure is kept for
+    ''' CloseMain and the window closed.
+    ''' </summary>
+    Public Function Answer(Optional result As DialogResult = DialogResult.OK, Optional onForm As Action(Of Form) = Nothing) As Dialogs
+        Return New Dialogs(result, Sub(f) Safely(f, result, onForm))
+    End Function
+
+    ''' <summary>
+    ''' Runs an action that opens modal windows while another modal window is being answered (a
+    ''' timer does not tick again while its own tick runs): message boxes get the result, new
+    ''' windows the handler; the messages are returned.
+    ''' </summary>
+    Public Function Inner(action As Action, Optional result As DialogResult = DialogResult.OK, Optional onForm As Action(Of Form) = Nothing) As List(Of String)
+        Dim open = Application.OpenForms.Cast(Of Form)().ToList()
+        Using d As New Dialogs(result, Sub(f) If Not open.Contains(f) Then Safely(f, result, onForm))
+            action()
+            Return d.Messages.ToList()
+        End Using
+    End Function
+
+    Private Sub Safely(f As Form, result As DialogResult, onForm As Action(Of Form))
+        Try
+            If onForm Is Nothing Then f.DialogResult = result Else onForm(f)
+        Catch ex As Exception
+            ThreadErrors.Add(ex)
+            f.Close()
+        End Try
+    End Sub
+
     Public Sub CloseMain(main As EMMain)
         main.ContainerForm.Close()
         Application.DoEvents()
