@@ -8,6 +8,13 @@ Namespace TORTERIO
     Public Class TORTERIO_DataGridView
         Inherits DataGridView
         Public Property Theme As DefaultTheme
+
+        ' An icon given to an image column shows as its picture, as WinForms on .NET does (Mono throws while painting).
+        Protected Overrides Sub OnCellFormatting(e As DataGridViewCellFormattingEventArgs)
+            MyBase.OnCellFormatting(e)
+            Dim col = TryCast(If(e.ColumnIndex >= 0, Columns(e.ColumnIndex), Nothing), DataGridViewImageColumn)
+            If col IsNot Nothing AndAlso Not col.ValuesAreIcons AndAlso TypeOf e.Value Is Icon Then e.Value = DirectCast(e.Value, Icon).ToBitmap()
+        End Sub
     End Class
 
     Public Class TORTERIO_TreeView
