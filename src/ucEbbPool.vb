@@ -206,7 +206,7 @@ FROM T_EM_EBB left join T_EM_EBBTYP  on T_EM_EBB.TYP_ID=T_EM_EBBTYP.TYP_ID left 
                     f.FormBorderStyle = Windows.Forms.FormBorderStyle.FixedDialog
                     f.StartPosition = FormStartPosition.CenterParent
                     f.ShowDialog()
-                    If Not f.DialogResult = Windows.Forms.DialogResult.OK Then Return
+                    If Not f.DialogResult = Windows.Forms.DialogResult.Yes Then Return
                     LoadDG()
                 ElseIf dgEbbPool.Columns(e.ColumnIndex).Name = "colCnt" Then
                     Dim f2 As New FBezugsgroessen(m_datasource, id)
