@@ -9,7 +9,8 @@ Public Class CalendarCell
     End Sub
 
     Public Overrides Sub InitializeEditingControl(ByVal rowIndex As Integer, ByVal initialFormattedValue As Object, ByVal dataGridViewCellStyle As DataGridViewCellStyle)
-        MyBase.InitializeEditingControl(rowIndex, initialFormattedValue, dataGridViewCellStyle)
+        ' Mono's text-box cell would put its own text box in place of the picker the grid made from EditType.
+        If Type.GetType("Mono.Runtime") Is Nothing Then MyBase.InitializeEditingControl(rowIndex, initialFormattedValue, dataGridViewCellStyle)
         Dim control As CalendarEditingControl = DirectCast(Me.DataGridView.EditingControl, CalendarEditingControl)
         Try
             ' A null or unconvertible cell value throws here; the exception is swallowed and the

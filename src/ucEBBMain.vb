@@ -685,10 +685,11 @@ Public Class ucEBBMain
 
     Private Sub ReloadTree()
         ' The rebuild replaces all nodes, so the selection is restored by text.
-        Dim cNode As String = trvPool.SelectedNode.Text
+        Dim cNode As String = If(trvPool.SelectedNode Is Nothing, "", trvPool.SelectedNode.Text)
         LoadKnoten()
         LoadTree()
         Dim nodes As TreeNode() = trvPool.Nodes.Find(cNode, True)
+        If nodes.Length = 0 Then Return
         Dim treenode As TreeNode = nodes(0)
         trvPool.SelectedNode = treenode
         trvPool.SelectedNode.Expand()

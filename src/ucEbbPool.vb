@@ -213,7 +213,7 @@ FROM T_EM_EBB left join T_EM_EBBTYP  on T_EM_EBB.TYP_ID=T_EM_EBBTYP.TYP_ID left 
                     f2.Icon = System.Drawing.Icon.FromHandle(My.Resources.PlugInIcon.GetHicon)
                     f2.FormBorderStyle = Windows.Forms.FormBorderStyle.FixedDialog
                     f2.StartPosition = FormStartPosition.CenterParent
-                    f2.Show()
+                    f2.ShowDialog()
                     If Not f2.DialogResult = Windows.Forms.DialogResult.OK Then Return
                     LoadDG()
                 ElseIf dgEbbPool.Columns(e.ColumnIndex).Name = "colAusblenden" Then

@@ -150,4 +150,156 @@ Public Class BuildingPoolTests
         Close(pool)
     End Sub
 
+    <Fact>
+    Public Sub P5_DeleteBuildingInTheTree()
+        Dim typ = NewTyp()
+        Dim ebb = NewEbbOnProperty(typ)
+        Dim pool = OpenPool()
+        Invoke(Tree(pool), "OnNodeMouseClick", New TreeNodeMouseClickEventArgs(NodeOf(Of EbbNode)(pool, ebb), MouseButtons.Right, 1, 0, 0))
+        Using d As New Dialogs(DialogResult.Yes)
+            Field(Of ToolStripMenuItem)(pool, "cmsDel").PerformClick()
+            Assert.Equal({"Wollen Sie die Einträge wirklich löschen?"}, d.Messages)
+        End Using
+        Assert.Equal(0, CInt(Scalar("select count(*) from t_em_ebb where ebb_id = " & ebb)))
+        Assert.Null(NodeOf(Of EbbNode)(pool, ebb))
+        Assert.Same(NodeOf(Of EbbTypNode)(pool, typ), Tree(pool).SelectedNode)
+        Close(pool)
+    End Sub
+
+    <Fact>
+    Public Sub P5_DeleteBuildingInTheList()
+        Dim typ = NewTyp()
+        Dim ebb = NewEbbOnProperty(typ)
+        Dim pool = OpenPool()
+        Dim grid = Field(Of DataGridView)(OpenView(Of ucEbbPool)(pool, NodeOf(Of EbbTypNode)(pool, typ)), "dgEbbPool")
+        Using d As New Dialogs(DialogResult.Yes)
+            ClickCell(grid, "colDelete", RowOf(grid, "colEbbId", ebb))
+            Assert.Equal({"Wollen Sie den Datensatz wirklich löschen?"}, d.Messages)
+        End Using
+        Assert.Equal(0, CInt(Scalar("select count(*) from t_em_ebb where ebb_id = " & ebb)))
+        Assert.Equal(-1, RowOf(grid, "colEbbId", ebb))
+        Close(pool)
+    End Sub
+
+    <Fact>
+    Public Sub P6_MoveBuildingAndTypeByDragAndDrop()
+        Dim source = NewTyp()
+        Dim target = NewTyp()
+        Dim ebb = NewEbbOnProperty(source)
+        Dim pool = OpenPool()
+        Using New Dialogs(DialogResult.Yes)
+            Drop(pool, NodeOf(Of EbbNode)(pool, ebb), NodeOf(Of EbbTypNode)(pool, target))
+            Drop(pool, NodeOf(Of EbbTypNode)(pool, source), NodeOf(Of EbbTypNode)(pool, target))
+        End Using
+        Assert.Equal(target, CInt(Scalar("select typ_id from t_em_ebb where ebb_id = " & ebb)))
+        Assert.Equal(Scalar("select typbezeichnung from t_em_ebbtyp where typ_id = " & target), Scalar("select typgruppe from t_em_ebbtyp where typ_id = " & source))
+        Field(Of ToolStripButton)(Nav(pool), "ToolStripButtonReload").PerformClick()
+        Assert.Same(NodeOf(Of EbbTypNode)(pool, target), NodeOf(Of EbbNode)(pool, ebb).Parent)
+        Assert.Same(NodeOf(Of EbbTypNode)(pool, target), NodeOf(Of EbbTypNode)(pool, source).Parent)
+        Close(pool)
+    End Sub
+
+    ' Drags the node onto the target as the mouse does: over the target node, then dropped.
+    Private Sub Drop(pool As ucEBBMain, node As TreeNode, target As TreeNode)
+        Dim tree = PoolUi.Tree(pool)
+        target.EnsureVisible()
+        Dim b = target.Bounds
+        Dim p = tree.PointToScreen(New Drawing.Point(b.X + b.Width \ 2, b.Y + b.Height \ 2))
+        Dim data As New DataObject(node)
+        Invoke(tree, "OnDragOver", New DragEventArgs(data, 0, p.X, p.Y, DragDropEffects.Move, DragDropEffects.Move))
+        Invoke(tree, "OnDragDrop", New DragEventArgs(data, 0, p.X, p.Y, DragDropEffects.Move, DragDropEffects.Move))
+        Application.DoEvents()
+    End Sub
+
+    <Fact>
+    Public Sub P7_TypeListAndJumpToTheTree()
+        Dim typ = NewTyp()
+        Dim ebb = NewEbbOnProperty(typ)
+        NewZaehler(ebb)
+        Dim pool = OpenPool()
+        Dim list = OpenView(Of ucEbbPool)(pool, NodeOf(Of EbbTypNode)(pool, typ))
+        Assert.Equal("Verwaltung", Field(Of Label)(list, "lblTyp").Text)
+        Dim grid = Field(Of DataGridView)(list, "dgEbbPool")
+        Dim row = RowOf(grid, "colEbbId", ebb)
+        Assert.Equal("0  zugewiesen", grid.Rows(row).Cells("colCnt").Value)
+        ClickCell(grid, "colBezeichnung", row)
+        Dim node = NodeOf(Of EbbNode)(pool, ebb)
+        Assert.Equal(Drawing.Color.LightGreen, node.BackColor)
+        Assert.Same(node, Tree(pool).SelectedNode)
+        Assert.IsType(Of ucZaehler)(TopView(pool))
+
+        Dim all = Field(Of DataGridView)(OpenView(Of ucEbbPool)(pool, Tree(pool).Nodes(0)), "dgEbbPool")
+        Assert.True(RowOf(all, "colEbbId", ebb) >= 0)
+        Close(pool)
+    End Sub
+
+    <Fact>
+    Public Sub P8_HideAndUnhideBuilding()
+        Dim typ = NewTyp()
+        Dim ebb = NewEbbOnProperty(typ)
+        Dim pool = OpenPool()
+        Dim grid = Field(Of DataGridView)(OpenView(Of ucEbbPool)(pool, NodeOf(Of EbbTypNode)(pool, typ)), "dgEbbPool")
+        ClickCell(grid, "colAusblenden", RowOf(grid, "colEbbId", ebb))
+        Assert.Equal(True, Scalar("select ausblenden from t_em_ebb where ebb_id = " & ebb))
+        Assert.Equal(True, grid.Rows(RowOf(grid, "colEbbId", ebb)).Cells("colAusblenden").Value)
+        Field(Of ToolStripButton)(Nav(pool), "ToolStripButtonReload").PerformClick()
+        Assert.Null(NodeOf(Of EbbNode)(pool, ebb))
+
+        ClickCell(grid, "colAusblenden", RowOf(grid, "colEbbId", ebb))
+        Assert.Equal(False, Scalar("select ausblenden from t_em_ebb where ebb_id = " & ebb))
+        Close(pool)
+    End Sub
+
+    <Fact>
+    Public Sub P9_BuildingDocuments()
+        Dim typ = NewTyp()
+        Dim liegid = NewLiegenschaft()
+        Dim ebb = NewEbbOnProperty(typ, liegid)
+        Dim file = IO.Path.GetTempFileName()
+        Dim pool = OpenPool()
+        Dim grid = Field(Of DataGridView)(OpenView(Of ucEbbPool)(pool, NodeOf(Of EbbTypNode)(pool, typ)), "dgEbbPool")
+        Using d As New Dialogs(DialogResult.OK, Sub(f)
+                                                    Field(Of TextBox)(f, "m_path").Text = file
+                                                    Dim add = Field(Of LinkLabel)(f, "m_add")
+                                                    Invoke(add, "OnLinkClicked", New LinkLabelLinkClickedEventArgs(add.Links(0)))
+                                                    f.Close()
+                                                End Sub)
+            ClickCell(grid, "colDokumente", RowOf(grid, "colEbbId", ebb))
+            Assert.Equal("Dokumente " & liegid & "-" & ebb, d.Forms.Single().Text)
+        End Using
+        Assert.Equal(1, CInt(Scalar("select count(*) from t_doc_ext where categoryid = 1850 and wid = 60 and rkv_id = '" & liegid & "-" & ebb & "'")))
+        Close(pool)
+    End Sub
+
+    <Fact>
+    Public Sub P10_AddReferenceQuantities()
+        Dim typ = NewTyp()
+        Dim ebb = NewEbbOnProperty(typ)
+        Dim pool = OpenPool()
+        Dim grid = Field(Of DataGridView)(OpenView(Of ucEbbPool)(pool, NodeOf(Of EbbTypNode)(pool, typ)), "dgEbbPool")
+        Using d As New Dialogs(DialogResult.OK, Sub(f)
+                                               If Not TypeOf f Is FBezugsgroessen Then Return
+                                               AddQuantity(f, 6, "3,5", #1/1/2020#)
+                                               AddQuantity(f, 6, "3,2", #3/1/2021#)
+                                               Field(Of Button)(f, "cmdExit").PerformClick()
+                                           End Sub)
+            ClickCell(grid, "colCnt", RowOf(grid, "colEbbId", ebb))
+            Assert.Empty(d.Messages)
+        End Using
+        Dim rows = Query("select menge, datumvon, datumbis from t_em_zuw_bezgr_ebb where bezgr_id = 6 and ebb_id = " & ebb & " order by datumvon").Rows
+        Assert.Equal({3.5, 3.2}, rows.Cast(Of DataRow)().Select(Function(r) CDbl(r("menge"))))
+        Assert.Equal({"202001010000", "202103010000"}, rows.Cast(Of DataRow)().Select(Function(r) CStr(r("datumvon"))))
+        Assert.Equal("202102280000", rows(0)("datumbis"))
+        Assert.Equal("2  zugewiesen", grid.Rows(RowOf(grid, "colEbbId", ebb)).Cells("colCnt").Value)
+        Close(pool)
+    End Sub
+
+    ' "hinzufügen" in FBezugsgroessen with a quantity, its amount and start date.
+    Private Sub AddQuantity(f As Form, bezgr As Integer, menge As String, von As Date)
+        Field(Of ComboBox)(f, "cbBezug").SelectedValue = bezgr
+        Field(Of TextBox)(f, "tbMenge").Text = menge
+        Field(Of DateTimePicker)(f, "dtp1").Value = von
+        Field(Of Button)(f, "cmdAdd").PerformClick()
+    End Sub
+
 End Class
