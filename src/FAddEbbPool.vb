@@ -658,6 +658,7 @@ Public Class FAddEbbPool
                             ' The new id is taken as the highest ebb_id after the insert.
                             ' LoadDaten below reloads the area by it.
                             m_ebbId = iuManager.SelectMaxId("ebb_id")
+                            m_status = StatusEbbPool.edit
 
                         End If
 

@@ -189,7 +189,7 @@ Public Class ucZaehler
             ' Erstzaehlerstand shows the Q_ZD_ARTIKEL count as "(n)  zugewiesen", and
             ' ErstzaehlerstandWert repeats the bare count for the link check.
             strSQL = strSQL & "(SELECT count(zaehler_id) FROM T_EM_VERBRAUCH where zaehler_id=zae.zaehler_id) as Delcnt, '('+convert(nvarchar,(SELECT  count(Art) FROM Q_ZD_ARTIKEL where zaehler_id=zae.zaehler_id)) + ')  zugewiesen' as Erstzaehlerstand , " & vbNewLine
-            strSQL = strSQL & "convert(nvarchar,(SELECT  count(Art) FROM Q_ZD_ARTIKEL where zaehler_id=zae.zaehler_id)) as ErstzaehlerstandWert,zae.nachfolgezaehler " & vbNewLine
+            strSQL = strSQL & "convert(nvarchar,(SELECT  count(Art) FROM Q_ZD_ARTIKEL where zaehler_id=zae.zaehler_id)) as ErstzaehlerstandWert,zae.nachfolgezaehler,zae.datum_ende " & vbNewLine
             ' zaehlpunktkurz is the last 6 characters of Zaehlpunkt. PIDX_UID is needed by the
             ' plan and DOX columns.
             strSQL = strSQL & ",'Dokumente' as ZDo,zae.Zaehlpunkt,RIGHT(zae.zaehlpunkt,6) as zaehlpunktkurz,NachZaehler.ZAEHLER_Nr as nachfolgezaehlerNR,zae.PIDX_UID" & vbNewLine

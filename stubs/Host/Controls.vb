@@ -15,6 +15,12 @@ Namespace TORTERIO
             Dim col = TryCast(If(e.ColumnIndex >= 0, Columns(e.ColumnIndex), Nothing), DataGridViewImageColumn)
             If col IsNot Nothing AndAlso Not col.ValuesAreIcons AndAlso TypeOf e.Value Is Icon Then e.Value = DirectCast(e.Value, Icon).ToBitmap()
         End Sub
+
+        ' Leaving the grid commits the edited row to its data source, as WinForms on .NET does (Mono keeps the row in edit).
+        Protected Overrides Sub OnValidating(e As System.ComponentModel.CancelEventArgs)
+            MyBase.OnValidating(e)
+            If Not e.Cancel AndAlso DataSource IsNot Nothing AndAlso BindingContext IsNot Nothing Then BindingContext(DataSource, DataMember).EndCurrentEdit()
+        End Sub
     End Class
 
     Public Class TORTERIO_TreeView

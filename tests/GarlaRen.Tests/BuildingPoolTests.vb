@@ -302,4 +302,73 @@ Public Class BuildingPoolTests
         Field(Of Button)(f, "cmdAdd").PerformClick()
     End Sub
 
+    <Fact>
+    Public Sub P11_QrLabelsOfTheMeters()
+        Dim typ = NewTyp()
+        Dim ebb = NewEbbOnProperty(typ)
+        Dim z1 = NewZaehler(ebb)
+        Dim z2 = NewZaehler(ebb)
+        Dim pool = OpenPool()
+        Dim grid = Field(Of DataGridView)(OpenView(Of ucEbbPool)(pool, NodeOf(Of EbbTypNode)(pool, typ)), "dgEbbPool")
+        ClickCell(grid, "colBericht", RowOf(grid, "colEbbId", ebb))
+        Dim report = OpenForm(Of TORTERIO.BLL.DRARALIO.FReports)()
+        Dim rows = DirectCast(Field(Of DataGridView)(report, "m_grid").DataSource, DataTable).Rows.Cast(Of DataRow)()
+        Assert.Equal({z1, z2}.OrderBy(Function(z) CStr(Scalar("select zaehler_nr from t_em_zaehler where zaehler_id = " & z))), rows.Select(Function(r) CInt(r("zaehler_id"))))
+        Using bmp As New Drawing.Bitmap(New IO.MemoryStream(DirectCast(rows.First()("qr_code"), Byte())))
+            Assert.Equal(220, bmp.Width)
+        End Using
+        Assert.True(IO.File.Exists(Field(Of LinkLabel)(report, "m_workbook").Text))
+        report.Close()
+        Close(pool)
+    End Sub
+
+    ' The rules the pool jobs rest on.
+
+    ' "EBB-Pool Anlegen" from a type's context menu, filled by the handler.
+    Private Function AddBuilding(typ As Integer, fill As Action(Of Form)) As Dialogs
+        Dim pool = OpenPool()
+        Invoke(Tree(pool), "OnNodeMouseClick", New TreeNodeMouseClickEventArgs(NodeOf(Of EbbTypNode)(pool, typ), MouseButtons.Right, 1, 0, 0))
+        Dim d As New Dialogs(DialogResult.OK, Sub(f) If TypeOf f Is FAddEbbPool Then f.BeginInvoke(New MethodInvoker(Sub() fill(f))))
+        Using d
+            Field(Of ToolStripMenuItem)(pool, "cmsAdd").PerformClick()
+        End Using
+        Close(pool)
+        Return d
+    End Function
+
+    <Fact>
+    Public Sub AddBuilding_NeedsPropertyObjectAndName()
+        Dim typ = NewTyp()
+        Dim liegid = NewLiegenschaft()
+        Dim d = AddBuilding(typ, Sub(f)
+                                     Dim save = Field(Of Button)(f, "cmdSave")
+                                     save.PerformClick()
+                                     Field(Of ComboBox)(f, "cbLiegID").SelectedValue = liegid
+                                     Field(Of ComboBox)(f, "cbObjekt").SelectedValue = "Bitte wählen"
+                                     save.PerformClick()
+                                     Field(Of ComboBox)(f, "cbObjekt").SelectedValue = "001"
+                                     Field(Of TextBox)(f, "tbWirtschaftskoerper").Text = ""
+                                     save.PerformClick()
+                                     Field(Of Button)(f, "cmdClose").PerformClick()
+                                 End Sub)
+        Assert.Equal({"Bitte wählen Sie eine Liegenschaft aus!", "Bitte wählen Sie ein Objekt aus.", "Bitte geben Sie einen Wirtschaftskörper an. "}, d.Messages)
+        Assert.Equal(0, CInt(Scalar("select count(*) from t_em_ebb where typ_id = " & typ)))
+    End Sub
+
+    <Fact>
+    Public Sub AddBuilding_SavingAgainUpdatesTheNewBuilding()
+        Dim typ = NewTyp()
+        Dim liegid = NewLiegenschaft()
+        AddBuilding(typ, Sub(f)
+                             Field(Of ComboBox)(f, "cbLiegID").SelectedValue = liegid
+                             Field(Of ComboBox)(f, "cbObjekt").SelectedValue = "001"
+                             Field(Of Button)(f, "cmdSave").PerformClick()
+                             Field(Of TextBox)(f, "tbTelefon").Text = "0732 555"
+                             Field(Of Button)(f, "cmdAbschliessen").PerformClick()
+                         End Sub)
+        Dim rows = Query("select telefon from t_em_ebb where typ_id = " & typ).Rows
+        Assert.Equal(1, rows.Count)
+        Assert.Equal("0732 555", rows(0)("telefon"))
+    End Sub
+
 End Class

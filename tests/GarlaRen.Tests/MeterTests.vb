@@ -1,0 +1,248 @@
+Imports GarlaRen
+
+' The meter views of a building (ucZaehler and what it opens) as a user runs them from the pool.
+Public Class MeterTests
+
+    ' The meter list of a new building, opened from its tree node.
+    Private Function OpenMeters(ebb As Integer, Optional allowWrite As Boolean = True, Optional groupLevel As Integer = 100) As ucZaehler
+        Dim pool = OpenPool(allowWrite, groupLevel)
+        Return OpenView(Of ucZaehler)(pool, NodeOf(Of EbbNode)(pool, ebb))
+    End Function
+
+    Private Function Grid(meters As ucZaehler) As DataGridView
+        Return Field(Of DataGridView)(meters, "dgZaehler")
+    End Function
+
+    Private Function Ids(meters As ucZaehler) As IEnumerable(Of Integer)
+        Return Grid(meters).Rows.Cast(Of DataGridViewRow)().Where(Function(r) r.Visible).Select(Function(r) CInt(r.Cells("colZaehlerID").Value)).ToList()
+    End Function
+
+    ' A tariff of the group with one meter-reading article (art ZD).
+    Private Function NewTarifMitZaehlerstand(gruppe As Integer) As Integer
+        Dim tarif = Insert("t_em_tarif", "tarif_id", "gruppe", gruppe, "bezeichnung", Unique("Tarif"), "tarifabkuerz", Unique("T"))
+        Dim artikel = Insert("t_em_artikel", "artikel_id", "gruppe", gruppe, "kurzname", "ZS", "name", Unique("Zählerstand"), "mengeneinheit", "kWh", "art", "ZD")
+        Execute("insert into t_em_tarif_artikel (tarif_id, artikel_id, posnr) values (@p0, @p1, 1)", tarif, artikel)
+        Return tarif
+    End Function
+
+    <Fact>
+    Public Sub Z1_ListMetersWithInactiveToggleAndFilter()
+        Dim ebb = NewEbbOnProperty(NewTyp())
+        Dim active = NewZaehler(ebb)
+        Dim inactive = NewZaehler(ebb)
+        Execute("update t_em_zaehler set datum_ende = '201912310000' where zaehler_id = @p0", inactive)
+        Dim meters = OpenMeters(ebb)
+        Assert.Equal({active}, Ids(meters))
+        Assert.Equal("Z", CStr(Grid(meters).Rows(0).Cells("colZaehlerBeschr").Value).Substring(0, 1))
+
+        Field(Of CheckBox)(meters, "chkInaktive").Checked = True
+        Assert.Equal({active, inactive}.OrderBy(Function(z) z), Ids(meters).OrderBy(Function(z) z))
+        Dim row = Grid(meters).Rows(RowOf(Grid(meters), "colZaehlerID", inactive))
+        Assert.EndsWith("INAKTIV", CStr(row.Cells("colDatum").FormattedValue))
+
+        Field(Of TextBox)(meters, "DataGridFilterBox1").Text = CStr(Scalar("select zaehler_name from t_em_zaehler where zaehler_id = " & inactive))
+        Dim until = Now.AddMilliseconds(800)
+        While Now < until
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        End While
+        Assert.Equal({inactive}, Ids(meters))
+        Close(meters)
+    End Sub
+
+    <Fact>
+    Public Sub Z2_QuickAddMeter()
+        Dim ebb = NewEbbOnProperty(NewTyp())
+        Dim meters = OpenMeters(ebb)
+        Dim name = Unique("Hauptzähler")
+        Field(Of TextBox)(meters, "TextBox1").Text = name
+        Field(Of ComboBox)(meters, "cbGruppe").SelectedValue = 10
+        Field(Of Button)(meters, "cmdAdd").PerformClick()
+        Dim row = Query("select * from t_em_zaehler where ebb_id = " & ebb).Rows.Cast(Of DataRow)().Single()
+        Assert.Equal(name, row("zaehler_name"))
+        Assert.Equal(10, CInt(row("gruppe")))
+        Assert.Equal(2, CInt(row("versorger_id")))
+        Dim shown = Grid(meters).Rows(RowOf(Grid(meters), "colZaehlerID", row("zaehler_id")))
+        Assert.Equal("neu", shown.Cells("colDatum").Value)
+        Close(meters)
+    End Sub
+
+    <Fact>
+    Public Sub Z3_EditMeter()
+        Dim ebb = NewEbbOnProperty(NewTyp())
+        Dim z = NewZaehler(ebb)
+        Dim tarif = Insert("t_em_tarif", "tarif_id", "gruppe", 10, "bezeichnung", Unique("Tarif"), "tarifabkuerz", Unique("T"))
+        Dim meters = OpenMeters(ebb)
+        ClickCell(Grid(meters), "colEdit", RowOf(Grid(meters), "colZaehlerID", z))
+        Dim editor = All(Of FZaehlerEdit)(meters).Single()
+        Dim nr = Unique("ZNR")
+        Field(Of TextBox)(editor, "tbZaehlerNr").Text = nr
+        Field(Of ComboBox)(editor, "cbEnergietraeger").SelectedValue = 10
+        Field(Of ComboBox)(editor, "cbTarif").SelectedValue = tarif
+        Field(Of ComboBox)(editor, "cbPeriode").Text = "30"
+        Field(Of TextBox)(editor, "tbKonstante").Text = "2,5"
+        Field(Of Button)(editor, "cmdSave").PerformClick()
+
+        Dim row = Query("select * from t_em_zaehler where zaehler_id = " & z).Rows(0)
+        Assert.Equal(nr, row("zaehler_nr"))
+        Assert.Equal(tarif, CInt(row("tarif_id")))
+        Assert.Equal(10, CInt(row("energietraeger")))
+        Assert.Equal(30, CInt(row("zaehler_periode")))
+        Assert.Equal(2.5, CDbl(row("konstante")))
+        Assert.Equal("202001010000", row("datum_beginn"))
+        Assert.Empty(All(Of FZaehlerEdit)(meters))
+        Dim shown = Grid(meters).Rows(RowOf(Grid(meters), "colZaehlerID", z))
+        Assert.StartsWith(nr & " / ", CStr(shown.Cells("colZaehlerBeschr").Value))
+        Assert.Equal("Strom(kWh)", shown.Cells("colEnergiename").Value)
+        Close(meters)
+    End Sub
+
+    <Fact>
+    Public Sub Z4_DeleteMeter()
+        Dim ebb = NewEbbOnProperty(NewTyp())
+        Dim z = NewZaehler(ebb)
+        Dim meters = OpenMeters(ebb)
+        Using d As New Dialogs(DialogResult.Yes)
+            ClickCell(Grid(meters), "colDelete", RowOf(Grid(meters), "colZaehlerID", z))
+            Assert.Equal({"Wollen Sie den Eintrag wirklich löschen?"}, d.Messages)
+        End Using
+        Assert.Equal(0, CInt(Scalar("select count(*) from t_em_zaehler where zaehler_id = " & z)))
+        Assert.Empty(Ids(meters))
+        Close(meters)
+    End Sub
+
+    <Fact>
+    Public Sub Z5_InitialReadings()
+        Dim ebb = NewEbbOnProperty(NewTyp())
+        Dim z = NewZaehler(ebb, 10, NewTarifMitZaehlerstand(10))
+        Dim meters = OpenMeters(ebb)
+        Dim row = RowOf(Grid(meters), "colZaehlerID", z)
+        Assert.Equal("(1)  zugewiesen", Grid(meters).Rows(row).Cells("lnkSpalte").Value)
+        ClickCell(Grid(meters), "lnkSpalte", row)
+        Dim erst = All(Of FZaehlerErst)(meters).Single()
+        Dim readings = Field(Of DataGridView)(erst, "dgErstzaehler")
+        readings.CurrentCell = readings.Rows(0).Cells("colZstand")
+        readings.BeginEdit(True)
+        readings.EditingControl.Text = "1234.5"
+        readings.EndEdit()
+        Dim save = Field(Of Button)(erst, "cmdSave")
+        save.Focus()
+        save.PerformClick()
+        Field(Of Button)(erst, "cmdExit").PerformClick()
+
+        Dim stand = Query("select * from t_em_zaehler_stand where zaehler_id = " & z).Rows.Cast(Of DataRow)().Single()
+        Assert.Equal(1234.5, CDbl(stand("menge")))
+        Assert.Equal(Now.ToString("yyyyMMdd"), stand("datum"))
+        Assert.Empty(All(Of FZaehlerErst)(meters))
+        Close(meters)
+    End Sub
+
+    <Fact>
+    Public Sub Z6_MeterDocuments()
+        Dim ebb = NewEbbOnProperty(NewTyp())
+        Dim z = NewZaehler(ebb)
+        Dim file = IO.Path.GetTempFileName()
+        Dim meters = OpenMeters(ebb)
+        Using d As New Dialogs(DialogResult.OK, Sub(f)
+                                                    Field(Of TextBox)(f, "m_path").Text = file
+                                                    Dim add = Field(Of LinkLabel)(f, "m_add")
+                                                    Invoke(add, "OnLinkClicked", New LinkLabelLinkClickedEventArgs(add.Links(0)))
+                                                    f.Close()
+                                                End Sub)
+            ClickCell(Grid(meters), "colDokumente", RowOf(Grid(meters), "colZaehlerID", z))
+            Assert.Equal("Dokumente " & ebb & "-" & z, d.Forms.Single().Text)
+        End Using
+        Assert.Equal(1, CInt(Scalar("select count(*) from t_doc_ext where categoryid = 1850 and wid = 70 and rkv_id = '" & ebb & "-" & z & "'")))
+        Close(meters)
+    End Sub
+
+    <Fact>
+    Public Sub Z7_JumpToPlantAndDrawing()
+        Dim ebb = NewEbbOnProperty(NewTyp())
+        Dim z = NewZaehler(ebb)
+        Dim uid = Unique("UID")
+        Dim hid = Unique("HID").Replace(" ", "")
+        Execute("insert into torterio_dox.pidx (uid, hid) values (@p0, @p1), (@p2, @p3)", uid & "root", hid, uid, hid & ".7")
+        Execute("insert into torterio_dox.sec_assign (id1, id2, xid) values (@p0, 'APP-1', 10)", uid & "root")
+        Execute("insert into torterio_dox.plans (hid, ref_type, dwf_name, rkv_id, handle) values (@p0, 'Grundriss', 'EG.dwf', '', 'A1'), (@p0, 'Zeichnungsreferenz', 'OG.dwf', 'RKV-9', '')", hid & ".7")
+        Execute("update t_em_zaehler set pidx_uid = @p0 where zaehler_id = @p1", uid, z)
+        Dim meters = OpenMeters(ebb)
+        Dim row = RowOf(Grid(meters), "colZaehlerID", z)
+        Using d As New Dialogs(DialogResult.OK)
+            ClickCell(Grid(meters), "colGoToDox", row)
+            ClickCell(Grid(meters), "colGoToPlan", row)
+            Assert.Equal({"Wechsel zu DOX: APP-1 " & hid & ".7", "Zeichnung öffnen: OG.dwf", "Zoom auf Element: RKV-9"}, d.Messages)
+        End Using
+        Close(meters)
+    End Sub
+
+    <Fact>
+    Public Sub Z8_SumMeter()
+        Dim ebb = NewEbbOnProperty(NewTyp())
+        Dim summe = NewZaehler(ebb)
+        Dim teil = NewZaehler(ebb)
+        Dim meters = OpenMeters(ebb)
+        ClickCell(Grid(meters), "colEdit", RowOf(Grid(meters), "colZaehlerID", summe))
+        Dim editor = All(Of FZaehlerEdit)(meters).Single()
+        Field(Of CheckBox)(editor, "chkSummenzaehler").Checked = True
+        Dim listed As New List(Of String)
+        Using New Dialogs(DialogResult.Yes, Sub(f)
+                                                Dim cb = Field(Of ComboBox)(f, "cbZaehler")
+                                                cb.SelectedValue = teil
+                                                Field(Of Button)(f, "cmdAdd").PerformClick()
+                                                Dim g = Field(Of DataGridView)(f, "dgZaehlerZuw")
+                                                listed.AddRange(g.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(0).Value)))
+                                                f.Close()
+                                            End Sub)
+            Field(Of Button)(editor, "cmdAufsummierung").PerformClick()
+        End Using
+        Assert.Equal(teil, CInt(Scalar("select zaehler_idsum from t_em_zaehler_aufsummierung where zaehler_id = " & summe)))
+        Assert.Equal({CStr(Scalar("select zaehler_nr from t_em_zaehler where zaehler_id = " & teil))}, listed)
+        Field(Of Button)(editor, "cmdSave").PerformClick()
+        Assert.Equal(True, Scalar("select issummenzaehler from t_em_zaehler where zaehler_id = " & summe))
+        Close(meters)
+    End Sub
+
+    <Fact>
+    Public Sub Z9_SeveralMetersPerReferenceMeter()
+        Dim ebb = NewEbbOnProperty(NewTyp())
+        Dim referenz = NewZaehler(ebb)
+        Dim other = NewZaehler(NewEbbOnProperty(NewTyp()))
+        Dim meters = OpenMeters(ebb)
+        ClickCell(Grid(meters), "colEdit", RowOf(Grid(meters), "colZaehlerID", referenz))
+        Dim editor = All(Of FZaehlerEdit)(meters).Single()
+        Dim listed As New List(Of String)
+        Using New Dialogs(DialogResult.Yes, Sub(f)
+                                                Field(Of ComboBox)(f, "cbZaehler").SelectedValue = other
+                                                Field(Of Button)(f, "cmdAdd").PerformClick()
+                                                Dim g = Field(Of DataGridView)(f, "dgZaehlerMehrfach")
+                                                listed.AddRange(g.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells("colZaehlerNR").Value)))
+                                                f.Close()
+                                            End Sub)
+            Field(Of Button)(editor, "cmdMehrfach").PerformClick()
+        End Using
+        Assert.Equal(other, CInt(Scalar("select zaehlerid from t_em_zaehler_subzaehler_mehrfach where zaehlerrefid = " & referenz)))
+        Assert.Equal({CStr(Scalar("select zaehler_nr from t_em_zaehler where zaehler_id = " & other))}, listed)
+        Close(meters)
+    End Sub
+
+    <Fact>
+    Public Sub Z10_EnergyMeasuresOfTheBuilding()
+        Dim ebb = NewEbbOnProperty(NewTyp())
+        Dim meters = OpenMeters(ebb)
+        Dim name = Unique("Fenstertausch")
+        Dim shown = -1
+        Using New Dialogs(DialogResult.Yes, Sub(f)
+                                                Field(Of TextBox)(f, "tbMassnahme").Text = name
+                                                Field(Of Button)(f, "cmdAddMassnahme").PerformClick()
+                                                shown = Field(Of DataGridView)(f, "dgMassnahmen").Rows.Count
+                                                Field(Of Button)(f, "Button1").PerformClick()
+                                            End Sub)
+            Field(Of Button)(meters, "cmdMassnahmen").PerformClick()
+        End Using
+        Assert.Equal(name, Scalar("select massnahme from t_em_massnahmen_liegenschaft where ebbid = " & ebb))
+        Assert.Equal(1, shown)
+        Close(meters)
+    End Sub
+
+End Class
