@@ -231,7 +231,7 @@ FROM T_EM_EBB left join T_EM_EBBTYP  on T_EM_EBB.TYP_ID=T_EM_EBBTYP.TYP_ID left 
                     LoadDG()
                 ElseIf dgEbbPool.Columns(e.ColumnIndex).Name = "colDokumente" Then
                     Dim dr As DataRowView = tmprow.DataBoundItem
-                    Dim liegids() As String = CStr(dr("liegids")).ToString.Split(",")
+                    Dim liegids() As String = dr("liegids").ToString.Split(",")
                     If liegids.Length = 2 Then
                         Dim liegid As String = liegids(0)
                         Dim l As DRARALIOSecurityPolicy = DRARALIOSecurityProvider.GetInheritedSecPolicyProjectDependend("Energiemanagement", liegid)

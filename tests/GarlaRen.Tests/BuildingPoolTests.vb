@@ -371,4 +371,117 @@ Public Class BuildingPoolTests
         Assert.Equal("0732 555", rows(0)("telefon"))
     End Sub
 
+    <Fact>
+    Public Sub EditBuilding_AddressFromTheOnlyLinkedPropertyIsReadOnly()
+        Dim typ = NewTyp()
+        Dim linked = NewEbbOnProperty(typ)
+        Dim liegid = CStr(Scalar("select liegid from t_em_ebb where ebb_id = " & linked))
+        Dim shared1 = NewEbbOnProperty(typ, NewLiegenschaft())
+        Dim shared2 = NewEbbOnProperty(typ, CStr(Scalar("select liegid from t_em_ebb where ebb_id = " & shared1)))
+        Dim states As New Dictionary(Of Integer, String)
+        Dim pool = OpenPool()
+        Dim grid = Field(Of DataGridView)(OpenView(Of ucEbbPool)(pool, NodeOf(Of EbbTypNode)(pool, typ)), "dgEbbPool")
+        For Each ebb In {linked, shared2}
+            Dim id = ebb
+            Using New Dialogs(DialogResult.OK, Sub(f)
+                                                   Dim tb = Field(Of TextBox)(f, "tbStrasse")
+                                                   states(id) = tb.ReadOnly & " " & tb.Text
+                                                   Field(Of Button)(f, "cmdClose").PerformClick()
+                                               End Sub)
+                ClickCell(grid, "colEdit", RowOf(grid, "colEbbId", id))
+            End Using
+        Next
+        Close(pool)
+        Assert.Equal("True Hauptstraße 5", states(linked))
+        Assert.Equal("False ", states(shared2))
+    End Sub
+
+    <Fact>
+    Public Sub Readers_CannotChangeThePool()
+        Dim typ = NewTyp()
+        Dim ebb = NewEbbOnProperty(typ)
+        Dim pool = OpenPool(allowWrite:=False)
+        Dim cms = Field(Of ContextMenuStrip)(pool, "cms")
+        Invoke(Tree(pool), "OnNodeMouseClick", New TreeNodeMouseClickEventArgs(NodeOf(Of EbbTypNode)(pool, typ), MouseButtons.Right, 1, 0, 0))
+        Assert.False(cms.Visible)
+        Assert.False(Tree(pool).AllowDrop)
+        Assert.False(Field(Of ToolStripButton)(Nav(pool), "tsbReport").Visible)
+        Dim grid = Field(Of DataGridView)(OpenView(Of ucEbbPool)(pool, NodeOf(Of EbbTypNode)(pool, typ)), "dgEbbPool")
+        Assert.False(grid.Columns.Contains("colAusblenden"))
+        Dim buttons As New List(Of Boolean)
+        Using New Dialogs(DialogResult.OK, Sub(f)
+                                               Field(Of TextBox)(f, "tbTelefon").Text = "1"
+                                               buttons.Add(Field(Of Button)(f, "cmdSave").Enabled)
+                                               buttons.Add(Field(Of Button)(f, "cmdAbschliessen").Enabled)
+                                               Field(Of Button)(f, "cmdClose").PerformClick()
+                                           End Sub)
+            ClickCell(grid, "colEdit", RowOf(grid, "colEbbId", ebb))
+        End Using
+        Assert.Equal({False, False}, buttons)
+        Close(pool)
+
+        Dim writer120 = OpenPool(groupLevel:=120)
+        Dim grid120 = Field(Of DataGridView)(OpenView(Of ucEbbPool)(writer120, NodeOf(Of EbbTypNode)(writer120, typ)), "dgEbbPool")
+        Assert.False(grid120.Columns("colAusblenden").Visible)
+        Assert.False(Field(Of ToolStripButton)(Nav(writer120), "tsbReport").Visible)
+        Close(writer120)
+    End Sub
+
+    <Fact>
+    Public Sub Documents_NeedExactlyOneProperty()
+        Dim typ = NewTyp()
+        Dim ebb = NewEbb(typ)
+        Dim pool = OpenPool()
+        Dim grid = Field(Of DataGridView)(OpenView(Of ucEbbPool)(pool, NodeOf(Of EbbTypNode)(pool, typ)), "dgEbbPool")
+        Using d As New Dialogs(DialogResult.OK)
+            ClickCell(grid, "colDokumente", RowOf(grid, "colEbbId", ebb))
+            Assert.Equal({"Es ist noch keine Liegenschaft zugeordnet, oder es sind mehrere Liegenschaften zugeordnet(Stammdatenverwaltung)"}, d.Messages)
+            Assert.Empty(d.Forms)
+        End Using
+        Close(pool)
+    End Sub
+
+    <Fact>
+    Public Sub Search_ExactNameBeforePartOfAName()
+        Dim typ = NewTyp()
+        Dim exact = NewEbbOnProperty(typ)
+        Dim name = CStr(Scalar("select bezeichnung from t_em_ebb where ebb_id = " & exact))
+        Dim longer = NewEbbOnProperty(typ)
+        Execute("update t_em_ebb set bezeichnung = @p0 where ebb_id = @p1", name & " Nord", longer)
+        Dim pool = OpenPool()
+        Dim search = Field(Of TextBox)(pool, "tbSearch")
+        search.Text = name.ToUpper()
+        Invoke(search, "OnKeyDown", New KeyEventArgs(Keys.Enter))
+        Assert.Equal(Drawing.Color.LightGreen, NodeOf(Of EbbNode)(pool, exact).BackColor)
+        Assert.NotEqual(Drawing.Color.LightGreen, NodeOf(Of EbbNode)(pool, longer).BackColor)
+        search.Text = name.Substring(4, 6)
+        Invoke(search, "OnKeyDown", New KeyEventArgs(Keys.Enter))
+        Assert.Equal(Drawing.Color.LightGreen, NodeOf(Of EbbNode)(pool, longer).BackColor)
+        Close(pool)
+    End Sub
+
+    <Fact>
+    Public Sub ReferenceQuantity_NeedsAmountAboveZeroAndDate()
+        Dim typ = NewTyp()
+        Dim ebb = NewEbbOnProperty(typ)
+        Dim pool = OpenPool()
+        Dim grid = Field(Of DataGridView)(OpenView(Of ucEbbPool)(pool, NodeOf(Of EbbTypNode)(pool, typ)), "dgEbbPool")
+        Dim errors As New List(Of String)
+        Using New Dialogs(DialogResult.OK, Sub(f)
+                                               If Not TypeOf f Is FBezugsgroessen Then Return
+                                               Dim provider = Field(Of ErrorProvider)(f, "Error1")
+                                               Field(Of ComboBox)(f, "cbBezug").SelectedValue = 6
+                                               Field(Of TextBox)(f, "tbMenge").Text = "0"
+                                               Field(Of Button)(f, "cmdAdd").PerformClick()
+                                               errors.Add(provider.GetError(Field(Of TextBox)(f, "tbMenge")))
+                                               errors.Add(provider.GetError(Field(Of DateTimePicker)(f, "dtp1")))
+                                               Field(Of Button)(f, "cmdExit").PerformClick()
+                                           End Sub)
+            ClickCell(grid, "colCnt", RowOf(grid, "colEbbId", ebb))
+        End Using
+        Assert.Equal({"Menge muss ausgefüllt werden und größer 0 sein", "Datum muss ausgefüllt werden!"}, errors)
+        Assert.Equal(0, CInt(Scalar("select count(*) from t_em_zuw_bezgr_ebb where ebb_id = " & ebb)))
+        Close(pool)
+    End Sub
+
 End Class

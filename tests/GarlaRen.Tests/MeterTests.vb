@@ -245,4 +245,106 @@ Public Class MeterTests
         Close(meters)
     End Sub
 
+    ' The rules the meter jobs rest on.
+
+    <Fact>
+    Public Sub MeterList_ShowsLastConsumptionDate()
+        Dim ebb = NewEbbOnProperty(NewTyp())
+        Dim z = NewZaehler(ebb, 20)
+        Execute("update t_em_zaehler set datum_lverbrauch = '202103150000' where zaehler_id = @p0", z)
+        Dim meters = OpenMeters(ebb)
+        Dim row = Grid(meters).Rows(RowOf(Grid(meters), "colZaehlerID", z))
+        Assert.Equal("15.03.2021", row.Cells("colDatum").Value)
+        Close(meters)
+    End Sub
+
+    <Fact>
+    Public Sub MeterList_ReadersAndLevel500AddNoMeters()
+        Dim ebb = NewEbbOnProperty(NewTyp())
+        Dim z = NewZaehler(ebb)
+        Dim reader = OpenMeters(ebb, allowWrite:=False)
+        Assert.False(Field(Of Button)(reader, "cmdAdd").Enabled)
+        Assert.False(Grid(reader).Columns.Contains("colGenerateVerbrauch"))
+        Using d As New Dialogs(DialogResult.Yes)
+            ClickCell(Grid(reader), "colDelete", RowOf(Grid(reader), "colZaehlerID", z))
+            Assert.Empty(d.Messages)
+        End Using
+        Assert.Equal(1, CInt(Scalar("select count(*) from t_em_zaehler where zaehler_id = " & z)))
+        Close(reader)
+
+        Dim level500 = OpenMeters(ebb, groupLevel:=500)
+        Assert.False(Field(Of Button)(level500, "cmdAdd").Enabled)
+        Assert.False(Field(Of TextBox)(level500, "TextBox1").Enabled)
+        Assert.False(Field(Of ComboBox)(level500, "cbGruppe").Enabled)
+        Assert.True(Grid(level500).Columns.Contains("colGenerateVerbrauch"))
+        Close(level500)
+    End Sub
+
+    <Fact>
+    Public Sub EditMeter_NoChoiceIsStoredEmptyAndReadersCannotSave()
+        Dim ebb = NewEbbOnProperty(NewTyp())
+        Dim z = NewZaehler(ebb, 10, NewTarifMitZaehlerstand(10))
+        Dim meters = OpenMeters(ebb)
+        ClickCell(Grid(meters), "colEdit", RowOf(Grid(meters), "colZaehlerID", z))
+        Dim editor = All(Of FZaehlerEdit)(meters).Single()
+        Field(Of ComboBox)(editor, "cbTarif").SelectedValue = -1
+        Field(Of ComboBox)(editor, "cbVersorger").SelectedValue = -1
+        Field(Of Button)(editor, "cmdSave").PerformClick()
+        Dim row = Query("select tarif_id, versorger_id, subzaehler_id from t_em_zaehler where zaehler_id = " & z).Rows(0)
+        Assert.True(IsDBNull(row("tarif_id")) AndAlso IsDBNull(row("versorger_id")))
+        Assert.Equal(0, CInt(row("subzaehler_id")))
+        Close(meters)
+
+        Dim reader = OpenMeters(ebb, allowWrite:=False)
+        ClickCell(Grid(reader), "colEdit", RowOf(Grid(reader), "colZaehlerID", z))
+        Assert.False(Field(Of Button)(All(Of FZaehlerEdit)(reader).Single(), "cmdSave").Enabled)
+        Close(reader)
+    End Sub
+
+    <Fact>
+    Public Sub JumpToPlant_NeedsAnAssignment()
+        Dim ebb = NewEbbOnProperty(NewTyp())
+        Dim without = NewZaehler(ebb)
+        Dim unknown = NewZaehler(ebb)
+        Execute("update t_em_zaehler set pidx_uid = @p0 where zaehler_id = @p1", Unique("UID"), unknown)
+        Dim meters = OpenMeters(ebb)
+        Using d As New Dialogs(DialogResult.OK)
+            ClickCell(Grid(meters), "colGoToDox", RowOf(Grid(meters), "colZaehlerID", without))
+            ClickCell(Grid(meters), "colGoToPlan", RowOf(Grid(meters), "colZaehlerID", unknown))
+            Assert.Equal({"Es wurde keine Zuweisung hinterlegt!", "Es konnte keine Zuweisung gefunden werden!"}, d.Messages)
+        End Using
+        Close(meters)
+    End Sub
+
+    <Fact>
+    Public Sub InitialReadings_CloseRefusedUntilSavedAndSavedAgainAsUpdate()
+        Dim ebb = NewEbbOnProperty(NewTyp())
+        Dim z = NewZaehler(ebb, 10, NewTarifMitZaehlerstand(10))
+        Dim artikel = CInt(Scalar("select artikel_id from q_zd_artikel where zaehler_id = " & z))
+        Execute("insert into t_em_zaehler_stand (zaehler_id, artikel_id, menge, datum) values (@p0, @p1, 10, '20200101')", z, artikel)
+        Dim meters = OpenMeters(ebb)
+        ClickCell(Grid(meters), "lnkSpalte", RowOf(Grid(meters), "colZaehlerID", z))
+        Dim erst = All(Of FZaehlerErst)(meters).Single()
+        Dim readings = Field(Of DataGridView)(erst, "dgErstzaehler")
+        Assert.Equal(10.0, CDbl(readings.Rows(0).Cells("colZstand").Value))
+        readings.CurrentCell = readings.Rows(0).Cells("colZstand")
+        readings.BeginEdit(True)
+        readings.EditingControl.Text = "77"
+        readings.EndEdit()
+        Using d As New Dialogs(DialogResult.OK)
+            Field(Of Button)(erst, "cmdExit").PerformClick()
+            Assert.Equal({"Daten wurden noch nicht gespeichert."}, d.Messages)
+        End Using
+        Assert.Same(erst, All(Of FZaehlerErst)(meters).SingleOrDefault())
+        Dim save = Field(Of Button)(erst, "cmdSave")
+        save.Focus()
+        save.PerformClick()
+        Field(Of Button)(erst, "cmdExit").PerformClick()
+        Assert.Empty(All(Of FZaehlerErst)(meters))
+        Dim stand = Query("select menge from t_em_zaehler_stand where zaehler_id = " & z).Rows
+        Assert.Equal(1, stand.Count)
+        Assert.Equal(77.0, CDbl(stand(0)("menge")))
+        Close(meters)
+    End Sub
+
 End Class

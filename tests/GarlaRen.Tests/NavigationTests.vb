@@ -101,4 +101,18 @@ Public Class NavigationTests
         grid.EndEdit()
     End Sub
 
+    <Fact>
+    Public Sub NavPanel_KeepsButtonsForTheLastFiveViews()
+        Dim typ = NewTyp()
+        Dim ebbs = Enumerable.Range(1, 6).Select(Function(i) NewEbbOnProperty(typ)).ToList()
+        Dim pool = OpenPool()
+        For Each ebb In ebbs
+            OpenView(Of ucZaehler)(pool, NodeOf(Of EbbNode)(pool, ebb))
+        Next
+        Dim toolbar = Field(Of ToolStrip)(Nav(pool), "toolNav")
+        Assert.Equal(12, toolbar.Items.Count)
+        Assert.Equal(6, Field(Of Panel)(Nav(pool), "panControls").Controls.Count)
+        Close(pool)
+    End Sub
+
 End Class
