@@ -233,6 +233,8 @@ Public Class FAddEbbPool
     ''' Laden der Daten in das Formular
     ''' </summary>
     Private Sub LoadDaten()
+        ' Until a new building is saved, EbbId holds its type id: there is no building to load.
+        If m_status = StatusEbbPool.neu Then Return
         Try
             ' liegid and objid fall back to the rkv values when the area has none. For objid, an
             ' empty string also falls back. The left joins keep the area loadable without a type

@@ -1,5 +1,5 @@
 ' Stand-in for the host's security provider: the current user and his rights, as the start program
-' (stubs/Start) sets them from its settings. Every key gets the same rights.
+' (stubs/Start) sets them from its settings. Every key gets the same rights; a project (a property) may get others.
 Namespace TORTERIO
 
     Public Class DRARALIOUser
@@ -26,7 +26,12 @@ Namespace TORTERIO
             Return New DRARALIOSecurityPolicy With {.AllowRead = Rights.AllowRead, .AllowWrite = Rights.AllowWrite, .GroupLevel = Rights.GroupLevel}
         End Function
 
+        ''' <summary>Rights the user has on a project (a property's liegid) other than his own Rights.</summary>
+        Public Shared ReadOnly ProjectRights As New Dictionary(Of String, DRARALIOSecurityPolicy)
+
         Public Shared Function GetInheritedSecPolicyProjectDependend(key As String, project As String) As DRARALIOSecurityPolicy
+            Dim p As DRARALIOSecurityPolicy = Nothing
+            If project IsNot Nothing AndAlso ProjectRights.TryGetValue(project, p) Then Return New DRARALIOSecurityPolicy With {.AllowRead = p.AllowRead, .AllowWrite = p.AllowWrite, .GroupLevel = p.GroupLevel}
             Return GetInheritedSecPolicy(key)
         End Function
     End Class

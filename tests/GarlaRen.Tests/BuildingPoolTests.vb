@@ -41,23 +41,31 @@ Public Class BuildingPoolTests
     End Sub
 
     <Fact>
-    Public Sub P1_AboveLevel100OnlyBuildingsOnAProperty()
+    Public Sub P1_AboveLevel100OnlyBuildingsOnReadableProperties()
         Dim typ = NewTyp()
-        Dim onProperty = NewEbbOnProperty(typ)
+        Dim readable = NewEbbOnProperty(typ)
         Dim without = NewEbb(typ)
-        Dim emptyTyp = NewTyp()
-        NewEbb(emptyTyp)
+        Dim deniedLieg = NewLiegenschaft()
+        Dim denied = NewEbbOnProperty(typ, deniedLieg)
+        Dim deniedTyp = NewTyp()
+        NewEbbOnProperty(deniedTyp, deniedLieg)
+        TORTERIO.DRARALIOSecurityProvider.ProjectRights(deniedLieg) = New TORTERIO.DRARALIOSecurityPolicy With {.AllowRead = False, .GroupLevel = 120}
+        Try
+            Dim pool = OpenPool(groupLevel:=120)
+            Assert.False(Find(Of Button)(pool.FindForm(), "cmdPoolUC").Visible)
+            Assert.NotNull(NodeOf(Of EbbNode)(pool, readable))
+            Assert.Null(NodeOf(Of EbbNode)(pool, without))
+            Assert.Null(NodeOf(Of EbbNode)(pool, denied))
+            Assert.Null(NodeOf(Of EbbTypNode)(pool, deniedTyp))
 
-        Dim pool = OpenPool(groupLevel:=120)
-        Assert.False(Find(Of Button)(pool.FindForm(), "cmdPoolUC").Visible)
-        Assert.NotNull(NodeOf(Of EbbNode)(pool, onProperty))
-        Assert.Null(NodeOf(Of EbbNode)(pool, without))
-        Assert.Null(NodeOf(Of EbbTypNode)(pool, emptyTyp))
-
-        Dim grid = Field(Of DataGridView)(OpenView(Of ucEbbPool)(pool, NodeOf(Of EbbTypNode)(pool, typ)), "dgEbbPool")
-        Assert.True(RowOf(grid, "colEbbId", onProperty) >= 0)
-        Assert.Equal(-1, RowOf(grid, "colEbbId", without))
-        Close(pool)
+            Dim grid = Field(Of DataGridView)(OpenView(Of ucEbbPool)(pool, NodeOf(Of EbbTypNode)(pool, typ)), "dgEbbPool")
+            Assert.True(RowOf(grid, "colEbbId", readable) >= 0)
+            Assert.Equal(-1, RowOf(grid, "colEbbId", without))
+            Assert.Equal(-1, RowOf(grid, "colEbbId", denied))
+            Close(pool)
+        Finally
+            TORTERIO.DRARALIOSecurityProvider.ProjectRights.Remove(deniedLieg)
+        End Try
     End Sub
 
     <Fact>
@@ -337,21 +345,29 @@ Public Class BuildingPoolTests
     End Function
 
     <Fact>
-    Public Sub AddBuilding_NeedsPropertyObjectAndName()
+    Public Sub AddBuilding_NeedsPropertyObjectAndNameAndKeepsTheInput()
         Dim typ = NewTyp()
         Dim liegid = NewLiegenschaft()
+        ' A building whose id is the new type's id, which the dialog must not load.
+        While CInt(Scalar("select coalesce(max(ebb_id), 0) from t_em_ebb")) < typ
+            NewEbb()
+        End While
+        If CInt(Scalar("select count(*) from t_em_ebb where ebb_id = " & typ)) = 0 Then Insert("t_em_ebb", "ebb_id", "ebb_id", typ, "typ_id", 2, "bezeichnung", Unique("EBB"))
+        Dim kept = ""
         Dim d = AddBuilding(typ, Sub(f)
                                      Dim save = Field(Of Button)(f, "cmdSave")
                                      save.PerformClick()
                                      Field(Of ComboBox)(f, "cbLiegID").SelectedValue = liegid
                                      Field(Of ComboBox)(f, "cbObjekt").SelectedValue = "Bitte wählen"
                                      save.PerformClick()
+                                     kept = Field(Of TextBox)(f, "tbWirtschaftskoerper").Text
                                      Field(Of ComboBox)(f, "cbObjekt").SelectedValue = "001"
                                      Field(Of TextBox)(f, "tbWirtschaftskoerper").Text = ""
                                      save.PerformClick()
                                      Field(Of Button)(f, "cmdClose").PerformClick()
                                  End Sub)
         Assert.Equal({"Bitte wählen Sie eine Liegenschaft aus!", "Bitte wählen Sie ein Objekt aus.", "Bitte geben Sie einen Wirtschaftskörper an. "}, d.Messages)
+        Assert.Equal(Scalar("select wirtschaftskoerper from t_liegenschaft where liegid = '" & liegid & "'"), kept)
         Assert.Equal(0, CInt(Scalar("select count(*) from t_em_ebb where typ_id = " & typ)))
     End Sub
 

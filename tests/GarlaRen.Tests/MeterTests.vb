@@ -347,4 +347,32 @@ Public Class MeterTests
         Close(meters)
     End Sub
 
+    <Fact>
+    Public Sub MeterAssignments_DeletedAfterConfirmation()
+        Dim ebb = NewEbbOnProperty(NewTyp())
+        Dim z = NewZaehler(ebb)
+        Dim other = NewZaehler(ebb)
+        Execute("update t_em_zaehler set issummenzaehler = true where zaehler_id = @p0", z)
+        Insert("t_em_zaehler_aufsummierung", "autoid", "zaehler_id", z, "zaehler_idsum", other)
+        Insert("t_em_zaehler_subzaehler_mehrfach", "autoid", "zaehlerrefid", z, "zaehlerid", other)
+        Dim meters = OpenMeters(ebb)
+        ClickCell(Grid(meters), "colEdit", RowOf(Grid(meters), "colZaehlerID", z))
+        Dim editor = All(Of FZaehlerEdit)(meters).Single()
+        For Each button In {"cmdAufsummierung", "cmdMehrfach"}
+            Using d As New Dialogs(DialogResult.Yes, Sub(f)
+                                                         Dim g = All(Of DataGridView)(f).Single()
+                                                         f.BeginInvoke(New MethodInvoker(Sub()
+                                                                                             ClickCell(g, "colDelete", 0)
+                                                                                             f.Close()
+                                                                                         End Sub))
+                                                     End Sub)
+                Field(Of Button)(editor, button).PerformClick()
+                Assert.Equal({"Wollen Sie die Zählerzuweisung wirklich löschen?"}, d.Messages)
+            End Using
+        Next
+        Assert.Equal(0, CInt(Scalar("select count(*) from t_em_zaehler_aufsummierung where zaehler_id = " & z)))
+        Assert.Equal(0, CInt(Scalar("select count(*) from t_em_zaehler_subzaehler_mehrfach where zaehlerrefid = " & z)))
+        Close(meters)
+    End Sub
+
 End Class
