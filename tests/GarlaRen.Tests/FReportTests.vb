@@ -1,0 +1,143 @@
+Imports GarlaRen
+Imports Excel = Microsoft.Office.Interop.Excel
+
+' The report window's own reports (J5, J10, J23, J26–J31), run from the pool's report window.
+Public Class FReportTests
+
+    <Fact>
+    Public Sub J5_Emission()
+        Dim carrier = Unique("Träger")
+        Dim ent = Insert("t_em_energie", "ent_id", "name", carrier, "kurzbez", "TR", "einheit", "kWh", "en_art", "W")
+        Insert("t_em_emission", "id", "em_id", 5, "ent_id", ent, "jahr", 2020, "faktor", 0.2)
+        Dim ebb = NewEbb()
+        Consumption(NewMeter(ebb, ent), ebb, 2020, 25000, 5000)
+        Dim sheet = Run({ebb}, "cmdEmission", "Export erfolgreich.")
+        Dim row = FindCell(sheet, carrier).Row
+        Dim col = FindCell(sheet, "2020").Col
+        Assert.Equal(5.0, CDbl(Cell(sheet, row, col)))
+        Assert.Equal(1, FindCell(sheet, "Gesamt:").Col)
+    End Sub
+
+    <Fact>
+    Public Sub J10_SchnelleUebersicht()
+        Dim ebb = NewEbb()
+        Dim z = NewMeter(ebb, 10)
+        Consumption(z, ebb, 2020, 700, 140)
+        Dim nr = CStr(Scalar("select zaehler_nr from t_em_zaehler where zaehler_id = " & z))
+        Dim rows As DataTable = Nothing
+        Run({}, "cmdZaehlerbericht", Nothing, 2020, read:=Sub(r)
+                                                               Dim viewer = OpenForm(Of TORTERIO.BLL.DRARALIO.FReports)()
+                                                               rows = DirectCast(All(Of DataGridView)(viewer).Single().DataSource, DataTable)
+                                                           End Sub)
+        Dim found = rows.Select("zaehler_nr = '" & nr & "'").Single()
+        Assert.Equal(700.0, CDbl(found("verbrauch")))
+    End Sub
+
+    <Fact>
+    Public Sub J27_Zaehlerabfrage()
+        Dim ebb = NewEbb()
+        Dim nr = CStr(Scalar("select zaehler_nr from t_em_zaehler where zaehler_id = " & NewZaehler(ebb)))
+        Dim shown As String = Nothing
+        Run({}, "cmdZaehler", Nothing, prepare:=Sub(r) Field(Of TextBox)(r, "tbZaehler").Text = nr,
+            read:=Sub(r) shown = Field(Of Label)(r, "lbZaehler").Text)
+        Assert.StartsWith(ebb & " Verwaltung" & Chr(10) & "Landesstellen" & Chr(10), shown)
+    End Sub
+
+    <Fact>
+    Public Sub J28_EbbAbfrage()
+        Dim name = Unique("EBB")
+        Dim ebb = NewEbb(name:=name)
+        Dim shown As String = Nothing
+        Run({}, "cmdEBBID", Nothing, prepare:=Sub(r) Field(Of TextBox)(r, "tbEBBID").Text = CStr(ebb),
+            read:=Sub(r) shown = Field(Of Label)(r, "lbEbbID").Text)
+        Assert.Equal("Landesstellen" & Chr(10) & name, shown)
+    End Sub
+
+    <Fact>
+    Public Sub J29_DoppelteBezugsgroessen()
+        Dim ebb = NewEbb()
+        Insert("t_em_zuw_bezgr_ebb", "id", "bezgr_id", 1, "ebb_id", ebb, "menge", 800.0, "datumvon", "201901010000")
+        Insert("t_em_zuw_bezgr_ebb", "id", "bezgr_id", 1, "ebb_id", ebb, "menge", 850.0, "datumvon", "201901010000")
+        Dim sheet = Run({}, "cmdBezugsgroessen", Nothing)
+        Dim row = FindCell(sheet, CStr(ebb), 1).Row
+        Assert.Equal(1650.0, CDbl(Cell(sheet, row, 4)) + CDbl(Cell(sheet, row, 5)))
+        Assert.Equal("201901010000", Cell(sheet, row, 6))
+    End Sub
+
+    <Fact>
+    Public Sub J26_Ueberpruefungsreport()
+        Dim ebb = NewEbb()
+        Dim z = NewMeter(ebb, 10)
+        Execute("update t_em_zaehler set datum_ende = '', datum_lverbrauch = '20201231' where zaehler_id = @p0", z)
+        Consumption(z, ebb, 2020, 100, 20)
+        Dim sheet = Run({ebb}, "cmdUeberpruefungsreport", "Erfolgreich", 2020, 2021)
+        Assert.Equal("Vorhanden J/N", Cell(sheet, 1, 2))
+        Assert.Equal(2020, CInt(Cell(sheet, 2, 1)))
+        Assert.Equal("Ja", Cell(sheet, 2, 2))
+        Assert.Equal(2021, CInt(Cell(sheet, 3, 1)))
+        Assert.Equal("Nein", Cell(sheet, 3, 2))
+        Assert.Equal(CStr(z), CStr(Cell(sheet, 3, 11)))
+    End Sub
+
+    <Fact>
+    Public Sub J23_ReportEbb()
+        Dim ebb = NewEbb()
+        Dim lieg = CStr(900000 + ebb Mod 100000)
+        Execute("insert into t_liegenschaft (liegid, wirtschaftskoerper, strasse, hausnr, plz, ort) values (@p0, 'Amtshaus', 'Hauptplatz', '1', '4020', 'Linz')", lieg)
+        Insert("t_em_ebb_rkv", "id", "ebb_id", ebb, "lieg_id", lieg, "obj_id", "1")
+        Execute("update t_em_ebb set adrhg = 'Linz-Stadt-60 (bis 2017 Linz)', liegid = @p0, objid = '1', strasse = 'Hauptplatz 1', plz = '4020', ort = 'Linz' where ebb_id = @p1", lieg, ebb)
+        Dim z = NewMeter(ebb, 1, gruppe:=1)
+        Dim tarif = NewTarif(1)
+        Consumption(z, ebb, 2020, 50000, 4000, tarif)
+        Consumption(z, ebb, 2021, 52000, 4200, tarif)
+        Dim sheet = Run({ebb}, "cmdReportEBB", "Erfolgreich", 2020, 2021)
+        Dim book = Excel.Application.Last.Workbooks(1)
+        Assert.Equal("Grunddaten", sheet.Name)
+        Assert.Equal(lieg, CStr(Cell(sheet, 2, 1)))
+        Assert.Equal(ebb, CInt(Cell(sheet, 2, 5)))
+        Assert.Equal(2020, CInt(Cell(sheet, 2, 8)))
+        Assert.Equal(50000.0, CDbl(Cell(sheet, 2, 15)))
+        Assert.Equal(2021, CInt(Cell(sheet, 3, 8)))
+        Dim summen As Excel.Worksheet = book.Worksheets(2)
+        Assert.Equal(4000.0, CDbl(Cell(summen, 2, 2)))
+        Dim gebaeude As Excel.Worksheet = book.Worksheets("Gebäudeübersicht")
+        Assert.Equal(Scalar("select bezeichnung from t_em_ebb where ebb_id = " & ebb) & " (" & ebb & ")", Cell(gebaeude, 20, 1))
+        Assert.Equal("2021", CStr(Cell(gebaeude, 42, 3)))
+        Assert.Equal("Fernwärme", Cell(gebaeude, 63, 1))
+        Assert.Equal(2021, CInt(Cell(book.Worksheets(4), 37, 1)))
+    End Sub
+
+    <Fact>
+    Public Sub J30_JahresvergleichExterneDatenfreigabe()
+        Dim ebb = NewEbb()
+        Dim z = NewMeter(ebb, 1, gruppe:=1)
+        Execute("update t_em_zaehler set datum_beginn = '20150301' where zaehler_id = @p0", z)
+        Insert("t_em_energie_externe_eingabe", "autoid", "zaehler_id", z, "jahr", 2020, "ablesedatum", "15.12.2020", "zaehlerstand", 1234.0)
+        Insert("t_em_energie_externe_eingabe", "autoid", "zaehler_id", z, "jahr", 2020, "ablesedatum", "01.06.2020", "zaehlerstand", 600.0)
+        Insert("t_em_energie_externe_eingabe", "autoid", "zaehler_id", z, "jahr", 2019, "ablesedatum", "14.12.2019", "zaehlerstand", 1000.0)
+        Dim book = RunExport({ebb}, "cmdJahresvergleich", 2020, 0, "Jahresvergleich", DialogResult.No)
+        Dim sheet = book.Workbook.Worksheets(1)
+        Assert.Equal("EBB ID", sheet.Cells(1, 4).Text)
+        Assert.Equal(ebb, CInt(sheet.Cells(2, 4).Value))
+        Assert.Equal("01.03.2015", sheet.Cells(2, 19).Text)
+        Assert.Equal(1234.0, CDbl(sheet.Cells(2, 24).Value))
+        Assert.Equal(1000.0, CDbl(sheet.Cells(2, 27).Value))
+        Assert.Null(sheet.Cells(3, 4).Value)
+    End Sub
+
+    <Fact>
+    Public Sub J31_JahresvergleichDataQuality()
+        Dim lieg = CStr(800000 + NewEbb() Mod 100000)
+        Dim ebb = NewEbb()
+        Execute("update t_em_ebb set liegid = @p0 where ebb_id = @p1", lieg, ebb)
+        Execute("insert into t_liegenschaft (liegid, wirtschaftskoerper) values (@p0, 'Schule')", lieg)
+        Execute("insert into t_items_area (rkv_id) values (@p0)", lieg & "-001-001")
+        NewMeter(ebb, 10)
+        Dim book = RunExport({}, "cmdJahresvergleichDataQuality", 2020, 0, "Jahresvergleich", DialogResult.No)
+        Dim sheet = book.Workbook.Worksheets(1)
+        Dim rows = Enumerable.Range(2, sheet.Dimension.End.Row - 1).Where(Function(r) CInt(sheet.Cells(r, 4).Value) = ebb).ToList()
+        Assert.Single(rows)
+        Assert.Equal(lieg, sheet.Cells(rows(0), 3).Text)
+    End Sub
+
+End Class
