@@ -140,4 +140,98 @@ Public Class FReportTests
         Assert.Equal(lieg, sheet.Cells(rows(0), 3).Text)
     End Sub
 
+    ' The rules the report window's own reports rest on.
+
+    <Fact>
+    Public Sub J23_ChecksTheYearsAndTheSelection()
+        Dim ebbs = {NewEbb(), NewEbb()}
+        Dim gruppe = Unique("Gruppe")
+        Dim typ = NewTyp(gruppe, gruppe)
+        NewEbb(typ) : NewEbb(NewTyp(Unique("Untertyp"), gruppe))
+        Assert.Null(Run({ebbs(0)}, "cmdReportEBB", "Startjahr muss kleinergleich dem Endjahr sein.", 2021, 2020))
+        Assert.Null(Run({}, "cmdReportEBB", "Bitte wählen Sie eine EBB-Bereich aus.", 2020, 2021))
+        Assert.Null(Run(ebbs, "cmdReportEBB", "Bitte nur einen EBB-auswählen", 2020, 2021))
+        Assert.Null(Run({}, "cmdReportEBB", "Bitte nur einen EBB-auswählen", 2020, 2021, typs:={typ}))
+        Dim templates = TORTERIO.PlugInLib.PlugInManager.AppDataPath
+        TORTERIO.PlugInLib.PlugInManager.AppDataPath = IO.Path.GetTempPath()
+        Try
+            Assert.Null(Run({ebbs(0)}, "cmdReportEBB", "Keine Vorlage vorhanden!", 2020, 2021))
+        Finally
+            TORTERIO.PlugInLib.PlugInManager.AppDataPath = templates
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub J23_TickedTypeWithOneBuildingComesBeforeTickedBuildings()
+        Dim typ = NewTyp(Unique("Typ"), "Verwaltung")
+        Dim ebb = NewEbb(typ)
+        Execute("update t_em_ebb set adrhg = 'Linz-Stadt-60 (bis 2017 Linz)', liegid = '0' where ebb_id = @p0", ebb)
+        Consumption(NewMeter(ebb, 10), ebb, 2021, 3000, 600, NewTarif(10))
+        Dim sheet = Run({NewEbb(), NewEbb()}, "cmdReportEBB", "Erfolgreich", 2021, 2021, typs:={typ})
+        Assert.Equal(ebb, CInt(Cell(sheet, 2, 5)))
+        Assert.Null(Cell(sheet, 3, 5))
+    End Sub
+
+    <Fact>
+    Public Sub J26_ChecksTheYearsAndTakesTheTickedTypes()
+        Dim typ = NewTyp(Unique("Typ"), "Verwaltung")
+        Dim ebb = NewEbb(typ)
+        Dim z = NewMeter(ebb, 10)
+        Execute("update t_em_zaehler set datum_ende = '', datum_lverbrauch = '20201231' where zaehler_id = @p0", z)
+        Assert.Null(Run({ebb}, "cmdUeberpruefungsreport", "Startjahr muss kleinergleich dem Endjahr sein.", 2021, 2020))
+        Dim sheet = Run({NewEbb()}, "cmdUeberpruefungsreport", "Erfolgreich", 2021, 2021, typs:={typ})
+        Assert.Equal(z, CInt(Cell(sheet, 2, 11)))
+        Assert.Equal("Nein", Cell(sheet, 2, 2))
+        Assert.Null(Cell(sheet, 3, 1))
+    End Sub
+
+    <Fact>
+    Public Sub J27_J28_UnknownNumbersAreSaid()
+        Dim shown As New List(Of String)
+        Run({}, "cmdZaehler", Nothing, prepare:=Sub(r) Field(Of TextBox)(r, "tbZaehler").Text = Unique("kein"),
+            read:=Sub(r) shown.Add(Field(Of Label)(r, "lbZaehler").Text))
+        Run({}, "cmdEBBID", Nothing, prepare:=Sub(r) Field(Of TextBox)(r, "tbEBBID").Text = "-7",
+            read:=Sub(r) shown.Add(Field(Of Label)(r, "lbEbbID").Text))
+        Run({}, "cmdEBBID", Nothing, prepare:=Sub(r) Field(Of TextBox)(r, "tbEBBID").Text = "x1",
+            read:=Sub(r) shown.Add(Field(Of Label)(r, "lbEbbID").Text))
+        Assert.Equal({"kein Zähler mit dieser Nr. Vorhanden", "Kein EBB-Bereich mit dieser ID gefunden", ""}, shown)
+    End Sub
+
+    <Fact>
+    Public Sub J30_NeedsTickedBuildings()
+        Assert.Null(Run({}, "cmdJahresvergleich", "Bitte EBBs selektieren.", 2020))
+    End Sub
+
+    <Fact>
+    Public Sub J5_GroupSumsTheCarriersOfEachShortName()
+        Dim gid = Insert("t_em_energie_gruppe_def", "id", "name", Unique("Gruppe"), "kbez", "WÄ,EL", "lbez", "Wärme,Elektrisch")
+        Dim ebb = NewEbb()
+        For Each item In {("WÄ", 20000.0), ("WÄ", 10000.0), ("EL", 5000.0)}
+            Dim ent = Insert("t_em_energie", "ent_id", "name", Unique("Träger"), "kurzbez", item.Item1, "einheit", "kWh", "en_art", "W")
+            Insert("t_em_energie_gruppe", "id", "gid", gid, "ent_id", ent, "kbez", item.Item1)
+            Consumption(NewMeter(ebb, ent), ebb, 1996, item.Item2, 0)
+            Insert("t_em_emission", "id", "em_id", 5, "ent_id", ent, "jahr", 1996, "faktor", 0.5)
+        Next
+        Dim sheet = Run({}, "cmdEmission", "Export erfolgreich.", prepare:=Sub(r) Field(Of ComboBox)(r, "cbgruppe").SelectedValue = gid)
+        Dim col = FindCell(sheet, "1996").Col
+        Assert.Equal(15.0, CDbl(Cell(sheet, FindCell(sheet, "WÄ", 1).Row, col)))
+        Assert.Equal(2.5, CDbl(Cell(sheet, FindCell(sheet, "EL", 1).Row, col)))
+        Assert.Equal(17.5, CDbl(Cell(sheet, FindCell(sheet, "Gesamt:", 1).Row, col)))
+    End Sub
+
+    <Fact>
+    Public Sub ZusatzlicheFunktionen_Open()
+        Dim ebb = NewEbb()
+        Dim alt = NewMeter(ebb, 10)
+        Dim neu = NewMeter(ebb, 10)
+        Execute("update t_em_zaehler set nachfolgezaehler = @p0 where zaehler_id = @p1", neu, alt)
+        Run({}, "cmdNachfolgezaehler", "Zählersortierung erfolgreich")
+        Dim sortierung = Function(z As Integer) CInt(Scalar("select sortierung from t_em_zaehler where zaehler_id = " & z))
+        Assert.Equal(sortierung(neu) + 1, sortierung(alt))
+        Dim name = CStr(Scalar("select bezeichnung from t_em_ebb where ebb_id = " & ebb))
+        Run({}, "cmdAbgleich", "Wollen Sie einen Abgleich durchführen?" & vbNewLine & "Wenn es zu einem EBB nur eine RKV-ID gibt werden die DAten vom Wirtschaftskörper übernommen",
+            answer:=DialogResult.No)
+        Assert.Equal(name, Scalar("select bezeichnung from t_em_ebb where ebb_id = " & ebb))
+    End Sub
+
 End Class

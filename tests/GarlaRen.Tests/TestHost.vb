@@ -127,7 +127,8 @@ Public Class Dialogs
             If f.GetType().Name = "MessageBoxForm" Then
                 Messages.Add(Convert.ToString(f.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f)))
                 Dim buttons = DirectCast(f.GetType().GetField("buttons", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f), Button())
-                Dim b = buttons.FirstOrDefault(Function(x) x IsNot Nothing AndAlso x.DialogResult = m_answer)
+                ' Mono's message box buttons carry no DialogResult: they are told apart by their text.
+                Dim b = buttons.FirstOrDefault(Function(x) x IsNot Nothing AndAlso (x.DialogResult = m_answer OrElse x.Text.Replace("&", "") = m_answer.ToString()))
                 If b Is Nothing Then b = buttons.First(Function(x) x IsNot Nothing)
                 b.PerformClick()
             Else
