@@ -234,4 +234,21 @@ Public Class FReportTests
         Assert.Equal(name, Scalar("select bezeichnung from t_em_ebb where ebb_id = " & ebb))
     End Sub
 
+    <Fact>
+    Public Sub J23_WeatherDependentHalfYearIsCorrectedByDegreeDays()
+        Dim ort = Unique("Ort")
+        Execute("insert into t_em_hgt_orte (adrhg, bezirk, monatswerte) values (@p0, @p0, 'JA')", ort)
+        Insert("t_em_hgt", "id", "adrhg", ort, "jahr", 2021, "hgt", 3500.0, "jan", 600.0, "feb", 500.0, "mar", 400.0, "apr", 250.0, "mai", 100.0,
+               "jun", 50.0, "jul", 0.0, "aug", 0.0, "sep", 100.0, "okt", 300.0, "nov", 500.0, "dez", 700.0)
+        Dim ebb = NewEbb()
+        Execute("update t_em_ebb set adrhg = @p0, liegid = '0' where ebb_id = @p1", ort, ebb)
+        Dim z = NewMeter(ebb, 1, gruppe:=1)
+        Execute("update t_em_zaehler set wetterabhaengig = true where zaehler_id = @p0", z)
+        Insert("t_em_verbrauch", "vb_id", "zaehler_id", z, "ebb_id", ebb, "versorger_id", 2, "tarif_id", NewTarif(1), "jahr", 2021,
+               "zeit_von", "20210101", "zeit_bis", "20210630", "gmeh", 19000.0, "gmko", 1900.0, "gmkonetto", 1500.0)
+        Dim sheet = Run({ebb}, "cmdReportEBB", "Erfolgreich", 2021, 2021)
+        Assert.Equal(35000.0, CDbl(Cell(sheet, 2, FindCell(sheet, "Korrekturmenge Jahr").Col)), 2)
+        Assert.Equal(3500.0 / 1900.0, CDbl(Cell(sheet, 2, FindCell(sheet, "Korrekturfaktor").Col)), 4)
+    End Sub
+
 End Class

@@ -213,6 +213,15 @@ Public Class StandardReportTests
         Assert.DoesNotContain(name, listed)
     End Sub
 
+    <Fact>
+    Public Sub NothingTickedMeansEveryBuilding()
+        Dim ebb = NewEbb()
+        Dim rse = Unique("RSE")
+        Execute("update t_em_zaehler set rse = @p0 where zaehler_id = @p1", rse, NewMeter(ebb, 10))
+        Dim sheet = Run({}, "cmdRSEBericht", "Bericht erfolgreich.")
+        Assert.Equal(5, FindCell(sheet, rse, 5).Col)
+    End Sub
+
 End Class
 
 ''' <summary>What the report tests share: data, the click on a report button, the workbook it leaves.</summary>
