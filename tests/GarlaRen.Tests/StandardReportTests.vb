@@ -127,7 +127,9 @@ Public Class StandardReportTests
         Dim vb = Consumption(z, ebb, 2020, 1000, 240)
         Insert("t_em_verbrauch_detail", "id", "vb_id", vb, "posnr", 1, "ebb_id", ebb, "artikel_id", 1, "zaehler_id", z, "versorger_id", 2,
                "zeit_von", "20200101", "zeit_bis", "20201231", "menge", 1000.0, "preis", 0.2, "mefaktor", 1.0)
-        Dim book = RunExport({ebb}, "cmdVerrechnungsreports", 2020, 2020)
+        Dim progress As String = Nothing
+        Dim book = RunExport({ebb}, "cmdVerrechnungsreports", 2020, 2020, read:=Sub(r) progress = Field(Of TextBox)(OpenForm(Of FProgress)(), "tbAusgabe").Text)
+        Assert.Equal("Beginn des Berichts", progress)
         Dim sheet = book.Workbook.Worksheets("Verrechnungsdaten")
         Assert.Equal("EBB-ID", sheet.Cells(1, 1).Text)
         Assert.Equal(CStr(ebb), sheet.Cells(2, 1).Text)
@@ -294,9 +296,10 @@ Public Module ReportSteps
 
     ''' <summary>As Run, for a report that writes its workbook through the host's Excel export: the file it wrote.</summary>
     Public Function RunExport(ebbs As Integer(), button As String, startjahr As Integer, endjahr As Integer,
-                              Optional config As String = "ExcelExport", Optional answer As DialogResult = DialogResult.OK) As OfficeOpenXml.ExcelPackage
+                              Optional config As String = "ExcelExport", Optional answer As DialogResult = DialogResult.OK,
+                              Optional read As Action(Of FReport) = Nothing) As OfficeOpenXml.ExcelPackage
         Dim since = Date.Now.AddSeconds(-1)
-        Run(ebbs, button, Nothing, startjahr, endjahr, answer:=answer)
+        Run(ebbs, button, Nothing, startjahr, endjahr, answer:=answer, read:=read)
         Dim written = New IO.DirectoryInfo(IO.Path.GetTempPath()).GetFiles(config & "_*.xlsx").
             Where(Function(f) f.LastWriteTime >= since).OrderBy(Function(f) f.LastWriteTime).Last()
         Return New OfficeOpenXml.ExcelPackage(written)
