@@ -35,22 +35,23 @@ Public Class FReportTests
 
     <Fact>
     Public Sub J27_Zaehlerabfrage()
-        Dim ebb = NewEbb()
+        Dim gruppe = Unique("Gruppe"), typ = Unique("Typ")
+        Dim ebb = NewEbb(NewTyp(typ, gruppe))
         Dim nr = CStr(Scalar("select zaehler_nr from t_em_zaehler where zaehler_id = " & NewZaehler(ebb)))
         Dim shown As String = Nothing
         Run({}, "cmdZaehler", Nothing, prepare:=Sub(r) Field(Of TextBox)(r, "tbZaehler").Text = nr,
             read:=Sub(r) shown = Field(Of Label)(r, "lbZaehler").Text)
-        Assert.StartsWith(ebb & " Verwaltung" & Chr(10) & "Landesstellen" & Chr(10), shown)
+        Assert.StartsWith(ebb & " " & gruppe & Chr(10) & typ & Chr(10), shown)
     End Sub
 
     <Fact>
     Public Sub J28_EbbAbfrage()
-        Dim name = Unique("EBB")
-        Dim ebb = NewEbb(name:=name)
+        Dim name = Unique("EBB"), typ = Unique("Typ")
+        Dim ebb = NewEbb(NewTyp(typ, "Verwaltung"), name)
         Dim shown As String = Nothing
         Run({}, "cmdEBBID", Nothing, prepare:=Sub(r) Field(Of TextBox)(r, "tbEBBID").Text = CStr(ebb),
             read:=Sub(r) shown = Field(Of Label)(r, "lbEbbID").Text)
-        Assert.Equal("Landesstellen" & Chr(10) & name, shown)
+        Assert.Equal(typ & Chr(10) & name, shown)
     End Sub
 
     <Fact>
@@ -103,7 +104,7 @@ Public Class FReportTests
         Dim gebaeude As Excel.Worksheet = book.Worksheets("Gebäudeübersicht")
         Assert.Equal(Scalar("select bezeichnung from t_em_ebb where ebb_id = " & ebb) & " (" & ebb & ")", Cell(gebaeude, 20, 1))
         Assert.Equal("2021", CStr(Cell(gebaeude, 42, 3)))
-        Assert.Equal("Fernwärme", Cell(gebaeude, 63, 1))
+        Assert.Equal(Scalar("select name from t_em_energie where ent_id = 1"), Cell(gebaeude, 63, 1))
         Assert.Equal(2021, CInt(Cell(book.Worksheets(4), 37, 1)))
     End Sub
 

@@ -42,10 +42,10 @@ Public Class StandardReportTests
         Dim nr = CStr(Scalar("select zaehler_nr from t_em_zaehler where zaehler_id = " & z))
         Dim sheet = Run({ebb}, "cmdReportZaehlpunkte", "Bericht erfolgreich.")
         Dim row = FindCell(sheet, nr).Row
-        Assert.Equal("Landesstellen", Cell(sheet, row, 1))
+        Assert.Equal(Scalar("select typbezeichnung from t_em_ebbtyp where typ_id = 3"), Cell(sheet, row, 1))
         Assert.Equal("AT0001", Cell(sheet, row, 8))
-        Assert.Equal("Standardversorger", Cell(sheet, row, 9))
-        Assert.Equal("Strom", Cell(sheet, row, 12))
+        Assert.Equal(Scalar("select name from t_em_versorger where versorger_id = 2"), Cell(sheet, row, 9))
+        Assert.Equal(Scalar("select name from t_em_energie where ent_id = 10"), Cell(sheet, row, 12))
     End Sub
 
     <Fact>
