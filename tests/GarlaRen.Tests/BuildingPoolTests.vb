@@ -5,8 +5,8 @@ Public Class BuildingPoolTests
 
     <Fact>
     Public Sub P1_BrowseTypesAndBuildings()
-        Dim typ = NewTyp()
-        Dim subTyp = NewTyp(CStr(Scalar("select typbezeichnung from t_em_ebbtyp where typ_id = " & typ)))
+        Dim typ = NewEbbTyp()
+        Dim subTyp = NewEbbTyp(CStr(Scalar("select typbezeichnung from t_em_ebbtyp where typ_id = " & typ)))
         Dim ebb = NewEbbOnProperty(subTyp)
         Dim hidden = NewEbbOnProperty(subTyp)
         Execute("update t_em_ebb set ausblenden = true where ebb_id = @p0", hidden)
@@ -29,7 +29,7 @@ Public Class BuildingPoolTests
 
     <Fact>
     Public Sub P1_PoolInItsOwnWindow()
-        Dim ebb = NewEbbOnProperty(NewTyp())
+        Dim ebb = NewEbbOnProperty(NewEbbTyp())
         Dim main = Plugin.Open()
         Find(Of Button)(main, "cmdPool").PerformClick()
         Application.DoEvents()
@@ -42,12 +42,12 @@ Public Class BuildingPoolTests
 
     <Fact>
     Public Sub P1_AboveLevel100OnlyBuildingsOnReadableProperties()
-        Dim typ = NewTyp()
+        Dim typ = NewEbbTyp()
         Dim readable = NewEbbOnProperty(typ)
         Dim without = NewEbb(typ)
         Dim deniedLieg = NewLiegenschaft()
         Dim denied = NewEbbOnProperty(typ, deniedLieg)
-        Dim deniedTyp = NewTyp()
+        Dim deniedTyp = NewEbbTyp()
         NewEbbOnProperty(deniedTyp, deniedLieg)
         TORTERIO.DRARALIOSecurityProvider.ProjectRights(deniedLieg) = New TORTERIO.DRARALIOSecurityPolicy With {.AllowRead = False, .GroupLevel = 120}
         Try
@@ -70,7 +70,7 @@ Public Class BuildingPoolTests
 
     <Fact>
     Public Sub P2_SearchMarksTheBuilding()
-        Dim typ = NewTyp()
+        Dim typ = NewEbbTyp()
         Dim ebb = NewEbbOnProperty(typ)
         Dim name = CStr(Scalar("select bezeichnung from t_em_ebb where ebb_id = " & ebb))
         Dim pool = OpenPool()
@@ -88,7 +88,7 @@ Public Class BuildingPoolTests
 
     <Fact>
     Public Sub P3_AddBuildingWithPersonAndHeatingDays()
-        Dim typ = NewTyp()
+        Dim typ = NewEbbTyp()
         Dim liegid = NewLiegenschaft()
         Dim pnr = "7" & liegid
         Execute("insert into t_fms_person (pnr, dvernr, ident, vorname, name) values (@p0, 1, @p1, 'Eva', 'Muster')", pnr, Unique("Muster Eva"))
@@ -139,7 +139,7 @@ Public Class BuildingPoolTests
 
     <Fact>
     Public Sub P4_EditBuildingAndSeeItInTheList()
-        Dim typ = NewTyp()
+        Dim typ = NewEbbTyp()
         Dim ebb = NewEbb(typ)
         Execute("update t_em_ebb set liegid = @p0, objid = '001' where ebb_id = @p1", NewLiegenschaft(), ebb)
         Dim pool = OpenPool()
@@ -160,7 +160,7 @@ Public Class BuildingPoolTests
 
     <Fact>
     Public Sub P5_DeleteBuildingInTheTree()
-        Dim typ = NewTyp()
+        Dim typ = NewEbbTyp()
         Dim ebb = NewEbbOnProperty(typ)
         Dim pool = OpenPool()
         Invoke(Tree(pool), "OnNodeMouseClick", New TreeNodeMouseClickEventArgs(NodeOf(Of EbbNode)(pool, ebb), MouseButtons.Right, 1, 0, 0))
@@ -176,7 +176,7 @@ Public Class BuildingPoolTests
 
     <Fact>
     Public Sub P5_DeleteBuildingInTheList()
-        Dim typ = NewTyp()
+        Dim typ = NewEbbTyp()
         Dim ebb = NewEbbOnProperty(typ)
         Dim pool = OpenPool()
         Dim grid = Field(Of DataGridView)(OpenView(Of ucEbbPool)(pool, NodeOf(Of EbbTypNode)(pool, typ)), "dgEbbPool")
@@ -191,8 +191,8 @@ Public Class BuildingPoolTests
 
     <Fact>
     Public Sub P6_MoveBuildingAndTypeByDragAndDrop()
-        Dim source = NewTyp()
-        Dim target = NewTyp()
+        Dim source = NewEbbTyp()
+        Dim target = NewEbbTyp()
         Dim ebb = NewEbbOnProperty(source)
         Dim pool = OpenPool()
         Using New Dialogs(DialogResult.Yes)
@@ -221,7 +221,7 @@ Public Class BuildingPoolTests
 
     <Fact>
     Public Sub P7_TypeListAndJumpToTheTree()
-        Dim typ = NewTyp()
+        Dim typ = NewEbbTyp()
         Dim ebb = NewEbbOnProperty(typ)
         NewZaehler(ebb)
         Dim pool = OpenPool()
@@ -243,7 +243,7 @@ Public Class BuildingPoolTests
 
     <Fact>
     Public Sub P8_HideAndUnhideBuilding()
-        Dim typ = NewTyp()
+        Dim typ = NewEbbTyp()
         Dim ebb = NewEbbOnProperty(typ)
         Dim pool = OpenPool()
         Dim grid = Field(Of DataGridView)(OpenView(Of ucEbbPool)(pool, NodeOf(Of EbbTypNode)(pool, typ)), "dgEbbPool")
@@ -260,7 +260,7 @@ Public Class BuildingPoolTests
 
     <Fact>
     Public Sub P9_BuildingDocuments()
-        Dim typ = NewTyp()
+        Dim typ = NewEbbTyp()
         Dim liegid = NewLiegenschaft()
         Dim ebb = NewEbbOnProperty(typ, liegid)
         Dim file = IO.Path.GetTempFileName()
@@ -281,7 +281,7 @@ Public Class BuildingPoolTests
 
     <Fact>
     Public Sub P10_AddReferenceQuantities()
-        Dim typ = NewTyp()
+        Dim typ = NewEbbTyp()
         Dim ebb = NewEbbOnProperty(typ)
         Dim pool = OpenPool()
         Dim grid = Field(Of DataGridView)(OpenView(Of ucEbbPool)(pool, NodeOf(Of EbbTypNode)(pool, typ)), "dgEbbPool")
@@ -312,7 +312,7 @@ Public Class BuildingPoolTests
 
     <Fact>
     Public Sub P11_QrLabelsOfTheMeters()
-        Dim typ = NewTyp()
+        Dim typ = NewEbbTyp()
         Dim ebb = NewEbbOnProperty(typ)
         Dim z1 = NewZaehler(ebb)
         Dim z2 = NewZaehler(ebb)
@@ -346,7 +346,7 @@ Public Class BuildingPoolTests
 
     <Fact>
     Public Sub AddBuilding_NeedsPropertyObjectAndNameAndKeepsTheInput()
-        Dim typ = NewTyp()
+        Dim typ = NewEbbTyp()
         Dim liegid = NewLiegenschaft()
         ' A building whose id is the new type's id, which the dialog must not load.
         While CInt(Scalar("select coalesce(max(ebb_id), 0) from t_em_ebb")) < typ
@@ -373,7 +373,7 @@ Public Class BuildingPoolTests
 
     <Fact>
     Public Sub AddBuilding_SavingAgainUpdatesTheNewBuilding()
-        Dim typ = NewTyp()
+        Dim typ = NewEbbTyp()
         Dim liegid = NewLiegenschaft()
         AddBuilding(typ, Sub(f)
                              Field(Of ComboBox)(f, "cbLiegID").SelectedValue = liegid
@@ -389,7 +389,7 @@ Public Class BuildingPoolTests
 
     <Fact>
     Public Sub EditBuilding_AddressFromTheOnlyLinkedPropertyIsReadOnly()
-        Dim typ = NewTyp()
+        Dim typ = NewEbbTyp()
         Dim linked = NewEbbOnProperty(typ)
         Dim liegid = CStr(Scalar("select liegid from t_em_ebb where ebb_id = " & linked))
         Dim shared1 = NewEbbOnProperty(typ, NewLiegenschaft())
@@ -414,7 +414,7 @@ Public Class BuildingPoolTests
 
     <Fact>
     Public Sub Readers_CannotChangeThePool()
-        Dim typ = NewTyp()
+        Dim typ = NewEbbTyp()
         Dim ebb = NewEbbOnProperty(typ)
         Dim pool = OpenPool(allowWrite:=False)
         Dim cms = Field(Of ContextMenuStrip)(pool, "cms")
@@ -445,7 +445,7 @@ Public Class BuildingPoolTests
 
     <Fact>
     Public Sub Documents_NeedExactlyOneProperty()
-        Dim typ = NewTyp()
+        Dim typ = NewEbbTyp()
         Dim ebb = NewEbb(typ)
         Dim pool = OpenPool()
         Dim grid = Field(Of DataGridView)(OpenView(Of ucEbbPool)(pool, NodeOf(Of EbbTypNode)(pool, typ)), "dgEbbPool")
@@ -459,7 +459,7 @@ Public Class BuildingPoolTests
 
     <Fact>
     Public Sub Search_ExactNameBeforePartOfAName()
-        Dim typ = NewTyp()
+        Dim typ = NewEbbTyp()
         Dim exact = NewEbbOnProperty(typ)
         Dim name = CStr(Scalar("select bezeichnung from t_em_ebb where ebb_id = " & exact))
         Dim longer = NewEbbOnProperty(typ)
@@ -478,7 +478,7 @@ Public Class BuildingPoolTests
 
     <Fact>
     Public Sub ReferenceQuantity_NeedsAmountAboveZeroAndDate()
-        Dim typ = NewTyp()
+        Dim typ = NewEbbTyp()
         Dim ebb = NewEbbOnProperty(typ)
         Dim pool = OpenPool()
         Dim grid = Field(Of DataGridView)(OpenView(Of ucEbbPool)(pool, NodeOf(Of EbbTypNode)(pool, typ)), "dgEbbPool")

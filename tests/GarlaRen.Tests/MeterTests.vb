@@ -27,7 +27,7 @@ Public Class MeterTests
 
     <Fact>
     Public Sub Z1_ListMetersWithInactiveToggleAndFilter()
-        Dim ebb = NewEbbOnProperty(NewTyp())
+        Dim ebb = NewEbbOnProperty(NewEbbTyp())
         Dim active = NewZaehler(ebb)
         Dim inactive = NewZaehler(ebb)
         Execute("update t_em_zaehler set datum_ende = '201912310000' where zaehler_id = @p0", inactive)
@@ -52,7 +52,7 @@ Public Class MeterTests
 
     <Fact>
     Public Sub Z2_QuickAddMeter()
-        Dim ebb = NewEbbOnProperty(NewTyp())
+        Dim ebb = NewEbbOnProperty(NewEbbTyp())
         Dim meters = OpenMeters(ebb)
         Dim name = Unique("Hauptzähler")
         Field(Of TextBox)(meters, "TextBox1").Text = name
@@ -69,7 +69,7 @@ Public Class MeterTests
 
     <Fact>
     Public Sub Z3_EditMeter()
-        Dim ebb = NewEbbOnProperty(NewTyp())
+        Dim ebb = NewEbbOnProperty(NewEbbTyp())
         Dim z = NewZaehler(ebb)
         Dim tarif = Insert("t_em_tarif", "tarif_id", "gruppe", 10, "bezeichnung", Unique("Tarif"), "tarifabkuerz", Unique("T"))
         Dim meters = OpenMeters(ebb)
@@ -99,7 +99,7 @@ Public Class MeterTests
 
     <Fact>
     Public Sub Z4_DeleteMeter()
-        Dim ebb = NewEbbOnProperty(NewTyp())
+        Dim ebb = NewEbbOnProperty(NewEbbTyp())
         Dim z = NewZaehler(ebb)
         Dim meters = OpenMeters(ebb)
         Using d As New Dialogs(DialogResult.Yes)
@@ -113,7 +113,7 @@ Public Class MeterTests
 
     <Fact>
     Public Sub Z5_InitialReadings()
-        Dim ebb = NewEbbOnProperty(NewTyp())
+        Dim ebb = NewEbbOnProperty(NewEbbTyp())
         Dim z = NewZaehler(ebb, 10, NewTarifMitZaehlerstand(10))
         Dim meters = OpenMeters(ebb)
         Dim row = RowOf(Grid(meters), "colZaehlerID", z)
@@ -139,7 +139,7 @@ Public Class MeterTests
 
     <Fact>
     Public Sub Z6_MeterDocuments()
-        Dim ebb = NewEbbOnProperty(NewTyp())
+        Dim ebb = NewEbbOnProperty(NewEbbTyp())
         Dim z = NewZaehler(ebb)
         Dim file = IO.Path.GetTempFileName()
         Dim meters = OpenMeters(ebb)
@@ -158,7 +158,7 @@ Public Class MeterTests
 
     <Fact>
     Public Sub Z7_JumpToPlantAndDrawing()
-        Dim ebb = NewEbbOnProperty(NewTyp())
+        Dim ebb = NewEbbOnProperty(NewEbbTyp())
         Dim z = NewZaehler(ebb)
         Dim uid = Unique("UID")
         Dim hid = Unique("HID").Replace(" ", "")
@@ -178,7 +178,7 @@ Public Class MeterTests
 
     <Fact>
     Public Sub Z8_SumMeter()
-        Dim ebb = NewEbbOnProperty(NewTyp())
+        Dim ebb = NewEbbOnProperty(NewEbbTyp())
         Dim summe = NewZaehler(ebb)
         Dim teil = NewZaehler(ebb)
         Dim meters = OpenMeters(ebb)
@@ -205,9 +205,9 @@ Public Class MeterTests
 
     <Fact>
     Public Sub Z9_SeveralMetersPerReferenceMeter()
-        Dim ebb = NewEbbOnProperty(NewTyp())
+        Dim ebb = NewEbbOnProperty(NewEbbTyp())
         Dim referenz = NewZaehler(ebb)
-        Dim other = NewZaehler(NewEbbOnProperty(NewTyp()))
+        Dim other = NewZaehler(NewEbbOnProperty(NewEbbTyp()))
         Dim meters = OpenMeters(ebb)
         ClickCell(Grid(meters), "colEdit", RowOf(Grid(meters), "colZaehlerID", referenz))
         Dim editor = All(Of FZaehlerEdit)(meters).Single()
@@ -228,7 +228,7 @@ Public Class MeterTests
 
     <Fact>
     Public Sub Z10_EnergyMeasuresOfTheBuilding()
-        Dim ebb = NewEbbOnProperty(NewTyp())
+        Dim ebb = NewEbbOnProperty(NewEbbTyp())
         Dim meters = OpenMeters(ebb)
         Dim name = Unique("Fenstertausch")
         Dim shown = -1
@@ -249,7 +249,7 @@ Public Class MeterTests
 
     <Fact>
     Public Sub MeterList_ShowsLastConsumptionDate()
-        Dim ebb = NewEbbOnProperty(NewTyp())
+        Dim ebb = NewEbbOnProperty(NewEbbTyp())
         Dim z = NewZaehler(ebb, 20)
         Execute("update t_em_zaehler set datum_lverbrauch = '202103150000' where zaehler_id = @p0", z)
         Dim meters = OpenMeters(ebb)
@@ -260,7 +260,7 @@ Public Class MeterTests
 
     <Fact>
     Public Sub MeterList_ReadersAndLevel500AddNoMeters()
-        Dim ebb = NewEbbOnProperty(NewTyp())
+        Dim ebb = NewEbbOnProperty(NewEbbTyp())
         Dim z = NewZaehler(ebb)
         Dim reader = OpenMeters(ebb, allowWrite:=False)
         Assert.False(Field(Of Button)(reader, "cmdAdd").Enabled)
@@ -282,7 +282,7 @@ Public Class MeterTests
 
     <Fact>
     Public Sub EditMeter_NoChoiceIsStoredEmptyAndReadersCannotSave()
-        Dim ebb = NewEbbOnProperty(NewTyp())
+        Dim ebb = NewEbbOnProperty(NewEbbTyp())
         Dim z = NewZaehler(ebb, 10, NewTarifMitZaehlerstand(10))
         Dim meters = OpenMeters(ebb)
         ClickCell(Grid(meters), "colEdit", RowOf(Grid(meters), "colZaehlerID", z))
@@ -303,7 +303,7 @@ Public Class MeterTests
 
     <Fact>
     Public Sub JumpToPlant_NeedsAnAssignment()
-        Dim ebb = NewEbbOnProperty(NewTyp())
+        Dim ebb = NewEbbOnProperty(NewEbbTyp())
         Dim without = NewZaehler(ebb)
         Dim unknown = NewZaehler(ebb)
         Execute("update t_em_zaehler set pidx_uid = @p0 where zaehler_id = @p1", Unique("UID"), unknown)
@@ -318,7 +318,7 @@ Public Class MeterTests
 
     <Fact>
     Public Sub InitialReadings_CloseRefusedUntilSavedAndSavedAgainAsUpdate()
-        Dim ebb = NewEbbOnProperty(NewTyp())
+        Dim ebb = NewEbbOnProperty(NewEbbTyp())
         Dim z = NewZaehler(ebb, 10, NewTarifMitZaehlerstand(10))
         Dim artikel = CInt(Scalar("select artikel_id from q_zd_artikel where zaehler_id = " & z))
         Execute("insert into t_em_zaehler_stand (zaehler_id, artikel_id, menge, datum) values (@p0, @p1, 10, '20200101')", z, artikel)
@@ -349,7 +349,7 @@ Public Class MeterTests
 
     <Fact>
     Public Sub MeterAssignments_DeletedAfterConfirmation()
-        Dim ebb = NewEbbOnProperty(NewTyp())
+        Dim ebb = NewEbbOnProperty(NewEbbTyp())
         Dim z = NewZaehler(ebb)
         Dim other = NewZaehler(ebb)
         Execute("update t_em_zaehler set issummenzaehler = true where zaehler_id = @p0", z)

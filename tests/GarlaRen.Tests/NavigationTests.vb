@@ -5,7 +5,7 @@ Public Class NavigationTests
 
     <Fact>
     Public Sub N1_BackAndCloseAll()
-        Dim typ = NewTyp()
+        Dim typ = NewEbbTyp()
         Dim ebb = NewEbbOnProperty(typ)
         Dim pool = OpenPool()
         Dim list = OpenView(Of ucEbbPool)(pool, NodeOf(Of EbbTypNode)(pool, typ))
@@ -29,7 +29,7 @@ Public Class NavigationTests
 
     <Fact>
     Public Sub N2_ReloadTree()
-        Dim typ = NewTyp()
+        Dim typ = NewEbbTyp()
         Dim pool = OpenPool()
         Dim reload = Field(Of ToolStripButton)(Nav(pool), "ToolStripButtonReload")
         Dim ebb = NewEbbOnProperty(typ)
@@ -46,7 +46,7 @@ Public Class NavigationTests
 
     <Fact>
     Public Sub N3_SubViewInPlaceOfTheMeterList()
-        Dim ebb = NewEbbOnProperty(NewTyp())
+        Dim ebb = NewEbbOnProperty(NewEbbTyp())
         Dim z = NewZaehler(ebb)
         Dim pool = OpenPool()
         Dim meters = OpenView(Of ucZaehler)(pool, NodeOf(Of EbbNode)(pool, ebb))
@@ -64,7 +64,7 @@ Public Class NavigationTests
 
     <Fact>
     Public Sub N4_DateCellsEditedWithThePicker()
-        Dim typ = NewTyp()
+        Dim typ = NewEbbTyp()
         Dim ebb = NewEbbOnProperty(typ)
         Dim area = Insert("t_em_zuw_bezgr_ebb", "id", "bezgr_id", 1, "ebb_id", ebb, "menge", 250.0, "datumvon", "202001010000")
         Dim height = Insert("t_em_zuw_bezgr_ebb", "id", "bezgr_id", 6, "ebb_id", ebb, "menge", 3.0, "datumvon", "202001010000", "datumbis", "202012310000")
@@ -103,7 +103,7 @@ Public Class NavigationTests
 
     <Fact>
     Public Sub NavPanel_KeepsButtonsForTheLastFiveViews()
-        Dim typ = NewTyp()
+        Dim typ = NewEbbTyp()
         Dim ebbs = Enumerable.Range(1, 6).Select(Function(i) NewEbbOnProperty(typ)).ToList()
         Dim pool = OpenPool()
         For Each ebb In ebbs

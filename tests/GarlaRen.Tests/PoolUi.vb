@@ -65,7 +65,7 @@ Public Module PoolUi
     End Function
 
     ''' <summary>A building type below the group of that name.</summary>
-    Public Function NewTyp(Optional gruppe As String = "Verwaltung") As Integer
+    Public Function NewEbbTyp(Optional gruppe As String = "Verwaltung") As Integer
         Dim name = Unique("Typ")
         Return Insert("t_em_ebbtyp", "typ_id", "typbezeichnung", name, "typgruppe", If(gruppe, name))
     End Function
