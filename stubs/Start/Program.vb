@@ -2,7 +2,9 @@
 ' sets the current user, his rights and the plug-in manager's paths from its settings (environment
 ' variables, with defaults for this machine), loads GarlaRen.dll, creates the class marked
 ' <PlugInInfo> and shows it docked in a window.
+Imports System.Globalization
 Imports System.IO
+Imports System.Threading
 Imports System.Reflection
 Imports TORTERIO
 Imports TORTERIO.PlugInLib
@@ -22,6 +24,10 @@ Public Module Program
     ''' <summary>Sets up what the host hands a plug-in.</summary>
     Public Sub Configure()
         Dim here = AppDomain.CurrentDomain.BaseDirectory
+        ' The host runs in its users' regional settings (dates dd.MM.yyyy, decimal comma).
+        Dim culture As New CultureInfo(Setting("GARLAREN_CULTURE", "de-AT"))
+        CultureInfo.DefaultThreadCurrentCulture = culture
+        Thread.CurrentThread.CurrentCulture = culture
         Dim project As New XMLProject()
         project.DataSources.Add(New TORTERIOSqlServerDS(DataSourceName, Setting("GARLAREN_DB", DefaultConnection)))
         Dim ade = Setting("GARLAREN_ADE_DB", "")

@@ -123,7 +123,7 @@ Public Class MeterTests
         Dim readings = Field(Of DataGridView)(erst, "dgErstzaehler")
         readings.CurrentCell = readings.Rows(0).Cells("colZstand")
         readings.BeginEdit(True)
-        readings.EditingControl.Text = "1234.5"
+        readings.EditingControl.Text = "1234,5"
         readings.EndEdit()
         Dim save = Field(Of Button)(erst, "cmdSave")
         save.Focus()

@@ -68,8 +68,6 @@ Public Class NavigationTests
         Dim ebb = NewEbbOnProperty(typ)
         Dim area = Insert("t_em_zuw_bezgr_ebb", "id", "bezgr_id", 1, "ebb_id", ebb, "menge", 250.0, "datumvon", "202001010000")
         Dim height = Insert("t_em_zuw_bezgr_ebb", "id", "bezgr_id", 6, "ebb_id", ebb, "menge", 3.0, "datumvon", "202001010000", "datumbis", "202012310000")
-        Dim culture = Threading.Thread.CurrentThread.CurrentCulture
-        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-AT")
         Dim pool = OpenPool()
         Dim cell As DataGridViewCell = Nothing
         Try
@@ -85,7 +83,6 @@ Public Class NavigationTests
                 ClickCell(list, "colCnt", RowOf(list, "colEbbId", ebb))
             End Using
         Finally
-            Threading.Thread.CurrentThread.CurrentCulture = culture
             Close(pool)
         End Try
         Assert.IsType(Of CalendarCell)(cell)
