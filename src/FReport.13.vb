@@ -358,7 +358,7 @@ Partial Public Class FReport
                             tGesamtGeb.Clear()
                             tGesamtGebWert.Clear()
                             tHgtIstJahr.Clear()
-                            eSheetRange = eApplikation.Worksheets(VerbrauchsZeile.Item("jahr"))
+                            eSheetRange = eApplikation.Worksheets(VerbrauchsZeile.Item("jahr").ToString)
                             eSheetRange.Select()
                             tZeileAnfangErgebisTyp = tNumberOfColumns + 1
                             tSpalteAnfangErgebisTyp = tNumberOfColumnsAfterType
@@ -368,7 +368,7 @@ Partial Public Class FReport
                         End If
 
                         tSumEBB = VerbrauchsZeile.Item("jahr").ToString
-                        eSheetRange = eApplikation.Worksheets(VerbrauchsZeile.Item("jahr"))
+                        eSheetRange = eApplikation.Worksheets(VerbrauchsZeile.Item("jahr").ToString)
                         eSheetRange.Select()
 
                         WriteToZwischenablage("Zeile 5054 " & VerbrauchsZeile.Item("typgruppe").ToString & " / " & VerbrauchsZeile.Item("en_art").ToString & " / " & tKeyEnergieArt & " / " & VerbrauchsZeile.Item("witterung").ToString & " / " & tWitterung.ToString)

@@ -34,6 +34,8 @@ Namespace TORTERIO.XMLStructure
             s = Top(s)
             ' CASE … THEN '' ELSE round(…): SQL Server turns the '' into the number 0.
             s = Regex.Replace(s, "\bTHEN\s+" & Token & "(\s+ELSE\s+round\s*\()", Function(m) If(kept(CInt(m.Groups(1).Value)) = "''", "THEN 0" & m.Groups(2).Value, m.Value), Opt)
+            ' wetterabhaengig='' (a bit column compared with an empty value): SQL Server turns the '' into 0.
+            s = Regex.Replace(s, "(\bwetterabhaengig\s*=\s*)" & Token, Function(m) If(kept(CInt(m.Groups(2).Value)) = "''", m.Groups(1).Value & "false", m.Value), Opt)
             ' AS Wirtschaftseinheit: the alias keeps its case, as on SQL Server (report headers), where the
             ' statement names it nowhere else.
             Dim names = Regex.Replace(s, """[^""]*""", "")
