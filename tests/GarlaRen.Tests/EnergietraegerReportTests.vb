@@ -305,6 +305,11 @@ Public Class TraegerPool
         p.Ebb = p.AddEbb(p.Typ, 1000)
         p.EbbName = Convert.ToString(Scalar("select bezeichnung from t_em_ebb where ebb_id = " & p.Ebb))
         p.Zaehler = CInt(Scalar("select zaehler_id from t_em_zaehler where ebb_id = " & p.Ebb))
+        ' J13–J15 read every metered carrier's unit from the tariff of one of its meters and stop where there is none:
+        ' carriers whose meters (other tests' rows) have no tariff get a meter with the pool's tariff in a building of its own.
+        Execute("insert into t_em_zaehler (ebb_id, energietraeger, tarif_id, versorger_id, zaehl_ja, zaehl_me_ja) " &
+                "select @p0, e.ent_id, @p1, 2, 'J', 'J' from t_em_energie e where exists (select 1 from t_em_zaehler z where z.energietraeger = e.ent_id) " &
+                "and not exists (select 1 from t_em_zaehler z join t_em_tarif t on t.tarif_id = z.tarif_id where z.energietraeger = e.ent_id)", NewEbb(), p.Tarif)
         Return p
     End Function
 
