@@ -206,14 +206,14 @@ FROM T_EM_EBB left join T_EM_EBBTYP  on T_EM_EBB.TYP_ID=T_EM_EBBTYP.TYP_ID left 
                     f.FormBorderStyle = Windows.Forms.FormBorderStyle.FixedDialog
                     f.StartPosition = FormStartPosition.CenterParent
                     f.ShowDialog()
-                    If Not f.DialogResult = Windows.Forms.DialogResult.OK Then Return
+                    If Not f.DialogResult = Windows.Forms.DialogResult.Yes Then Return
                     LoadDG()
                 ElseIf dgEbbPool.Columns(e.ColumnIndex).Name = "colCnt" Then
                     Dim f2 As New FBezugsgroessen(m_datasource, id)
                     f2.Icon = System.Drawing.Icon.FromHandle(My.Resources.PlugInIcon.GetHicon)
                     f2.FormBorderStyle = Windows.Forms.FormBorderStyle.FixedDialog
                     f2.StartPosition = FormStartPosition.CenterParent
-                    f2.Show()
+                    f2.ShowDialog()
                     If Not f2.DialogResult = Windows.Forms.DialogResult.OK Then Return
                     LoadDG()
                 ElseIf dgEbbPool.Columns(e.ColumnIndex).Name = "colAusblenden" Then
@@ -231,7 +231,7 @@ FROM T_EM_EBB left join T_EM_EBBTYP  on T_EM_EBB.TYP_ID=T_EM_EBBTYP.TYP_ID left 
                     LoadDG()
                 ElseIf dgEbbPool.Columns(e.ColumnIndex).Name = "colDokumente" Then
                     Dim dr As DataRowView = tmprow.DataBoundItem
-                    Dim liegids() As String = CStr(dr("liegids")).ToString.Split(",")
+                    Dim liegids() As String = dr("liegids").ToString.Split(",")
                     If liegids.Length = 2 Then
                         Dim liegid As String = liegids(0)
                         Dim l As DRARALIOSecurityPolicy = DRARALIOSecurityProvider.GetInheritedSecPolicyProjectDependend("Energiemanagement", liegid)

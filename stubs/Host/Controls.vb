@@ -7,8 +7,8 @@ Namespace TORTERIO
 
     ''' <summary>
     ''' The host's grid is a .NET DataGridView: it finds columns by name whatever their case, shows an
-    ''' Icon set into an image cell as its bitmap and deletes a removed bound row from its data. Mono's
-    ''' grid does none of these, so this one does them.
+    ''' Icon set into an image cell as its bitmap, deletes a removed bound row from its data and commits
+    ''' the edited row when it is left. Mono's grid does none of these, so this one does them.
     ''' </summary>
     Public Class TORTERIO_DataGridView
         Inherits DataGridView
@@ -46,10 +46,17 @@ Namespace TORTERIO
             End Set
         End Property
 
+        ' An icon given to an image column shows as its picture, as WinForms on .NET does (Mono throws while painting).
         Protected Overrides Sub OnCellFormatting(e As DataGridViewCellFormattingEventArgs)
             MyBase.OnCellFormatting(e)
-            Dim column = TryCast(MyBase.Columns(e.ColumnIndex), DataGridViewImageColumn)
-            If column IsNot Nothing AndAlso Not column.ValuesAreIcons AndAlso TypeOf e.Value Is Icon Then e.Value = DirectCast(e.Value, Icon).ToBitmap()
+            Dim col = TryCast(If(e.ColumnIndex >= 0, Columns(e.ColumnIndex), Nothing), DataGridViewImageColumn)
+            If col IsNot Nothing AndAlso Not col.ValuesAreIcons AndAlso TypeOf e.Value Is Icon Then e.Value = DirectCast(e.Value, Icon).ToBitmap()
+        End Sub
+
+        ' Leaving the grid commits the edited row to its data source, as WinForms on .NET does (Mono keeps the row in edit).
+        Protected Overrides Sub OnValidating(e As System.ComponentModel.CancelEventArgs)
+            MyBase.OnValidating(e)
+            If Not e.Cancel AndAlso DataSource IsNot Nothing AndAlso BindingContext IsNot Nothing Then BindingContext(DataSource, DataMember).EndCurrentEdit()
         End Sub
 
         Public Class RowCollection
