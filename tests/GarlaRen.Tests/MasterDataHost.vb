@@ -35,22 +35,6 @@ Public Module MasterData
         Return Field(Of DataGridView)(view, If(TypeOf view Is ucStammdaten, "dgStamm", "dgArtikel"))
     End Function
 
-    ''' <summary>The index of the first row whose cell in that column shows the value.</summary>
-    Public Function RowOf(g As DataGridView, column As String, value As Object) As Integer
-        For Each r As DataGridViewRow In g.Rows
-            If Convert.ToString(r.Cells(column).Value) = Convert.ToString(value) Then Return r.Index
-        Next
-        Return -1
-    End Function
-
-    ''' <summary>A click on a cell's content (icon, link), as the grid raises it.</summary>
-    Public Sub ClickCell(g As DataGridView, row As Integer, column As String)
-        g.CurrentCell = g.Rows(row).Cells(column)
-        Invoke(g, "OnCellClick", New DataGridViewCellEventArgs(g.Columns(column).Index, row))
-        Invoke(g, "OnCellContentClick", New DataGridViewCellEventArgs(g.Columns(column).Index, row))
-        Application.DoEvents()
-    End Sub
-
     ''' <summary>Types a value into a cell and leaves the row, as a user does; False when the grid refused it.</summary>
     Public Function EditCell(g As DataGridView, row As Integer, column As String, value As Object) As Boolean
         g.CurrentCell = g.Rows(row).Cells(column)

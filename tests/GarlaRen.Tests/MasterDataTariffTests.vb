@@ -37,15 +37,15 @@ Public Class MasterDataTariffTests
         Save(view)
         Assert.Equal("S13b", Scalar("select kurzname from t_em_artikel where artikel_id = " & id))
         Using d = Answer(DialogResult.OK, Sub(f) f.Close())
-            ClickCell(g, RowOf(g, "colID", id), "colDokArtikel")
+            ClickCell(g, "colDokArtikel", RowOf(g, "colID", id))
             Assert.Equal("Dokumente Energie-Artikel-" & id, d.Forms.Single().Text)
         End Using
         Using d = Answer(DialogResult.OK, Sub(f) Field(Of Button)(f, "cmdExit").PerformClick())
-            ClickCell(g, RowOf(g, "colID", id), "colEdit")
+            ClickCell(g, "colEdit", RowOf(g, "colID", id))
             Assert.IsType(Of FArtikelEdit)(d.Forms.Single())
         End Using
         Using d As New Dialogs(DialogResult.Yes)
-            ClickCell(g, RowOf(g, "colID", id), "colDelete")
+            ClickCell(g, "colDelete", RowOf(g, "colID", id))
         End Using
         Assert.Equal(0L, Scalar("select count(*) from t_em_artikel where artikel_id = " & id))
         CloseMain(main)
@@ -71,7 +71,7 @@ Public Class MasterDataTariffTests
 
         Dim link = g.Rows(RowOf(g, "colID", id)).Cells("lnkSpalte")
         Assert.Equal("0 Artikel zugewiesen", link.FormattedValue)
-        ClickCell(g, link.RowIndex, "lnkSpalte")
+        ClickCell(g, "lnkSpalte", link.RowIndex)
         Dim modell = OpenForm(Of FModellAddArtikel)()
         Assert.Equal(id, Field(Of Integer)(modell, "m_TarifID"))
         TestData.Insert("t_em_tarif_artikel", "tarif_id", "tarif_id", id, "artikel_id", NewArtikel(), "posnr", 10, "mefaktor", 1.0, "vmenge", 0, "vartikel", 0)
@@ -80,12 +80,12 @@ Public Class MasterDataTariffTests
         Assert.Equal("1 Artikel zugewiesen", g.Rows(RowOf(g, "colID", id)).Cells("lnkSpalte").FormattedValue)
 
         Using d = Answer(DialogResult.OK, Sub(f) Field(Of Button)(f, "cmdExit").PerformClick())
-            ClickCell(g, RowOf(g, "colID", id), "colEdit")
+            ClickCell(g, "colEdit", RowOf(g, "colID", id))
             Assert.IsType(Of FModellEdit)(d.Forms.Single())
         End Using
         TestData.Insert("t_em_artikelaufsummierungen", "autoid", "tarifrefid", id, "artikelrefid", 1, "zugewartikelid", 1, "mengekosten", "Menge")
         Using d As New Dialogs(DialogResult.Yes)
-            ClickCell(g, RowOf(g, "colID", id), "colDelete")
+            ClickCell(g, "colDelete", RowOf(g, "colID", id))
         End Using
         Assert.Equal(0L, Scalar("select count(*) from t_em_tarif where tarif_id = " & id))
         Assert.Equal(0L, Scalar("select count(*) from t_em_artikelaufsummierungen where tarifrefid = " & id))
@@ -128,11 +128,11 @@ Public Class MasterDataTariffTests
                                                     Field(Of TextBox)(f, "tbPreis").Text = "0,3"
                                                     Field(Of Button)(f, "cmdAbschliessen").PerformClick()
                                                 End Sub)
-            ClickCell(g, 0, "colEdit")
+            ClickCell(g, "colEdit", 0)
         End Using
         Assert.Equal(0.3, CDbl(Scalar("select preis from t_em_tarif_preise where artikel_id = " & artikel)))
         Using d As New Dialogs(DialogResult.Yes)
-            ClickCell(g, 0, "colDelete")
+            ClickCell(g, "colDelete", 0)
         End Using
         Assert.Equal(0L, Scalar("select count(*) from t_em_tarif_preise where artikel_id = " & artikel))
         Assert.Equal(0, g.Rows.Count)
@@ -153,7 +153,7 @@ Public Class MasterDataTariffTests
                                                     Pick(Field(Of ComboBox)(f, "cbArt"), "ME")
                                                     Field(Of Button)(f, "cmdAbschliessen").PerformClick()
                                                 End Sub)
-            ClickCell(g, RowOf(g, "colID", artikel), "colEdit")
+            ClickCell(g, "colEdit", RowOf(g, "colID", artikel))
         End Using
         Assert.Equal("1,5 kWh 20 ME", CStr(Query("select faktor::text || ' ' || mengeneinheit || ' ' || mwst || ' ' || art from t_em_artikel where artikel_id = " & artikel).Rows(0)(0)).Replace(".", ","))
         Assert.Equal("kWh", g.Rows(RowOf(g, "colID", artikel)).Cells("colMenge").Value)
@@ -162,7 +162,7 @@ Public Class MasterDataTariffTests
                                                     Field(Of ComboBox)(f, "cmbCopyArtikel").Text = "Ja"
                                                     Field(Of Button)(f, "cmdAbschliessen").PerformClick()
                                                 End Sub)
-            ClickCell(g, RowOf(g, "colID", artikel), "colEdit")
+            ClickCell(g, "colEdit", RowOf(g, "colID", artikel))
         End Using
         Assert.Equal(1.5, CDbl(Scalar("select faktor from t_em_artikel where gruppe = 10 and name = '" & name & " (Duplikat)'")))
 
@@ -172,7 +172,7 @@ Public Class MasterDataTariffTests
                                                     Field(Of TextBox)(f, "tbBezeichnung").Text = "nicht gespeichert"
                                                     Field(Of Button)(f, "cmdAbschliessen").PerformClick()
                                                 End Sub)
-            ClickCell(g, RowOf(g, "colID", artikel), "colEdit")
+            ClickCell(g, "colEdit", RowOf(g, "colID", artikel))
         End Using
         Assert.Equal(name, Scalar("select name from t_em_artikel where artikel_id = " & artikel))
         CloseMain(main)
@@ -221,7 +221,7 @@ Public Class MasterDataTariffTests
                                               Assert.Equal("2", Field(Of TextBox)(f, "tbFaktor").Text)
                                               Inner(Sub() Field(Of Button)(f, "cmdExit").PerformClick(), DialogResult.No)
                                           End Sub)
-            ClickCell(g, RowOf(g, "colID", tarif), "colEdit")
+            ClickCell(g, "colEdit", RowOf(g, "colID", tarif))
         End Using
         Assert.StartsWith("Der Faktor wurde geändert.", messages(0))
         Assert.Equal("Wollen Sie den ursprünglichen Wert wiederherstellen?", messages(1))
@@ -232,7 +232,7 @@ Public Class MasterDataTariffTests
                                                      Pick(Field(Of ComboBox)(f, "cmbBereich"), "Landesstellen")
                                                      Inner(Sub() Field(Of Button)(f, "cmdAbschliessen").PerformClick(), DialogResult.Yes)
                                                  End Sub)
-            ClickCell(g, RowOf(g, "colID", tarif), "colEdit")
+            ClickCell(g, "colEdit", RowOf(g, "colID", tarif))
         End Using
         Assert.Equal("2.5 Landesstellen", Query("select fo_vergleich || ' ' || bereich from t_em_tarif where tarif_id = " & tarif).Rows(0)(0))
 
@@ -240,7 +240,7 @@ Public Class MasterDataTariffTests
                                                      Field(Of ComboBox)(f, "cbDuplizieren").SelectedItem = "Ja"
                                                      Field(Of Button)(f, "cmdAbschliessen").PerformClick()
                                                  End Sub)
-            ClickCell(g, RowOf(g, "colID", tarif), "colEdit")
+            ClickCell(g, "colEdit", RowOf(g, "colID", tarif))
         End Using
         Dim copy = CInt(Scalar("select tarif_id from t_em_tarif where bezeichnung = '" & name & " (Duplikat)'"))
         Assert.Equal("10 1 1", Query("select posnr || ' ' || mefaktor || ' ' || vmenge from t_em_tarif_artikel where tarif_id = " & copy & " and artikel_id = " & artikel).Rows(0)(0))
@@ -256,7 +256,7 @@ Public Class MasterDataTariffTests
         Dim main As EMMain = Nothing
         Dim view = OpenNode(19, main)
         Dim g = Grid(view)
-        ClickCell(g, RowOf(g, "colID", tarif), "lnkSpalte")
+        ClickCell(g, "lnkSpalte", RowOf(g, "colID", tarif))
         Dim modell = OpenForm(Of FModellAddArtikel)()
         Dim artikelGrid = Field(Of DataGridView)(modell, "dgArtikel")
 
@@ -286,7 +286,7 @@ Public Class MasterDataTariffTests
         Assert.Equal(1, CInt(Scalar("select chuid from t_em_tarif where tarif_id = " & tarif & " and chdat is not null")))
 
         Using d As New Dialogs(DialogResult.Yes)
-            ClickCell(artikelGrid, 0, "colDelete")
+            ClickCell(artikelGrid, "colDelete", 0)
             Assert.Equal({"Wollen Sie den Artikel wirklich löschen?"}, d.Messages)
         End Using
         Assert.Equal(CStr(a2), String.Join(",", Query("select artikel_id from t_em_tarif_artikel where tarif_id = " & tarif).Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0)))))
@@ -304,7 +304,7 @@ Public Class MasterDataTariffTests
         Dim zaehler = TestData.NewZaehler(TestData.NewEbb(), 10, tarif)
         Dim main As EMMain = Nothing
         Dim view = OpenNode(19, main)
-        ClickCell(Grid(view), RowOf(Grid(view), "colID", tarif), "lnkSpalte")
+        ClickCell(Grid(view), "lnkSpalte", RowOf(Grid(view), "colID", tarif))
         Dim modell = OpenForm(Of FModellAddArtikel)()
         Dim artikelGrid = Field(Of DataGridView)(modell, "dgArtikel")
 
@@ -315,12 +315,12 @@ Public Class MasterDataTariffTests
                                                      Field(Of Button)(f, "cmdAdd").PerformClick()
                                                      Dim summen = Field(Of DataGridView)(f, "dgArtikel")
                                                      Assert.Equal(1, summen.Rows.Count)
-                                                     Inner(Sub() ClickCell(summen, 0, "colDelete"), DialogResult.Yes)
+                                                     Inner(Sub() ClickCell(summen, "colDelete", 0), DialogResult.Yes)
                                                      Assert.Equal(0, summen.Rows.Count)
                                                      Field(Of Button)(f, "cmdAdd").PerformClick()
                                                      Field(Of Button)(f, "cmdClose").PerformClick()
                                                  End Sub)
-            ClickCell(artikelGrid, RowOf(artikelGrid, "colArtikelID", a1), "colArtikelaufsummierung")
+            ClickCell(artikelGrid, "colArtikelaufsummierung", RowOf(artikelGrid, "colArtikelID", a1))
         End Using
         Assert.Equal(CStr(a2) & " Menge 1", Query("select zugewartikelid || ' ' || mengekosten || ' ' || cruid from t_em_artikelaufsummierungen where tarifrefid = " & tarif & " and artikelrefid = " & a1).Rows.Cast(Of DataRow).Single()(0))
 
@@ -385,7 +385,7 @@ Public Class MasterDataTariffTests
                             EditCell(grid, RowOf(grid, "colWiShort", kurz), "colWiLong", "Testeinheit neu")
                             Field(Of Button)(lookup, "cmdSave").PerformClick()
                             Assert.Equal("Testeinheit neu", Scalar("select long from t_em_lookup where type = 'Mengeneh' and short = '" & kurz & "'"))
-                            messages.AddRange(Inner(Sub() ClickCell(grid, RowOf(grid, "colWiShort", kurz), "colDelLookup"), DialogResult.Yes))
+                            messages.AddRange(Inner(Sub() ClickCell(grid, "colDelLookup", RowOf(grid, "colWiShort", kurz)), DialogResult.Yes))
                             Field(Of Button)(lookup, "cmdSave").PerformClick()
                             Field(Of Button)(lookup, "cmdExit").PerformClick()
                         End Sub
@@ -394,7 +394,7 @@ Public Class MasterDataTariffTests
                                               Assert.DoesNotContain(kurz, Field(Of ComboBox)(f, "cbEingabe").Items.Cast(Of DataRowView).Select(Function(r) CStr(r("short"))))
                                               messages.AddRange(Inner(Sub() Field(Of Button)(f, "cmdExit").PerformClick(), DialogResult.No))
                                           End Sub)
-            ClickCell(Grid(view), RowOf(Grid(view), "colID", artikel), "colEdit")
+            ClickCell(Grid(view), "colEdit", RowOf(Grid(view), "colID", artikel))
         End Using
         Assert.Empty(ThreadErrors)
         Assert.Equal({"Speicherung erfolgreich", "Eintrag schon vorhanden", "Wollen Sie den Lookupwert wirklich löschen?",

@@ -66,7 +66,7 @@ Public Class MasterDataTests
         TestData.Execute("delete from t_em_ebbtyp where typgruppe = @p0 and typ_id <> @p1", renamed, id)
         Invoke(top, "LoadDG")
         Using d As New Dialogs(DialogResult.Yes)
-            ClickCell(g, RowOf(g, "colGruppe", renamed), "colDelete")
+            ClickCell(g, "colDelete", RowOf(g, "colGruppe", renamed))
             Assert.Equal({"Wollen Sie den Eintrag wirklich löschen?"}, d.Messages)
         End Using
         Assert.Equal(0L, Scalar("select count(*) from t_em_ebbtyp where typ_id = " & id))
@@ -106,7 +106,7 @@ Public Class MasterDataTests
         TestData.Execute("delete from t_em_ebb where ebb_id = @p0", ebb)
         Invoke(bottom, "LoadDG")
         Using d As New Dialogs(DialogResult.Yes)
-            ClickCell(g, RowOf(g, "colBez", name), "colDelete")
+            ClickCell(g, "colDelete", RowOf(g, "colBez", name))
         End Using
         Assert.Equal(-1, RowOf(g, "colBez", name))
         CloseMain(main)
@@ -133,11 +133,11 @@ Public Class MasterDataTests
         Assert.Equal("BZ2", Scalar("select bezgr from t_em_bezgr where bezgr_id = " & id))
 
         Using d As New Dialogs(DialogResult.OK, Sub(f) f.Close())
-            ClickCell(g, RowOf(g, "colID", id), "colDokBezug")
+            ClickCell(g, "colDokBezug", RowOf(g, "colID", id))
             Assert.Equal("Dokumente Energie-Bezug-" & id, d.Forms.Single().Text)
         End Using
         Using d As New Dialogs(DialogResult.Yes)
-            ClickCell(g, RowOf(g, "colID", id), "colDelete")
+            ClickCell(g, "colDelete", RowOf(g, "colID", id))
         End Using
         Assert.Equal(0L, Scalar("select count(*) from t_em_bezgr where bezgr_id = " & id))
         CloseMain(main)
@@ -164,18 +164,18 @@ Public Class MasterDataTests
                                                         Field(Of TextBox)(f, "tbKurzbez").Text = column
                                                         Field(Of Button)(f, "cmdSave").PerformClick()
                                                     End Sub)
-                ClickCell(g, RowOf(g, "colID", id), column)
+                ClickCell(g, column, RowOf(g, "colID", id))
                 Assert.IsType(Of FEnergieEdit)(d.Forms.Single())
             End Using
             Assert.Equal(column, g.Rows(RowOf(g, "colID", id)).Cells("colKurzBez").Value)
         Next
 
         Using d As New Dialogs(DialogResult.OK, Sub(f) f.Close())
-            ClickCell(g, RowOf(g, "colID", id), "colDokEnergietraeger")
+            ClickCell(g, "colDokEnergietraeger", RowOf(g, "colID", id))
             Assert.Equal("Dokumente Energie-Energietraeger-" & id, d.Forms.Single().Text)
         End Using
         Using d As New Dialogs(DialogResult.Yes)
-            ClickCell(g, RowOf(g, "colID", id), "colDelete")
+            ClickCell(g, "colDelete", RowOf(g, "colID", id))
         End Using
         Assert.Equal(-1, RowOf(g, "colID", id))
         Assert.Equal(0L, Scalar("select count(*) from t_em_energie where ent_id = " & id))
@@ -221,14 +221,14 @@ Public Class MasterDataTests
                                                     Field(Of TextBox)(f, "tbDezember").Text = "550"
                                                     Field(Of Button)(f, "cmdAbschliessen").PerformClick()
                                                 End Sub)
-            ClickCell(g, 0, "colEdit")
+            ClickCell(g, "colEdit", 0)
         End Using
         Assert.Equal(600.0, CDbl(Scalar("select jan from t_em_hgt where adrhg = '" & adresse & "'")))
         Assert.Equal(550.0, CDbl(Scalar("select dez from t_em_hgt where adrhg = '" & adresse & "'")))
         Assert.Equal(0.0, CDbl(Scalar("select feb from t_em_hgt where adrhg = '" & adresse & "'")))
 
         Using d As New Dialogs(DialogResult.Yes)
-            ClickCell(g, 0, "colDelete")
+            ClickCell(g, "colDelete", 0)
         End Using
         Assert.Equal(0L, Scalar("select count(*) from t_em_hgt where adrhg = '" & adresse & "'"))
         CloseMain(main)
@@ -254,7 +254,7 @@ Public Class MasterDataTests
                                                         Field(Of TextBox)(f, "tbKundenNr").Text = column
                                                         Field(Of Button)(f, "cmdAbschliessen").PerformClick()
                                                     End Sub)
-                ClickCell(g, RowOf(g, "colID", id), column)
+                ClickCell(g, column, RowOf(g, "colID", id))
                 Assert.IsType(Of FVersorgerEdit)(d.Forms.Single())
             End Using
             Assert.Equal(column, g.Rows(RowOf(g, "colID", id)).Cells("colKundennr").Value)
@@ -267,7 +267,7 @@ Public Class MasterDataTests
         TestData.Execute("update t_em_zaehler set versorger_id = 2 where zaehler_id = @p0", zaehler)
         Invoke(view, "LoadDG")
         Using d As New Dialogs(DialogResult.Yes)
-            ClickCell(g, RowOf(g, "colID", id), "colDelete")
+            ClickCell(g, "colDelete", RowOf(g, "colID", id))
         End Using
         Assert.Equal(0L, Scalar("select count(*) from t_em_versorger where versorger_id = " & id))
         CloseMain(main)
@@ -294,11 +294,11 @@ Public Class MasterDataTests
         Assert.Equal("neu beschrieben", Scalar("select beschr from t_em_energie_gruppe_def where id = " & id))
 
         Using d As New Dialogs(DialogResult.OK, Sub(f) Field(Of Button)(f, "cmdExit").PerformClick())
-            ClickCell(g, RowOf(g, "colID", id), "colEdit")
+            ClickCell(g, "colEdit", RowOf(g, "colID", id))
             Assert.IsType(Of FGrpZuw)(d.Forms.Single())
         End Using
         Using d As New Dialogs(DialogResult.Yes)
-            ClickCell(g, RowOf(g, "colID", id), "colDelete")
+            ClickCell(g, "colDelete", RowOf(g, "colID", id))
         End Using
         Assert.Equal(0L, Scalar("select count(*) from t_em_energie_gruppe_def where id = " & id))
         CloseMain(main)
@@ -324,7 +324,7 @@ Public Class MasterDataTests
         Invoke(view, "LoadDG")
         Assert.Equal("ST", g.Rows(RowOf(g, "colID", 10)).Cells("colZuweisen").Value)
         Using d As New Dialogs(DialogResult.Yes)
-            ClickCell(g, RowOf(g, "colID", 10), "colDelete")
+            ClickCell(g, "colDelete", RowOf(g, "colID", 10))
             Assert.Equal({"Wollen Sie die Zuweisung wirklich löschen? "}, d.Messages)
         End Using
         Assert.Equal(0L, Scalar("select count(*) from t_em_energie_gruppe where gid = " & gid))
@@ -349,11 +349,11 @@ Public Class MasterDataTests
         Assert.Equal(name & "2", Scalar("select name from t_em_energie_einheiten_def where id = " & id))
 
         Using d As New Dialogs(DialogResult.OK, Sub(f) Field(Of Button)(f, "cmdExit").PerformClick())
-            ClickCell(g, RowOf(g, "colID", id), "colEdit")
+            ClickCell(g, "colEdit", RowOf(g, "colID", id))
             Assert.IsType(Of FGrpZuw)(d.Forms.Single())
         End Using
         Using d As New Dialogs(DialogResult.Yes)
-            ClickCell(g, RowOf(g, "colID", id), "colDelete")
+            ClickCell(g, "colDelete", RowOf(g, "colID", id))
         End Using
         Assert.Equal(0L, Scalar("select count(*) from t_em_energie_einheiten_def where id = " & id))
         CloseMain(main)
@@ -382,7 +382,7 @@ Public Class MasterDataTests
         Field(Of Button)(view, "cmdClose").PerformClick()
 
         Using d As New Dialogs(DialogResult.Yes)
-            ClickCell(g, RowOf(g, "colID", 1), "colDelete")
+            ClickCell(g, "colDelete", RowOf(g, "colID", 1))
         End Using
         Assert.Equal(0L, Scalar("select count(*) from t_em_energie_einheiten where eid = " & eid))
         CloseMain(main)
@@ -408,7 +408,7 @@ Public Class MasterDataTests
         Assert.Equal("mg/kWh", Scalar("select einheit from t_em_emission_def where id = " & id))
 
         Using d As New Dialogs(DialogResult.Yes)
-            ClickCell(g, RowOf(g, "colID", id), "colDelete")
+            ClickCell(g, "colDelete", RowOf(g, "colID", id))
         End Using
         Assert.Equal(0L, Scalar("select count(*) from t_em_emission_def where id = " & id))
         CloseMain(main)
@@ -430,11 +430,11 @@ Public Class MasterDataTests
         Assert.Equal(1L, Scalar("select count(*) from t_em_emission where em_id = " & em))
 
         Using d As New Dialogs(DialogResult.OK, Sub(f) Field(Of Button)(f, "cmdExit").PerformClick())
-            ClickCell(g, RowOf(g, "colID", 6), "colEdit")
+            ClickCell(g, "colEdit", RowOf(g, "colID", 6))
             Assert.IsType(Of FEmissionVersorger)(d.Forms.Single())
         End Using
         Using d As New Dialogs(DialogResult.Yes)
-            ClickCell(g, RowOf(g, "colID", 6), "colDelete")
+            ClickCell(g, "colDelete", RowOf(g, "colID", 6))
         End Using
         Assert.Equal(0L, Scalar("select count(*) from t_em_emission where em_id = " & em))
         CloseMain(main)
