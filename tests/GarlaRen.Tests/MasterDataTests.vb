@@ -465,4 +465,93 @@ Public Class MasterDataTests
         CloseMain(main)
     End Sub
 
+    <Fact>
+    Public Sub S16_LiegenschaftZuEbbAddEditDelete()
+        Dim liegid = NewLiegenschaft()
+        Dim ebb = TestData.NewEbb(), other = TestData.NewEbb()
+        Dim main As EMMain = Nothing
+        Dim view = OpenNode(36, main)
+        Dim g = Grid(view)
+        Dim standort = Field(Of ComboBox)(view, "cbAdresse")
+        Dim bereich = Field(Of ComboBox)(view, "cbGruppe")
+        Using d As New Dialogs()
+            Add(view, "", "1")
+            Assert.Equal({"Standort und EBB-Bereich müssen ausgewählt werden!"}, d.Messages)
+            standort.SelectedValue = liegid
+            bereich.SelectedValue = ebb
+            Add(view, "", "x")
+            Assert.Equal("ObjID muss eine Zahl und größer 0 sein(z.B 001)!", d.Messages.Last())
+            Add(view, "", "002")
+            Assert.Equal("Speicherung erfolgreich.", d.Messages.Last())
+        End Using
+        Dim id = CInt(Scalar("select id from t_em_ebb_rkv where lieg_id = '" & liegid & "' and ebb_id = " & ebb & " and obj_id = '002'"))
+        Dim row = RowOf(g, "colID", id)
+        Assert.Equal(Scalar("select wirtschaftskoerper from t_liegenschaft where liegid = '" & liegid & "'"), g.Rows(row).Cells("colWirtschaftskoerper").Value)
+
+        Using d As New Dialogs()
+            Assert.False(EditCell(g, row, "colObjID", "a1"))
+            Assert.Equal({"Kein gültiger Wert!"}, d.Messages)
+        End Using
+        EditCell(g, RowOf(g, "colID", id), "colObjID", "3")
+        EditCell(g, RowOf(g, "colID", id), "colZuweisen", other)
+        Save(view)
+        Assert.Equal("3 " & other, Query("select obj_id || ' ' || ebb_id from t_em_ebb_rkv where id = " & id).Rows(0)(0))
+
+        Using d As New Dialogs(DialogResult.Yes)
+            ClickCell(g, "colDelete", RowOf(g, "colID", id))
+        End Using
+        Assert.Equal(0L, Scalar("select count(*) from t_em_ebb_rkv where id = " & id))
+        CloseMain(main)
+    End Sub
+
+    <Fact>
+    Public Sub S17_EbbOhneLiegenschaftZuweisen()
+        Dim liegid = NewLiegenschaft()
+        Dim ebb = TestData.NewEbb()
+        Dim main As EMMain = Nothing
+        Dim view = OpenNode(40, main)
+        Dim g = Grid(view)
+        Dim row = RowOf(g, "colEBBID", ebb)
+        Assert.True(row >= 0)
+        Assert.False(Field(Of Button)(view, "cmdAdd").Visible)
+        EditCell(g, row, "colZuweisen", liegid)
+        Save(view)
+        Assert.Equal(liegid & " 999", Query("select lieg_id || ' ' || obj_id from t_em_ebb_rkv where ebb_id = " & ebb).Rows(0)(0))
+        Assert.Equal(-1, RowOf(g, "colEBBID", ebb))
+        CloseMain(main)
+    End Sub
+
+    <Fact>
+    Public Sub S18_BeheizteFlaechenUebernehmen()
+        Dim liegid = NewLiegenschaft()
+        Dim ebb = TestData.NewEbb(), leer = TestData.NewEbb()
+        TestData.Insert("t_em_ebb_rkv", "id", "ebb_id", ebb, "lieg_id", liegid, "obj_id", "001")
+        TestData.Execute("insert into qrr_raum (rkv_id, flaeche) values (@p0, 241), (@p1, 80)", liegid & "-001-0001", liegid & "-001-0002")
+        TestData.Execute("insert into t_em_energieflaechen (rkv_id, bereichsid, percent) values (@p0, 1, 50), (@p1, 2, 100)", liegid & "-001-0001", liegid & "-001-0002")
+        Dim main As EMMain = Nothing
+        OpenNode(50, main)
+        Dim view = All(Of ucBehFlaechenZuw)(main).Single()
+        Dim g = Field(Of DataGridView)(view, "dgEbb")
+        Assert.Equal(-1, RowOf(g, "colEBBID", leer))
+        Field(Of CheckBox)(view, "chkAnzeige").Checked = True
+        Assert.True(RowOf(g, "colEBBID", leer) >= 0)
+
+        Dim row = RowOf(g, "colEBBID", ebb)
+        Assert.Equal(120.5, CDbl(g.Rows(row).Cells("colbehFlaeche").Value))
+        For Each tick In {row, RowOf(g, "colEBBID", leer)}
+            Invoke(g, "OnCellClick", New DataGridViewCellEventArgs(g.Columns("colCHK").Index, tick))
+            g.Rows(tick).Cells("colCHK").Value = True
+        Next
+        Using d As New Dialogs(DialogResult.Yes)
+            Field(Of Button)(view, "cmdUebernahme").PerformClick()
+            Assert.Equal({"Wollen Sie die beh. Flächen wirklich ins Energiemanagement übernehmen?", "Übernahme erfolgreich"}, d.Messages)
+        End Using
+        Dim zuw = Query("select menge, datumvon from t_em_zuw_bezgr_ebb where bezgr_id = 1 and ebb_id = " & ebb).Rows.Cast(Of DataRow).Single()
+        Assert.Equal(120.0, CDbl(zuw("menge")))
+        Assert.Equal(Now.ToString("yyyyMMdd"), CStr(zuw("datumvon")).Substring(0, 8))
+        Assert.Equal(0L, Scalar("select count(*) from t_em_zuw_bezgr_ebb where ebb_id = " & leer))
+        Assert.False(Field(Of Button)(view, "cmdUebernahme").Enabled)
+        CloseMain(main)
+    End Sub
+
 End Class
