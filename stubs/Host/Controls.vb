@@ -53,6 +53,21 @@ Namespace TORTERIO
             If col IsNot Nothing AndAlso Not col.ValuesAreIcons AndAlso TypeOf e.Value Is Icon Then e.Value = DirectCast(e.Value, Icon).ToBitmap()
         End Sub
 
+        ' An emptied text cell gives its data the null value, as WinForms on .NET does (Mono stores an empty text).
+        Protected Overrides Sub OnColumnAdded(e As DataGridViewColumnEventArgs)
+            If e.Column.CellTemplate IsNot Nothing AndAlso e.Column.CellTemplate.GetType() Is GetType(DataGridViewTextBoxCell) Then e.Column.CellTemplate = New TextCell()
+            MyBase.OnColumnAdded(e)
+        End Sub
+
+        Private Class TextCell
+            Inherits DataGridViewTextBoxCell
+
+            Public Overrides Function ParseFormattedValue(formattedValue As Object, cellStyle As DataGridViewCellStyle, formattedValueTypeConverter As ComponentModel.TypeConverter, valueTypeConverter As ComponentModel.TypeConverter) As Object
+                If Equals(formattedValue, "") AndAlso Equals(cellStyle.NullValue, "") Then Return cellStyle.DataSourceNullValue
+                Return MyBase.ParseFormattedValue(formattedValue, cellStyle, formattedValueTypeConverter, valueTypeConverter)
+            End Function
+        End Class
+
         ' Leaving the grid commits the edited row to its data source, as WinForms on .NET does (Mono keeps the row in edit).
         Protected Overrides Sub OnValidating(e As System.ComponentModel.CancelEventArgs)
             MyBase.OnValidating(e)
