@@ -247,4 +247,40 @@ Public Class MasterDataDialogTests
         Close(pool)
     End Sub
 
+    <Fact>
+    Public Sub D21_FarbenDerVerbrauchseingabe()
+        Dim ebb = NewEbbOnProperty(NewEbbTyp())
+        Dim zaehler = TestData.NewZaehler(ebb)
+        Dim pool = OpenPool()
+        Dim meters = OpenView(Of ucZaehler)(pool, NodeOf(Of EbbNode)(pool, ebb))
+        Dim zaehlerGrid = Field(Of DataGridView)(meters, "dgZaehler")
+        Dim verbrauch As FVerbrauch = Nothing
+        Using New Dialogs()
+            ClickCell(zaehlerGrid, "colDatum", RowOf(zaehlerGrid, "colZaehlerID", zaehler))
+            verbrauch = All(Of FVerbrauch)(meters).Single()
+            Field(Of Button)(verbrauch, "cmdAdd").PerformClick()
+        End Using
+        Dim eingabe = All(Of FVerbrauchEdit)(verbrauch.Parent).Single()
+        Dim chosen = Drawing.Color.FromArgb(255, 10, 120, 200)
+        Dim shown As Drawing.Color
+        Dim messages As New List(Of String)
+        Using Answer(DialogResult.OK, Sub(f)
+                                          Dim farben = All(Of ucColor)(f).Single()
+                                          Field(Of Button)(farben, "cmdDefaultColorSetzen").PerformClick()
+                                          Field(Of ColorDialog)(farben, "ColorDialog1").Color = chosen
+                                          Inner(Sub() Field(Of Button)(farben, "cmdFarbauswahl1").PerformClick())
+                                          shown = Field(Of TextBox)(farben, "tbFarbe1").BackColor
+                                          Field(Of Button)(farben, "cmdSave").PerformClick()
+                                          Assert.False(Field(Of Button)(farben, "cmdSave").Enabled)
+                                          messages.AddRange(Inner(Sub() Field(Of Button)(farben, "cmdExit").PerformClick()))
+                                      End Sub)
+            Field(Of Button)(eingabe, "cmdColorDlg").PerformClick()
+        End Using
+        Assert.Equal(chosen.ToArgb(), shown.ToArgb())
+        Assert.Equal({"Formular muss neu geladen werden."}, messages)
+        Dim row = Query("select color1, color2, selectedcolor from t_em_color where uid = 1").Rows(0)
+        Assert.Equal({Drawing.ColorTranslator.ToHtml(chosen), "Cornsilk", "White"}, row.ItemArray.Select(Function(v) CStr(v)))
+        Close(pool)
+    End Sub
+
 End Class
