@@ -283,4 +283,26 @@ Public Class MasterDataDialogTests
         Close(pool)
     End Sub
 
+    <Fact>
+    Public Sub D19_LeserSiehtMassnahmenOhneAendern()
+        Dim ebb = NewEbbOnProperty(NewEbbTyp())
+        Dim massnahme = TestData.Insert("t_em_massnahmen_liegenschaft", "autoid", "ebbid", ebb, "massnahme", "Dämmung")
+        Dim pool = OpenPool(allowWrite:=False)
+        Dim meters = OpenView(Of ucZaehler)(pool, NodeOf(Of EbbNode)(pool, ebb))
+        Dim state As New List(Of Boolean)
+        Using Answer(DialogResult.OK, Sub(f)
+                                          Dim g = Field(Of DataGridView)(f, "dgMassnahmen")
+                                          state.Add(g.Columns.Contains("colDelete"))
+                                          state.Add(Field(Of Button)(f, "cmdAddMassnahme").Enabled)
+                                          EditCell(g, RowOf(g, "colAutoID", massnahme), "colAnmerkung", "gelesen")
+                                          state.Add(Field(Of Button)(f, "cmdSave").Enabled)
+                                          Field(Of Button)(f, "Button1").PerformClick()
+                                      End Sub)
+            Field(Of Button)(meters, "cmdMassnahmen").PerformClick()
+        End Using
+        Assert.Equal({False, False, False}, state)
+        Assert.True(IsDBNull(Scalar("select anmerkung from t_em_massnahmen_liegenschaft where autoid = " & massnahme)))
+        Close(pool)
+    End Sub
+
 End Class

@@ -403,4 +403,33 @@ Public Class MasterDataTariffTests
         CloseMain(main)
     End Sub
 
+    <Fact>
+    Public Sub S15_PreisfilterGueltigkeitLieferantUndAllgemeinePreise()
+        Dim artikel = NewArtikel()
+        Dim tarif = NewTarif()
+        Dim versorger = TestData.Insert("t_em_versorger", "versorger_id", "name", Unique("Versorger"))
+        Dim kurz = CStr(Scalar("select kurzname from t_em_artikel where artikel_id = " & artikel))
+        Dim allgemein = TestData.Insert("t_em_tarif_preise", "preis_id", "gruppe", 10, "artikel_id", artikel, "versorger_id", 0, "tarif_id", 0, "zaehler_id", 0,
+                                        "zeit_von", "201501010000", "zeit_bis", "201512310000", "preis", 0.1)
+        Dim offen = TestData.Insert("t_em_tarif_preise", "preis_id", "gruppe", 10, "artikel_id", artikel, "versorger_id", versorger, "tarif_id", tarif, "zaehler_id", 0,
+                                    "zeit_von", "201601010000", "zeit_bis", "", "preis", 0.2)
+        Dim main As EMMain = Nothing
+        Dim view = OpenNode(26, main)
+        Dim g = Grid(view)
+        Field(Of ComboBox)(view, "cbAdresse").Text = kurz
+        Dim ids = Function() g.Rows.Cast(Of DataGridViewRow).Select(Function(r) CInt(r.Cells("colID").Value)).ToList()
+        Assert.Equal({allgemein, offen}.OrderBy(Function(i) i), ids().OrderBy(Function(i) i))
+        Dim grau = g.Rows(RowOf(g, "colID", allgemein))
+        Dim unused = grau.Cells("colPreis").FormattedValue
+        Assert.Equal(Drawing.Color.LightGray, grau.DefaultCellStyle.BackColor)
+        Assert.Equal("", g.Rows(RowOf(g, "colID", offen)).Cells("colZeitBis").FormattedValue)
+
+        Field(Of CheckBox)(view, "chkGueltigeAnzeigen").Checked = True
+        Assert.Equal({offen}, ids())
+        Field(Of CheckBox)(view, "chkGueltigeAnzeigen").Checked = False
+        Field(Of ComboBox)(view, "cbGruppe").Text = CStr(Scalar("select name from t_em_versorger where versorger_id = " & versorger))
+        Assert.Equal({offen}, ids())
+        CloseMain(main)
+    End Sub
+
 End Class
