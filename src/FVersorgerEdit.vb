@@ -71,6 +71,7 @@ Public Class FVersorgerEdit
 
             tbKundenNr.Text = dr("kunden_nr").ToString
             tbFirmenname.Text = dr("name").ToString
+            tbZusatz.Text = dr("name2").ToString
             tbAdresse.Text = dr("adresse").ToString
 
             ' A missing PLZ, or one equal to "0", shows the placeholder instead.
