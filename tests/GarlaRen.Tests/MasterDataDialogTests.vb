@@ -305,4 +305,60 @@ Public Class MasterDataDialogTests
         Close(pool)
     End Sub
 
+    <Fact>
+    Public Sub D08_VersorgerdetailsUndArtikelnamen()
+        Dim versorger = TestData.Insert("t_em_versorger", "versorger_id", "name", Unique("Versorger"), "name2", "Netz GmbH")
+        Dim name = CStr(Scalar("select name from t_em_versorger where versorger_id = " & versorger))
+        Dim artikel = TestData.Insert("t_em_artikel", "artikel_id", "gruppe", 10, "kurzname", Unique("A"), "name", "Arbeit")
+        Dim main As EMMain = Nothing
+        Dim view = OpenNode(6, main)
+        Dim errors As New List(Of String)
+        Dim messages As New List(Of String)
+        Using Answer(DialogResult.OK, Sub(f)
+                                          Dim provider = Field(Of ErrorProvider)(f, "Error1")
+                                          Assert.Equal("Netz GmbH", Field(Of TextBox)(f, "tbZusatz").Text)
+                                          Field(Of TextBox)(f, "tbFirmenname").Text = ""
+                                          Field(Of Button)(f, "cmdSave").PerformClick()
+                                          errors.Add(provider.GetError(Field(Of TextBox)(f, "tbFirmenname")))
+                                          Field(Of TextBox)(f, "tbFirmenname").Text = name
+                                          Field(Of ComboBox)(f, "cbPlz").Text = "40A0"
+                                          Field(Of Button)(f, "cmdSave").PerformClick()
+                                          errors.Add(provider.GetError(Field(Of ComboBox)(f, "cbPlz")))
+                                          Field(Of ComboBox)(f, "cbPlz").Text = "4020"
+                                          Field(Of TextBox)(f, "tbGasHeizwertanpassungsfaktor").Text = "1,05"
+                                          Field(Of ComboBox)(f, "cbBranche").SelectedValue = "Netzbetreiber"
+                                          Field(Of Button)(f, "cmdSave").PerformClick()
+
+                                          messages.AddRange(Inner(Sub() Field(Of Button)(f, "cmdHinzufuegen").PerformClick()))
+                                          Field(Of ComboBox)(f, "cbArtikelname").SelectedValue = artikel
+                                          Assert.EndsWith(" / Arbeit", Field(Of TextBox)(f, "tbArtikelnameDesVersorgers").Text)
+                                          Field(Of TextBox)(f, "tbArtikelnameDesVersorgers").Text = "Arbeitspreis HT"
+                                          Field(Of Button)(f, "cmdHinzufuegen").PerformClick()
+                                          Dim g = Field(Of DataGridView)(f, "dgArtikel")
+                                          EditCell(g, RowOf(g, "colWiLong", "Arbeitspreis HT"), "colWiLong", "Arbeitspreis Hochtarif")
+                                          Field(Of Button)(f, "cmdSave").PerformClick()
+                                          Field(Of Button)(f, "cmdExit").PerformClick()
+                                      End Sub)
+            ClickCell(Grid(view), "colEdit", RowOf(Grid(view), "colID", versorger))
+        End Using
+        Assert.Equal({"Firmenname muss eingegeben werden.", "PLZ muss numerisch sein"}, errors)
+        Assert.Equal({"Artikelname des Versorgers muss ausgefüllt sein und ein Artikelname muss ausgewählt werden."}, messages)
+        Dim saved = Query("select name, name2, plz, branche, gasheizwertverbrauchsanpassungsfaktor from t_em_versorger where versorger_id = " & versorger).Rows(0)
+        Assert.Equal({name, "Netz GmbH", "4020", "Netzbetreiber", "1,05"}, saved.ItemArray.Select(Function(v) Convert.ToString(v)))
+        Assert.Equal("Arbeitspreis Hochtarif", Scalar("select av_name from t_em_artikel_text where versorger_id = " & versorger & " and artikel_id = " & artikel))
+        Assert.Equal("Netzbetreiber", Grid(view).Rows(RowOf(Grid(view), "colID", versorger)).Cells("colBranche").Value)
+
+        Using Answer(DialogResult.Yes, Sub(f)
+                                           Dim g = Field(Of DataGridView)(f, "dgArtikel")
+                                           messages.AddRange(Inner(Sub() ClickCell(g, "colDelete", 0), DialogResult.Yes))
+                                           Assert.Equal(0, g.Rows.Count)
+                                           Field(Of Button)(f, "cmdExit").PerformClick()
+                                       End Sub)
+            ClickCell(Grid(view), "lnkSpalte", RowOf(Grid(view), "colID", versorger))
+        End Using
+        Assert.Equal("Wollen Sie wirklich löschen?", messages.Last())
+        Assert.Equal(0L, Scalar("select count(*) from t_em_artikel_text where versorger_id = " & versorger))
+        CloseMain(main)
+    End Sub
+
 End Class
