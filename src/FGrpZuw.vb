@@ -244,9 +244,9 @@ Public Class FGrpZuw
                     m_Abk = m_Abk.TrimEnd(",")
                     m_Abk += "," & tbadd.Text
                     m_Abk = m_Abk.TrimStart(",")
-                    m_Langtext = m_Langtext.TrimEnd(",")
-                    m_Langtext += "," & tbLangtext.Text
-                    m_Langtext = m_Langtext.TrimStart(",")
+                    ' The long texts pair with the codes by position, empty ones too, so the new
+                    ' one is appended to the list as loaded: ",Alpha," becomes ",Alpha,Beta".
+                    m_Langtext += tbLangtext.Text
 
                     If m_GrpEin = EnergietraegerEnum.Gruppen Then
                         SQL2 = "update T_EM_ENERGIE_GRUPPE_DEF set kbez='" & m_Abk.Replace("'", "''") & "',lbez='" & m_Langtext.Replace("'", "''") & "' where ID =" & m_GrpId
