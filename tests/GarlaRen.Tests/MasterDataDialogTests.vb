@@ -7,19 +7,19 @@ Public Class MasterDataDialogTests
 
     <Fact>
     Public Sub D02_KurzzeichenEinerGruppePflegen()
-        Dim gid = TestData.Insert("t_em_energie_gruppe_def", "id", "name", Unique("Obergruppe"), "beschr", "D02", "kbez", "A", "lbez", "Alpha")
+        Dim gid = TestData.Insert("t_em_energie_gruppe_def", "id", "name", Unique("Obergruppe"), "beschr", "D02", "kbez", "A")
         Dim main As EMMain = Nothing
         Dim view = OpenNode(29, main)
         Dim messages As New List(Of String)
         Using Answer(DialogResult.Yes, Sub(f)
                                            Dim g = Field(Of DataGridView)(f, "dgGruppe")
-                                           Assert.Equal("A Alpha", g.Rows(0).Cells("colAbk").Value & " " & g.Rows(0).Cells("colLang").Value)
+                                           Assert.Equal("A|", g.Rows(0).Cells("colAbk").Value & "|" & g.Rows(0).Cells("colLang").Value)
                                            For Each entry In {({"B", "Beta"}), ({"b", "anders"}), ({"C", ""})}
                                                Field(Of TextBox)(f, "tbadd").Text = entry(0)
                                                Field(Of TextBox)(f, "tbLangtext").Text = entry(1)
                                                messages.AddRange(Inner(Sub() Field(Of Button)(f, "cmdAdd").PerformClick()))
                                            Next
-                                           Assert.Equal(2, g.Rows.Count)
+                                           Assert.Equal({"A|", "B|Beta"}, g.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells("colAbk").Value & "|" & r.Cells("colLang").Value))
                                            EditCell(g, 0, "colLang", "Alpha neu")
                                            Field(Of Button)(f, "cmdSave").PerformClick()
                                            messages.AddRange(Inner(Sub() ClickCell(g, "colDelete", RowOf(g, "colAbk", "B")), DialogResult.Yes))
