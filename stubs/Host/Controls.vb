@@ -6,18 +6,19 @@ Imports TORTERIO.TORTERIO_Theming.Themes
 Namespace TORTERIO
 
     ''' <summary>
-    ''' The host's grid is a .NET DataGridView: it finds columns by name whatever their case, shows an
-    ''' Icon set into an image cell as its bitmap, deletes a removed bound row from its data and commits
-    ''' the edited row when it is left. Mono's grid does none of these, so this one does them.
+    ''' The host's grid is a .NET DataGridView; where Mono's grid behaves otherwise, this one does what
+    ''' .NET's does (each member below says what).
     ''' </summary>
     Public Class TORTERIO_DataGridView
         Inherits DataGridView
         Public Property Theme As DefaultTheme
 
+        ' Columns are found by name whatever their case (Mono's lookup is case-sensitive).
         Protected Overrides Function CreateColumnsInstance() As DataGridViewColumnCollection
             Return New ColumnCollection(Me)
         End Function
 
+        ' A removed bound row is deleted from its data (Mono only drops the grid row).
         Protected Overrides Function CreateRowsInstance() As DataGridViewRowCollection
             Return New RowCollection(Me)
         End Function
