@@ -136,6 +136,7 @@ Public Class MasterDataDialogTests
 
     <Fact>
     Public Sub D06_HgtOrtNachBundeslandUndBezirk()
+        Watch()
         Dim land = Unique("Land")
         Dim orte = {Unique("Ort"), Unique("Ort"), Unique("Ort")}
         TestData.Insert("t_em_hgt", "id", "adrhg", orte(0), "ort", orte(0), "jahr", 2015, "bundesland", land, "bezirk", "Nord")
@@ -165,11 +166,13 @@ Public Class MasterDataDialogTests
         End Using
         Assert.Equal(orte.Take(2).OrderBy(Function(o) o).Concat({"|", orte(1), orte(1)}), listed)
         Assert.Equal({"Zuweisung erfolgreich"}, messages)
+        Assert.Empty(ThreadErrors)
         Close(pool)
     End Sub
 
     <Fact>
     Public Sub D07_BezugsgroessenBearbeitenUndLoeschen()
+        Watch()
         Dim ebb = NewEbbOnProperty(NewEbbTyp())
         Dim erste = TestData.Insert("t_em_zuw_bezgr_ebb", "id", "bezgr_id", 6, "ebb_id", ebb, "menge", 3.0, "datumvon", "202001010000", "datumbis", "202012310000")
         Dim zweite = TestData.Insert("t_em_zuw_bezgr_ebb", "id", "bezgr_id", 6, "ebb_id", ebb, "menge", 3.2, "datumvon", "202101010000", "datumbis", "")
@@ -192,11 +195,13 @@ Public Class MasterDataDialogTests
         Assert.Equal({"Wollen Sie den Eintrag wirklich löschen?"}, messages)
         Assert.Equal("3.4 Zubau 202001010000 202012310000", Query("select menge || ' ' || kommentar || ' ' || datumvon || ' ' || datumbis from t_em_zuw_bezgr_ebb where id = " & erste).Rows(0)(0))
         Assert.Equal(0L, Scalar("select count(*) from t_em_zuw_bezgr_ebb where id = " & zweite))
+        Assert.Empty(ThreadErrors)
         Close(pool)
     End Sub
 
     <Fact>
     Public Sub D18_JahrAuswahlUmsHeutigeJahr()
+        Watch()
         Dim main = Plugin.Open()
         Dim jahre As List(Of String) = Nothing
         Using Answer(DialogResult.Cancel, Sub(f)
@@ -206,11 +211,13 @@ Public Class MasterDataDialogTests
             Field(Of Button)(main, "btnPreisCalc").PerformClick()
         End Using
         Assert.Equal(Enumerable.Range(Today.Year - 10, 21).Select(Function(j) CStr(j)), jahre)
+        Assert.Empty(ThreadErrors)
         main.ContainerForm.Close()
     End Sub
 
     <Fact>
     Public Sub D19_MassnahmenBearbeitenSpeichernLoeschen()
+        Watch()
         Dim ebb = NewEbbOnProperty(NewEbbTyp())
         Dim zaehler = TestData.NewZaehler(ebb)
         Dim massnahme = TestData.Insert("t_em_massnahmen_liegenschaft", "autoid", "ebbid", ebb, "massnahme", "Dämmung")
@@ -244,11 +251,13 @@ Public Class MasterDataDialogTests
         Dim saved = Query("select rang, jahr, einsparpotential, kategorie, zaehlerid, anmerkung, chuid from t_em_massnahmen_liegenschaft where autoid = " & massnahme).Rows(0)
         Assert.Equal({"1", "2024", "1250,5", "Gebäudehülle", CStr(zaehler), "Nordseite", "1"}, saved.ItemArray.Select(Function(v) Convert.ToString(v)))
         Assert.Equal(0L, Scalar("select count(*) from t_em_massnahmen_liegenschaft where autoid = " & weg))
+        Assert.Empty(ThreadErrors)
         Close(pool)
     End Sub
 
     <Fact>
     Public Sub D21_FarbenDerVerbrauchseingabe()
+        Watch()
         Dim ebb = NewEbbOnProperty(NewEbbTyp())
         Dim zaehler = TestData.NewZaehler(ebb)
         Dim pool = OpenPool()
@@ -280,11 +289,13 @@ Public Class MasterDataDialogTests
         Assert.Equal({"Formular muss neu geladen werden."}, messages)
         Dim row = Query("select color1, color2, selectedcolor from t_em_color where uid = 1").Rows(0)
         Assert.Equal({Drawing.ColorTranslator.ToHtml(chosen), "Cornsilk", "White"}, row.ItemArray.Select(Function(v) CStr(v)))
+        Assert.Empty(ThreadErrors)
         Close(pool)
     End Sub
 
     <Fact>
     Public Sub D19_LeserSiehtMassnahmenOhneAendern()
+        Watch()
         Dim ebb = NewEbbOnProperty(NewEbbTyp())
         Dim massnahme = TestData.Insert("t_em_massnahmen_liegenschaft", "autoid", "ebbid", ebb, "massnahme", "Dämmung")
         Dim pool = OpenPool(allowWrite:=False)
@@ -302,6 +313,7 @@ Public Class MasterDataDialogTests
         End Using
         Assert.Equal({False, False, False}, state)
         Assert.True(IsDBNull(Scalar("select anmerkung from t_em_massnahmen_liegenschaft where autoid = " & massnahme)))
+        Assert.Empty(ThreadErrors)
         Close(pool)
     End Sub
 

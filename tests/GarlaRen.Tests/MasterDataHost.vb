@@ -6,14 +6,19 @@ Public Module MasterData
     Public ReadOnly ThreadErrors As New List(Of Exception)
     Private m_watching As Boolean
 
-    ''' <summary>EMMain for a writer, with the view of that tree node shown.</summary>
-    Public Function OpenNode(nodeId As Integer, Optional ByRef main As EMMain = Nothing) As ucStammdaten
+    ''' <summary>Starts collecting the failures of window messages and dialog handlers for this test.</summary>
+    Public Sub Watch()
         If Not m_watching Then
             ' Mono ends the application on an exception in a window message; keep it for the test instead.
             AddHandler Application.ThreadException, Sub(s, e) ThreadErrors.Add(e.Exception)
             m_watching = True
         End If
         ThreadErrors.Clear()
+    End Sub
+
+    ''' <summary>EMMain for a writer, with the view of that tree node shown.</summary>
+    Public Function OpenNode(nodeId As Integer, Optional ByRef main As EMMain = Nothing) As ucStammdaten
+        Watch()
         ucStammdaten.DarfgewechseltWerden = True
         main = Plugin.Open()
         SelectNode(main, nodeId)
