@@ -104,27 +104,27 @@ Public Class MasterDataTariffTests
                                                     Assert.IsType(Of FArtikelPreisEdit)(f)
                                                     Pick(Field(Of ComboBox)(f, "cbArtikel"), artikel)
                                                     Pick(Field(Of ComboBox)(f, "cbTarif"), tarif)
-                                                    Field(Of DateTimePicker)(f, "dtp1").Value = New Date(2021, 1, 1)
-                                                    Field(Of DateTimePicker)(f, "dtp2").Value = New Date(2021, 12, 31)
+                                                    Field(Of DateTimePicker)(f, "dtp1").Value = New Date(2019, 1, 1)
+                                                    Field(Of DateTimePicker)(f, "dtp2").Value = New Date(2019, 12, 31)
                                                     Field(Of TextBox)(f, "tbPreis").Text = "0,25"
                                                     Field(Of Button)(f, "cmdAbschliessen").PerformClick()
                                                 End Sub)
             Add(view)
         End Using
         Dim preis = Query("select * from t_em_tarif_preise where artikel_id = " & artikel).Rows.Cast(Of DataRow).Single()
-        Assert.Equal({"202101010000", "202112310000", "10", CStr(tarif), "0"}, {preis("zeit_von"), preis("zeit_bis"), preis("gruppe"), preis("tarif_id"), preis("versorger_id")}.Select(Function(v) CStr(v)))
+        Assert.Equal({"201901010000", "201912310000", "10", CStr(tarif), "0"}, {preis("zeit_von"), preis("zeit_bis"), preis("gruppe"), preis("tarif_id"), preis("versorger_id")}.Select(Function(v) CStr(v)))
         Assert.Equal(0.25, CDbl(preis("preis")))
 
         Field(Of ComboBox)(view, "cbAdresse").Text = kurz
         Assert.Equal(1, g.Rows.Count)
-        Assert.Equal("01.01.2021", g.Rows(0).Cells("colZeitVon").FormattedValue)
-        Pick(Field(Of ComboBox)(view, "cmbJahr"), "2020")
+        Assert.Equal("01.01.2019", g.Rows(0).Cells("colZeitVon").FormattedValue)
+        Pick(Field(Of ComboBox)(view, "cmbJahr"), "2018")
         Assert.Equal(0, g.Rows.Count)
-        Pick(Field(Of ComboBox)(view, "cmbJahr"), "2021")
+        Pick(Field(Of ComboBox)(view, "cmbJahr"), "2019")
         Assert.Equal(1, g.Rows.Count)
 
         Using d = Answer(DialogResult.OK, Sub(f)
-                                                    Assert.Equal(New Date(2021, 12, 31), Field(Of DateTimePicker)(f, "dtp2").Value.Date)
+                                                    Assert.Equal(New Date(2019, 12, 31), Field(Of DateTimePicker)(f, "dtp2").Value.Date)
                                                     Field(Of TextBox)(f, "tbPreis").Text = "0,3"
                                                     Field(Of Button)(f, "cmdAbschliessen").PerformClick()
                                                 End Sub)
@@ -429,6 +429,50 @@ Public Class MasterDataTariffTests
         Field(Of CheckBox)(view, "chkGueltigeAnzeigen").Checked = False
         Field(Of ComboBox)(view, "cbGruppe").Text = CStr(Scalar("select name from t_em_versorger where versorger_id = " & versorger))
         Assert.Equal({offen}, ids())
+        CloseMain(main)
+    End Sub
+
+    <Fact>
+    Public Sub D12_PreiseZumArtikelImModell()
+        Dim tarif = NewTarif(), fremd = NewTarif()
+        Dim artikel = NewArtikel()
+        TestData.Insert("t_em_tarif_artikel", "tarif_id", "tarif_id", tarif, "artikel_id", artikel, "posnr", 10, "mefaktor", 1.0, "vmenge", 1, "vartikel", 0)
+        Dim eigen = TestData.Insert("t_em_tarif_preise", "preis_id", "gruppe", 10, "artikel_id", artikel, "tarif_id", tarif, "versorger_id", 0, "zaehler_id", 0,
+                                    "zeit_von", "202001010000", "zeit_bis", "", "preis", 0.2)
+        Dim alt = TestData.Insert("t_em_tarif_preise", "preis_id", "gruppe", 10, "artikel_id", artikel, "tarif_id", fremd, "versorger_id", 0, "zaehler_id", 0,
+                                  "zeit_von", "201501010000", "zeit_bis", "201512310000", "preis", 0.1)
+        Dim main As EMMain = Nothing
+        Dim view = OpenNode(19, main)
+        ClickCell(Grid(view), "lnkSpalte", RowOf(Grid(view), "colID", tarif))
+        Dim modell = OpenForm(Of FModellAddArtikel)()
+        Dim preise = Field(Of DataGridView)(modell, "dgPreise")
+        Dim ids = Function() preise.Rows.Cast(Of DataGridViewRow).Select(Function(r) CInt(DirectCast(r.DataBoundItem, DataRowView)("preis_id"))).ToList()
+        Assert.Equal({eigen}, ids())
+        Field(Of CheckBox)(modell, "chkFilterTarif").Checked = False
+        Assert.Equal({eigen, alt}, ids())
+        Field(Of CheckBox)(modell, "chkFilterNurGueltige").Checked = True
+        Assert.Equal({eigen}, ids())
+        Field(Of CheckBox)(modell, "chkFilterNurGueltige").Checked = False
+
+        Using Answer(DialogResult.OK, Sub(f)
+                                          Assert.True(Field(Of CheckBox)(f, "chkFilter").Checked)
+                                          Assert.Equal(tarif, CInt(Field(Of ComboBox)(f, "cmbArtikelFilter").SelectedValue))
+                                          Pick(Field(Of ComboBox)(f, "cbArtikel"), artikel)
+                                          Pick(Field(Of ComboBox)(f, "cbTarif"), tarif)
+                                          Field(Of DateTimePicker)(f, "dtp1").Value = New Date(2019, 1, 1)
+                                          Field(Of TextBox)(f, "tbPreis").Text = "0,15"
+                                          Field(Of Button)(f, "cmdAbschliessen").PerformClick()
+                                      End Sub)
+            Field(Of Button)(modell, "cmdAddPreis").PerformClick()
+        End Using
+        Assert.Equal(3, ids().Count)
+        Using d = Answer(DialogResult.Yes)
+            ClickCell(preise, "colDelete", ids().IndexOf(alt))
+            Assert.Equal({"Wollen Sie den Preis wirklich löschen?"}, d.Messages)
+        End Using
+        Assert.DoesNotContain(alt, ids())
+        Assert.Equal(0L, Scalar("select count(*) from t_em_tarif_preise where preis_id = " & alt))
+        modell.Close()
         CloseMain(main)
     End Sub
 
