@@ -233,6 +233,8 @@ Public Class FAddEbbPool
     ''' Laden der Daten in das Formular
     ''' </summary>
     Private Sub LoadDaten()
+        ' Until a new building is saved, EbbId holds its type id: there is no building to load.
+        If m_status = StatusEbbPool.neu Then Return
         Try
             ' liegid and objid fall back to the rkv values when the area has none. For objid, an
             ' empty string also falls back. The left joins keep the area loadable without a type
@@ -658,6 +660,7 @@ Public Class FAddEbbPool
                             ' The new id is taken as the highest ebb_id after the insert.
                             ' LoadDaten below reloads the area by it.
                             m_ebbId = iuManager.SelectMaxId("ebb_id")
+                            m_status = StatusEbbPool.edit
 
                         End If
 

@@ -5,29 +5,70 @@ Imports TORTERIO.TORTERIO_Theming.Themes
 
 Namespace TORTERIO
 
+    ''' <summary>
+    ''' The host's grid is a .NET DataGridView; where Mono's grid behaves otherwise, this one does what
+    ''' .NET's does (each member below says what).
+    ''' </summary>
     Public Class TORTERIO_DataGridView
         Inherits DataGridView
         Public Property Theme As DefaultTheme
 
-        ' The plug-in puts icons (My.Resources.blank) into image cells; WinForms on Windows draws them,
-        ' Mono's image cell draws images only, so an icon is handed on as its bitmap.
+        ' Columns are found by name whatever their case (Mono's lookup is case-sensitive).
+        Protected Overrides Function CreateColumnsInstance() As DataGridViewColumnCollection
+            Return New ColumnCollection(Me)
+        End Function
+
+        ' A removed bound row is deleted from its data (Mono only drops the grid row).
+        Protected Overrides Function CreateRowsInstance() As DataGridViewRowCollection
+            Return New RowCollection(Me)
+        End Function
+
+        Public Shadows ReadOnly Property Columns As ColumnCollection
+            Get
+                Return DirectCast(MyBase.Columns, ColumnCollection)
+            End Get
+        End Property
+
+        Default Public Shadows Property Item(columnIndex As Integer, rowIndex As Integer) As DataGridViewCell
+            Get
+                Return MyBase.Item(columnIndex, rowIndex)
+            End Get
+            Set(value As DataGridViewCell)
+                MyBase.Item(columnIndex, rowIndex) = value
+            End Set
+        End Property
+
+        Default Public Shadows Property Item(columnName As String, rowIndex As Integer) As DataGridViewCell
+            Get
+                Return MyBase.Item(Columns(columnName).Index, rowIndex)
+            End Get
+            Set(value As DataGridViewCell)
+                MyBase.Item(Columns(columnName).Index, rowIndex) = value
+            End Set
+        End Property
+
+        ' An icon given to an image column shows as its picture, as WinForms on .NET does (Mono throws while painting).
         Protected Overrides Sub OnCellFormatting(e As DataGridViewCellFormattingEventArgs)
             MyBase.OnCellFormatting(e)
-            If TypeOf e.Value Is Icon Then e.Value = DirectCast(e.Value, Icon).ToBitmap()
+            Dim col = TryCast(If(e.ColumnIndex >= 0, Columns(e.ColumnIndex), Nothing), DataGridViewImageColumn)
+            If col IsNot Nothing AndAlso Not col.ValuesAreIcons AndAlso TypeOf e.Value Is Icon Then e.Value = DirectCast(e.Value, Icon).ToBitmap()
         End Sub
 
-        ' The plug-in opens single cells of read-only columns for input (cell.ReadOnly = False). WinForms on
-        ' Windows then opens the column and keeps its other cells read-only; Mono leaves the column closed,
-        ' so text columns get cells that do as Windows does.
+        ' An emptied text cell gives its data the null value, as WinForms on .NET does (Mono stores an empty text).
+        ' A cell the plug-in opens for input in a read-only column (cell.ReadOnly = False) opens the column and
+        ' keeps its other cells read-only, as WinForms on .NET does (Mono leaves the column closed).
         Protected Overrides Sub OnColumnAdded(e As DataGridViewColumnEventArgs)
-            If e.Column.CellTemplate IsNot Nothing AndAlso e.Column.CellTemplate.GetType() Is GetType(DataGridViewTextBoxCell) Then
-                e.Column.CellTemplate = New TextBoxCell()
-            End If
+            If e.Column.CellTemplate IsNot Nothing AndAlso e.Column.CellTemplate.GetType() Is GetType(DataGridViewTextBoxCell) Then e.Column.CellTemplate = New TextCell()
             MyBase.OnColumnAdded(e)
         End Sub
 
-        Private Class TextBoxCell
+        Private Class TextCell
             Inherits DataGridViewTextBoxCell
+
+            Public Overrides Function ParseFormattedValue(formattedValue As Object, cellStyle As DataGridViewCellStyle, formattedValueTypeConverter As ComponentModel.TypeConverter, valueTypeConverter As ComponentModel.TypeConverter) As Object
+                If Equals(formattedValue, "") AndAlso Equals(cellStyle.NullValue, "") Then Return cellStyle.DataSourceNullValue
+                Return MyBase.ParseFormattedValue(formattedValue, cellStyle, formattedValueTypeConverter, valueTypeConverter)
+            End Function
 
             Public Overrides Property [ReadOnly] As Boolean
                 Get
@@ -44,6 +85,54 @@ Namespace TORTERIO
                     MyBase.ReadOnly = value
                 End Set
             End Property
+        End Class
+
+        ' Leaving the grid commits the edited row to its data source, as WinForms on .NET does (Mono keeps the row in edit).
+        Protected Overrides Sub OnValidating(e As System.ComponentModel.CancelEventArgs)
+            MyBase.OnValidating(e)
+            If Not e.Cancel AndAlso DataSource IsNot Nothing AndAlso BindingContext IsNot Nothing Then BindingContext(DataSource, DataMember).EndCurrentEdit()
+        End Sub
+
+        Public Class RowCollection
+            Inherits DataGridViewRowCollection
+
+            Public Sub New(grid As DataGridView)
+                MyBase.New(grid)
+            End Sub
+
+            Public Overrides Sub Remove(row As DataGridViewRow)
+                Dim item = TryCast(row.DataBoundItem, DataRowView)
+                If item Is Nothing Then MyBase.Remove(row) Else item.Delete()
+            End Sub
+
+            Public Overrides Sub RemoveAt(index As Integer)
+                Dim item = TryCast(MyBase.Item(index).DataBoundItem, DataRowView)
+                If item Is Nothing Then MyBase.RemoveAt(index) Else item.Delete()
+            End Sub
+        End Class
+
+        Public Class ColumnCollection
+            Inherits DataGridViewColumnCollection
+
+            Public Sub New(grid As DataGridView)
+                MyBase.New(grid)
+            End Sub
+
+            Default Public Shadows ReadOnly Property Item(index As Integer) As DataGridViewColumn
+                Get
+                    Return MyBase.Item(index)
+                End Get
+            End Property
+
+            Default Public Shadows ReadOnly Property Item(columnName As String) As DataGridViewColumn
+                Get
+                    Return If(MyBase.Item(columnName), Me.Cast(Of DataGridViewColumn)().FirstOrDefault(Function(c) String.Equals(c.Name, columnName, StringComparison.OrdinalIgnoreCase)))
+                End Get
+            End Property
+
+            Public Overrides Function Contains(columnName As String) As Boolean
+                Return Item(columnName) IsNot Nothing
+            End Function
         End Class
     End Class
 
