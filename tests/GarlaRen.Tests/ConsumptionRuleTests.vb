@@ -21,12 +21,12 @@ Public Class ConsumptionRuleTests
 
     <Fact>
     Public Sub PeriodLengthFollowsTheMeterPeriod()
-        Dim tarif = NewTarif()
+        Dim tarif = NewPricedTarif()
         Dim ends As New Dictionary(Of Integer, String) From {
             {1, "202001010000"}, {7, "202001070000"}, {14, "202001140000"}, {30, "202001310000"},
             {90, "202003310000"}, {180, "202006300000"}, {365, "202012310000"}, {426, "202102280000"}}
         For Each p In ends
-            Dim z = NewMeter(tarif)
+            Dim z = NewTarifMeter(tarif)
             Execute("update t_em_zaehler set zaehler_periode = @p0 where zaehler_id = @p1", p.Key, z)
             NewPeriod(z).Dispose()
             Assert.Equal(p.Value, Verbrauch(LastRecord(z))("zeit_bis"))
@@ -35,8 +35,8 @@ Public Class ConsumptionRuleTests
 
     <Fact>
     Public Sub NextPeriodStartsAfterThePreviousWithItsReading()
-        Dim tarif = NewTarif()
-        Dim z = NewMeter(tarif)
+        Dim tarif = NewPricedTarif()
+        Dim z = NewTarifMeter(tarif)
         Dim first = NewRecord(z, "202001010000", "202012310000", 1500, 432)
         AddDetail(first, 10, ArtikelAt(tarif, 10), 1500, 1500)
         NewPeriod(z).Dispose()
@@ -51,8 +51,8 @@ Public Class ConsumptionRuleTests
 
     <Fact>
     Public Sub FirstReadingComesFromTheInitialMeterReading()
-        Dim tarif = NewTarif()
-        Dim z = NewMeter(tarif)
+        Dim tarif = NewPricedTarif()
+        Dim z = NewTarifMeter(tarif)
         Execute("insert into t_em_zaehler_stand (zaehler_id, artikel_id, menge, datum) values (@p0, @p1, 830, '20200101')", z, ArtikelAt(tarif, 10))
         NewPeriod(z).Dispose()
         Assert.Equal(830.0, CDbl(Detail(LastRecord(z), 10)("menge_a")))
@@ -60,10 +60,10 @@ Public Class ConsumptionRuleTests
 
     <Fact>
     Public Sub MeterPriceBeatsSupplierPriceBeatsGeneralPrice()
-        Dim tarif = NewTarif()
+        Dim tarif = NewPricedTarif()
         Dim arbeit = ArtikelAt(tarif, 10)
         Dim grund = ArtikelAt(tarif, 20)
-        Dim z = NewMeter(tarif)
+        Dim z = NewTarifMeter(tarif)
         ' The supplier's own base price (supplier 2, the meter's) and, for the work price, one of this meter.
         Insert("t_em_tarif_preise", "preis_id", "gruppe", 10, "artikel_id", grund, "versorger_id", 2, "tarif_id", tarif, "zaehler_id", 0,
                "zeit_von", "201001010000", "zeit_bis", "", "preis", 4.5)
@@ -72,7 +72,7 @@ Public Class ConsumptionRuleTests
         Insert("t_em_tarif_preise", "preis_id", "gruppe", 10, "artikel_id", arbeit, "versorger_id", 0, "tarif_id", tarif, "zaehler_id", z,
                "zeit_von", "201001010000", "zeit_bis", "", "preis", 0.15)
         ' Another meter of the tariff keeps the supplier's price.
-        Dim andere = NewMeter(tarif)
+        Dim andere = NewTarifMeter(tarif)
         NewPeriod(z).Dispose()
         NewPeriod(andere).Dispose()
         Assert.Equal(0.15, CDbl(Detail(LastRecord(z), 10)("preis")))
@@ -82,21 +82,21 @@ Public Class ConsumptionRuleTests
 
     <Fact>
     Public Sub PriceFactorMultipliesThePrice()
-        Dim tarif = NewTarif()
+        Dim tarif = NewPricedTarif()
         Execute("update t_em_tarif_preise set preisfaktor = 1.5 where tarif_id = @p0 and artikel_id = @p1", tarif, ArtikelAt(tarif, 20))
-        Dim z = NewMeter(tarif)
+        Dim z = NewTarifMeter(tarif)
         NewPeriod(z).Dispose()
         Assert.Equal(7.5, CDbl(Detail(LastRecord(z), 20)("preis")))
     End Sub
 
     <Fact>
     Public Sub PriceChangeInsideThePeriodSplitsTheLine()
-        Dim tarif = NewTarif()
+        Dim tarif = NewPricedTarif()
         Dim grund = ArtikelAt(tarif, 20)
         Execute("update t_em_tarif_preise set zeit_bis = '202006300000' where tarif_id = @p0 and artikel_id = @p1", tarif, grund)
         Insert("t_em_tarif_preise", "preis_id", "gruppe", 10, "artikel_id", grund, "versorger_id", 0, "tarif_id", tarif, "zaehler_id", 0,
                "zeit_von", "202007010000", "zeit_bis", "", "preis", 6.0)
-        Dim z = NewMeter(tarif)
+        Dim z = NewTarifMeter(tarif)
         NewPeriod(z).Dispose()
         Dim vb = LastRecord(z)
         Assert.Equal(5.0, CDbl(Detail(vb, 20)("preis")))
@@ -107,12 +107,12 @@ Public Class ConsumptionRuleTests
 
     <Fact>
     Public Sub SummerAndWinterFollowThePeriod()
-        Dim tarif = NewTarif()
+        Dim tarif = NewPricedTarif()
         Dim cases As New Dictionary(Of String(), String) From {
             {{"202004010000", "202009300000"}, "S"}, {{"202001150000", "202003150000"}, "W"},
             {{"202010010000", "202103310000"}, "W"}, {{"202001010000", "202012310000"}, "W"}, {{"202006010000", "202105310000"}, ""}}
         For Each c In cases
-            Dim z = NewMeter(tarif)
+            Dim z = NewTarifMeter(tarif)
             Dim vb = NewRecord(z, c.Key(0), c.Key(1), 0, 0)
             AddDetail(vb, 10, ArtikelAt(tarif, 10), 0, 0)
             Using edit As New FVerbrauchEdit(Ds, vb, CInt(Verbrauch(vb)("ebb_id")), z, 1, False, False, 10, True)
@@ -123,7 +123,7 @@ Public Class ConsumptionRuleTests
 
     <Fact>
     Public Sub EditorChecksYearAndEndDate()
-        Dim z = NewMeter(NewTarif())
+        Dim z = NewTarifMeter(NewPricedTarif())
         Dim v = OpenVerbrauch(z)
         Try
             Dim edit = AddPeriod(v)
@@ -149,14 +149,14 @@ Public Class ConsumptionRuleTests
 
     <Fact>
     Public Sub ReadersCannotAddOrDelete()
-        Dim z = NewMeter(NewTarif())
+        Dim z = NewTarifMeter(NewPricedTarif())
         Dim vb = NewRecord(z, "202101010000", "202112310000", 1000, 240)
         Dim ebb = CInt(Scalar("select ebb_id from t_em_zaehler where zaehler_id = " & z))
         Dim v = OpenVerbrauch(OpenMeterList(ebb, allowWrite:=False), z)
         Try
             Assert.False(Field(Of Button)(v, "cmdAdd").Enabled)
             Using d As New Dialogs(DialogResult.Yes)
-                ClickCell(Field(Of DataGridView)(v, "dgVerbrauch"), "colDelete", "colVBID", vb)
+                ClickRow(Field(Of DataGridView)(v, "dgVerbrauch"), "colDelete", "colVBID", vb)
                 Assert.Empty(d.Messages)
             End Using
             Assert.Equal(vb, LastRecord(z))
@@ -167,8 +167,8 @@ Public Class ConsumptionRuleTests
 
     <Fact>
     Public Sub Level500EditsOnlyTheLatestRecord()
-        Dim tarif = NewTarif()
-        Dim z = NewMeter(tarif)
+        Dim tarif = NewPricedTarif()
+        Dim z = NewTarifMeter(tarif)
         Dim alt = NewRecord(z, "202001010000", "202012310000", 1000, 240)
         AddDetail(alt, 10, ArtikelAt(tarif, 10), 1000, 1000)
         Dim neu = NewRecord(z, "202101010000", "202112310000", 1000, 240)
@@ -189,18 +189,18 @@ Public Class ConsumptionRuleTests
 
     <Fact>
     Public Sub DeletingTheOnlyRecordMarksTheMeterNew()
-        Dim z = NewMeter(NewTarif())
+        Dim z = NewTarifMeter(NewPricedTarif())
         Dim vb = NewRecord(z, "202101010000", "202112310000", 1000, 240)
         Dim ebb = CInt(Scalar("select ebb_id from t_em_zaehler where zaehler_id = " & z))
         Dim list = OpenMeterList(ebb)
         Try
             Dim v = OpenVerbrauch(list, z)
             Using d As New Dialogs(DialogResult.Yes)
-                ClickCell(Field(Of DataGridView)(v, "dgVerbrauch"), "colDelete", "colVBID", vb)
+                ClickRow(Field(Of DataGridView)(v, "dgVerbrauch"), "colDelete", "colVBID", vb)
             End Using
             Field(Of Button)(v, "cmdExit").PerformClick()
             Assert.Equal("neu", Scalar("select datum_lverbrauch from t_em_zaehler where zaehler_id = " & z))
-            Assert.Equal("neu", RowOf(Field(Of DataGridView)(list, "dgZaehler"), "colZaehlerID", z).Cells("colDatum").Value)
+            Assert.Equal("neu", Field(Of DataGridView)(list, "dgZaehler").Rows(RowOf(Field(Of DataGridView)(list, "dgZaehler"), "colZaehlerID", z)).Cells("colDatum").Value)
         Finally
             CloseAll(list)
         End Try
@@ -208,12 +208,12 @@ Public Class ConsumptionRuleTests
 
     <Fact>
     Public Sub SummingMeterAddsItsMetersOfTheSamePeriod()
-        Dim tarif = NewTarif()
+        Dim tarif = NewPricedTarif()
         Dim ebb = NewEbb()
-        Dim summe = NewMeter(tarif, ebb)
+        Dim summe = NewTarifMeter(tarif, ebb)
         Execute("update t_em_zaehler set issummenzaehler = true where zaehler_id = @p0", summe)
         For Each menge In {1000.0, 500.0}
-            Dim teil = NewMeter(tarif, ebb)
+            Dim teil = NewTarifMeter(tarif, ebb)
             Insert("t_em_zaehler_aufsummierung", "autoid", "zaehler_id", summe, "zaehler_idsum", teil)
             Dim vb = NewRecord(teil, "202001010000", "202012310000", menge, 0)
             AddDetail(vb, 10, ArtikelAt(tarif, 10), menge, menge)

@@ -11,18 +11,13 @@ Public Module ConsumptionHost
             Execute("update t_em_ebb set liegid = '000901' where ebb_id = @p0", ebbId)
             Execute("insert into t_em_ebb_rkv (ebb_id, lieg_id) values (@p0, '000901')", ebbId)
         End If
-        Dim main = Plugin.Open(allowWrite, groupLevel)
-        If All(Of ucEBBMain)(main).Count = 0 Then Find(Of Button)(main, "cmdPoolUC").PerformClick()
-        Dim pool = All(Of ucEBBMain)(main).Single()
-        Dim tree = Field(Of TreeView)(pool, "trvPool")
-        tree.SelectedNode = Nodes(tree.Nodes).OfType(Of EbbNode)().First(Function(n) n.ID = ebbId)
-        Application.DoEvents()
-        Return All(Of ucZaehler)(pool).Last()
+        Dim pool = OpenPool(allowWrite, groupLevel)
+        Return OpenView(Of ucZaehler)(pool, NodeOf(Of EbbNode)(pool, ebbId))
     End Function
 
     ''' <summary>The meter's consumption view, opened with its "Verbrauch bis" link.</summary>
     Public Function OpenVerbrauch(list As ucZaehler, zaehlerId As Integer) As FVerbrauch
-        ClickCell(Field(Of DataGridView)(list, "dgZaehler"), "colDatum", "colZaehlerID", zaehlerId)
+        ClickRow(Field(Of DataGridView)(list, "dgZaehler"), "colDatum", "colZaehlerID", zaehlerId)
         Return All(Of FVerbrauch)(list).Single()
     End Function
 
@@ -41,15 +36,13 @@ Public Module ConsumptionHost
 
     ''' <summary>The editor of a record, opened with its "VB von" link.</summary>
     Public Function EditRecord(v As FVerbrauch, vbId As Integer) As FVerbrauchEdit
-        ClickCell(Field(Of DataGridView)(v, "dgVerbrauch"), "colZeitVon", "colVBID", vbId)
+        ClickRow(Field(Of DataGridView)(v, "dgVerbrauch"), "colZeitVon", "colVBID", vbId)
         Return All(Of FVerbrauchEdit)(v).Single()
     End Function
 
     ''' <summary>Clicks a grid cell's content (a link or image) in the row whose keyColumn holds key.</summary>
-    Public Sub ClickCell(grid As DataGridView, column As String, Optional keyColumn As String = Nothing, Optional key As Object = Nothing, Optional rowIndex As Integer = -1)
-        If keyColumn IsNot Nothing Then rowIndex = RowOf(grid, keyColumn, key).Index
-        Invoke(grid, "OnCellContentClick", New DataGridViewCellEventArgs(grid.Columns(column).Index, rowIndex))
-        Application.DoEvents()
+    Public Sub ClickRow(grid As DataGridView, column As String, keyColumn As String, key As Object)
+        ClickCell(grid, column, RowOf(grid, keyColumn, key))
     End Sub
 
     ''' <summary>Clicks a cell (CellClick) in the row whose bound field holds value.</summary>
@@ -58,10 +51,6 @@ Public Module ConsumptionHost
         Invoke(grid, "OnCellClick", New DataGridViewCellEventArgs(grid.Columns(column).Index, row.Index))
         Application.DoEvents()
     End Sub
-
-    Public Function RowOf(grid As DataGridView, keyColumn As String, key As Object) As DataGridViewRow
-        Return grid.Rows.Cast(Of DataGridViewRow)().First(Function(r) Convert.ToString(r.Cells(keyColumn).Value) = Convert.ToString(key))
-    End Function
 
     ''' <summary>Types text into a cell of the row as a user does, and leaves it with Enter (which ends the row's edit).</summary>
     Public Sub EnterCell(row As DataGridViewRow, column As String, text As String)
@@ -76,7 +65,8 @@ Public Module ConsumptionHost
 
     ''' <summary>The grid row of the detail line with that position.</summary>
     Public Function Pos(edit As FVerbrauchEdit, posnr As Integer) As DataGridViewRow
-        Return RowOf(Field(Of DataGridView)(edit, "dgVerbrauch"), "colPosNR", posnr)
+        Dim grid = Field(Of DataGridView)(edit, "dgVerbrauch")
+        Return grid.Rows(RowOf(grid, "colPosNR", posnr))
     End Function
 
     ''' <summary>
@@ -84,7 +74,7 @@ Public Module ConsumptionHost
     ''' quantity that counts) and a monthly base price (posnr 20, 5 €/month), both 20 % VAT, priced
     ''' from preisVon on for every supplier and meter.
     ''' </summary>
-    Public Function NewTarif(Optional preisVon As String = "201001010000") As Integer
+    Public Function NewPricedTarif(Optional preisVon As String = "201001010000") As Integer
         Dim tarif = Insert("t_em_tarif", "tarif_id", "gruppe", 10, "bezeichnung", Unique("Tarif"), "tarifabkuerz", Unique("T"),
                            "mengeneinheit", "kWh", "me_vergleich", "kWh", "fo_vergleich", 1.0, "issubmodell", False)
         Dim arbeit = NewArtikel("AP", "Arbeitspreis", "kWh", "ZD")
@@ -112,7 +102,7 @@ Public Module ConsumptionHost
     End Function
 
     ''' <summary>A yearly meter (periode 365 from 1.1.2020, electricity) of a new building on the tariff.</summary>
-    Public Function NewMeter(tarif As Integer, Optional ebbId As Integer = 0) As Integer
+    Public Function NewTarifMeter(tarif As Integer, Optional ebbId As Integer = 0) As Integer
         Dim z = NewZaehler(If(ebbId = 0, NewEbb(), ebbId), 10, tarif)
         Execute("update t_em_zaehler set energietraeger = 10 where zaehler_id = @p0", z)
         Return z
@@ -151,7 +141,7 @@ Public Class ConsumptionTests
 
     <Fact>
     Public Sub V1_ViewConsumptionAndYears()
-        Dim z = NewMeter(NewTarif())
+        Dim z = NewTarifMeter(NewPricedTarif())
         NewRecord(z, "202101010000", "202112310000", 1000, 240)
         NewRecord(z, "202201010000", "202212310000", 1200, 300)
         Dim v = OpenVerbrauch(z)
@@ -173,7 +163,7 @@ Public Class ConsumptionTests
     <Fact>
     Public Sub V1_MaBearbeiterSeesConsumption()
         ' Group level 120 comes straight into the pool and enters consumption.
-        Dim z = NewMeter(NewTarif())
+        Dim z = NewTarifMeter(NewPricedTarif())
         NewRecord(z, "202101010000", "202112310000", 1000, 240)
         Dim v = OpenVerbrauch(z, groupLevel:=120)
         Try
@@ -186,8 +176,8 @@ Public Class ConsumptionTests
 
     <Fact>
     Public Sub V2_CreateFirstPeriodWithTariffPrices()
-        Dim tarif = NewTarif()
-        Dim z = NewMeter(tarif)
+        Dim tarif = NewPricedTarif()
+        Dim z = NewTarifMeter(tarif)
         Dim v = OpenVerbrauch(z)
         Try
             Dim edit = AddPeriod(v)
@@ -208,7 +198,7 @@ Public Class ConsumptionTests
 
     <Fact>
     Public Sub V2_ManualEndDate()
-        Dim z = NewMeter(NewTarif())
+        Dim z = NewTarifMeter(NewPricedTarif())
         Execute("update t_em_zaehler set manuelleendeeingabe = true where zaehler_id = @p0", z)
         Dim v = OpenVerbrauch(z)
         Try
@@ -228,7 +218,7 @@ Public Class ConsumptionTests
 
     <Fact>
     Public Sub V2_MeterWithoutPeriod()
-        Dim z = NewMeter(NewTarif())
+        Dim z = NewTarifMeter(NewPricedTarif())
         Execute("update t_em_zaehler set zaehler_periode = 0 where zaehler_id = @p0", z)
         Dim v = OpenVerbrauch(z)
         Try
@@ -244,7 +234,7 @@ Public Class ConsumptionTests
 
     <Fact>
     Public Sub V3_EnterReadingAndSave()
-        Dim z = NewMeter(NewTarif())
+        Dim z = NewTarifMeter(NewPricedTarif())
         Dim anderer = Insert("t_em_versorger", "versorger_id", "name", Unique("Versorger"))
         Dim v = OpenVerbrauch(z)
         Try
@@ -274,7 +264,7 @@ Public Class ConsumptionTests
 
     <Fact>
     Public Sub V4_ChangeEndDateAndRecalculate()
-        Dim z = NewMeter(NewTarif())
+        Dim z = NewTarifMeter(NewPricedTarif())
         Dim v = OpenVerbrauch(z)
         Try
             Dim edit = AddPeriod(v)
@@ -298,7 +288,7 @@ Public Class ConsumptionTests
     Public Sub V3_ConnectedLoadKeepsItsFields()
         Const setting = "RKVView.Energiemanagement.ShowAnschlussleistungVerbrauchseingabe"
         TORTERIO.PropertyService.Values(setting) = True
-        Dim z = NewMeter(NewTarif())
+        Dim z = NewTarifMeter(NewPricedTarif())
         Dim v = OpenVerbrauch(z)
         Try
             Dim edit = AddPeriod(v)
@@ -322,8 +312,8 @@ Public Class ConsumptionTests
 
     <Fact>
     Public Sub V5_RecalculateCleansReversedLines()
-        Dim tarif = NewTarif()
-        Dim z = NewMeter(tarif)
+        Dim tarif = NewPricedTarif()
+        Dim z = NewTarifMeter(tarif)
         Dim v = OpenVerbrauch(z)
         Try
             AddPeriod(v)
@@ -345,11 +335,11 @@ Public Class ConsumptionTests
 
     <Fact>
     Public Sub V5_SumArticles()
-        Dim tarif = NewTarif()
+        Dim tarif = NewPricedTarif()
         Dim summe = NewArtikel("SU", "Summe Arbeit", "kWh", "ME")
         AddArtikel(tarif, summe, 30, 0, 0.01)
         Insert("t_em_artikelaufsummierungen", "autoid", "tarifrefid", tarif, "artikelrefid", summe, "zugewartikelid", ArtikelAt(tarif, 10), "mengekosten", "Menge")
-        Dim z = NewMeter(tarif)
+        Dim z = NewTarifMeter(tarif)
         Dim v = OpenVerbrauch(z)
         Try
             AddPeriod(v)
@@ -371,14 +361,14 @@ Public Class ConsumptionTests
 
     <Fact>
     Public Sub V6_DeleteLatestRecord()
-        Dim z = NewMeter(NewTarif())
+        Dim z = NewTarifMeter(NewPricedTarif())
         Dim first = NewRecord(z, "202101010000", "202112310000", 1000, 240)
         Dim second = NewRecord(z, "202201010000", "202212310000", 1200, 300)
         Execute("insert into t_em_verbrauch_detail (vb_id, posnr, zaehler_id) values (@p0, 10, @p1)", second, z)
         Dim v = OpenVerbrauch(z)
         Try
             Using d As New Dialogs(DialogResult.Yes)
-                ClickCell(Field(Of DataGridView)(v, "dgVerbrauch"), "colDelete", "colVBID", second)
+                ClickRow(Field(Of DataGridView)(v, "dgVerbrauch"), "colDelete", "colVBID", second)
                 Assert.Contains("Wollen Sie den Eintrag wirklich löschen?", d.Messages)
             End Using
             Assert.Equal(0L, Scalar("select count(*) from t_em_verbrauch_detail where vb_id = " & second))
@@ -392,9 +382,9 @@ Public Class ConsumptionTests
 
     <Fact>
     Public Sub V7_CopyRecordToAnotherMeter()
-        Dim tarif = NewTarif()
-        Dim z = NewMeter(tarif)
-        Dim ziel = NewMeter(tarif)
+        Dim tarif = NewPricedTarif()
+        Dim z = NewTarifMeter(tarif)
+        Dim ziel = NewTarifMeter(tarif)
         Dim zielEbb = CInt(Scalar("select ebb_id from t_em_zaehler where zaehler_id = " & ziel))
         Dim v = OpenVerbrauch(z)
         Try
@@ -430,7 +420,7 @@ Public Class ConsumptionTests
         NewRecord(z, "202001010000", "202012310000", 50, 10)
         Dim list = OpenMeterList(ebb)
         Try
-            ClickCell(Field(Of DataGridView)(list, "dgZaehler"), "colGenerateVerbrauch", "colZaehlerID", z)
+            ClickRow(Field(Of DataGridView)(list, "dgZaehler"), "colGenerateVerbrauch", "colZaehlerID", z)
             Dim gen = OpenForm(Of FGenerateVerbrauchEnergie)()
             Dim jahr = Now.Year
             Field(Of ComboBox)(gen, "cmbVon").SelectedItem = jahr
@@ -458,7 +448,7 @@ Public Class ConsumptionTests
         NewRecord(z, jahr & "03010000", jahr & "03310000", 100, 0)
         Dim list = OpenMeterList(ebb)
         Try
-            ClickCell(Field(Of DataGridView)(list, "dgZaehler"), "colGenerateVerbrauch", "colZaehlerID", z)
+            ClickRow(Field(Of DataGridView)(list, "dgZaehler"), "colGenerateVerbrauch", "colZaehlerID", z)
             Dim gen = OpenForm(Of FGenerateVerbrauchEnergie)()
             Field(Of ComboBox)(gen, "cmbVon").SelectedItem = jahr
             Field(Of ComboBox)(gen, "cmbBis").SelectedItem = jahr + 1
@@ -474,13 +464,13 @@ Public Class ConsumptionTests
 
     <Fact>
     Public Sub V10_DocumentsPerYear()
-        Dim z = NewMeter(NewTarif())
+        Dim z = NewTarifMeter(NewPricedTarif())
         NewRecord(z, "202101010000", "202112310000", 1000, 240)
         Dim ebb = CInt(Scalar("select ebb_id from t_em_zaehler where zaehler_id = " & z))
         Dim v = OpenVerbrauch(z)
         Try
             Using d As New Dialogs(DialogResult.Cancel)
-                ClickCell(Field(Of DataGridView)(v, "dgUebersicht"), "colDokumente", rowIndex:=0)
+                ClickCell(Field(Of DataGridView)(v, "dgUebersicht"), "colDokumente", 0)
                 Dim doc = Assert.IsType(Of TORTERIO.BLL.DRARALIO.FDoc)(d.Forms.Single())
                 Assert.Equal("Dokumente " & ebb & "-2021-" & z, doc.Text)
             End Using
@@ -491,8 +481,8 @@ Public Class ConsumptionTests
 
     <Fact>
     Public Sub V11_EditTariffFromConsumption()
-        Dim tarif = NewTarif()
-        Dim z = NewMeter(tarif)
+        Dim tarif = NewPricedTarif()
+        Dim z = NewTarifMeter(tarif)
         Dim v = OpenVerbrauch(z)
         Try
             AddPeriod(v)
@@ -510,7 +500,7 @@ Public Class ConsumptionTests
                                                         Field(Of TextBox)(f, "tbKurzcode").Text = kurz
                                                         Field(Of Button)(f, "cmdAbschliessen").PerformClick()
                                                     End Sub)
-                ClickCell(Field(Of DataGridView)(v, "dgVerbrauch"), "colTarif", rowIndex:=0)
+                ClickCell(Field(Of DataGridView)(v, "dgVerbrauch"), "colTarif", 0)
                 Assert.IsType(Of FModellEdit)(d.Forms.Single())
             End Using
             Assert.Equal(kurz, Scalar("select tarifabkuerz from t_em_tarif where tarif_id = " & tarif))
@@ -522,7 +512,7 @@ Public Class ConsumptionTests
 
     <Fact>
     Public Sub V12_PrintConsumptionEntry()
-        Dim z = NewMeter(NewTarif())
+        Dim z = NewTarifMeter(NewPricedTarif())
         Dim v = OpenVerbrauch(z)
         Try
             Dim edit = AddPeriod(v)
@@ -552,7 +542,7 @@ Public Class ConsumptionTests
 
     <Fact>
     Public Sub V13_ColourSettings()
-        Dim z = NewMeter(NewTarif())
+        Dim z = NewTarifMeter(NewPricedTarif())
         Dim v = OpenVerbrauch(z)
         Try
             Dim edit = AddPeriod(v)

@@ -1,22 +1,17 @@
-Imports GarlaRen
-
 ' The heating-degree-day imports (I1, I2) from the report window's tab "Zusatzliche Funktionen". They read
 ' ImportEnergiemanagement.mdb through the Jet OLE DB provider, a Windows DLL; here they run up to the
 ' template file, which is not shipped.
 Public Class HgtImportTests
 
     Private Sub Import(button As String, ParamArray expected As String())
-        Dim report = ReportHost.OpenReport({NewEbb()})
+        Dim report = OpenReport({})
         Try
-            Dim tabs = All(Of TabControl)(report).First(Function(t) t.TabPages.Cast(Of TabPage).Any(Function(p) p.Text = "Zusatzliche Funktionen"))
-            tabs.SelectedTab = tabs.TabPages.Cast(Of TabPage).First(Function(p) p.Text = "Zusatzliche Funktionen")
             Using d As New Dialogs(DialogResult.Yes)
-                Field(Of Button)(report, button).PerformClick()
+                Click(report, button)
                 Assert.Equal(expected, d.Messages)
             End Using
         Finally
-            report.Close()
-            CloseAll(Application.OpenForms.OfType(Of Form)().Last(Function(f) All(Of EMMain)(f).Any()))
+            CloseWindows()
         End Try
     End Sub
 

@@ -17,7 +17,7 @@ Public Class MeterReportTests
         Insert("t_em_hgt", "id", "adrhg", ort, "ort", ort, "jahr", 2021, "hgt", 3000.0)
         Insert("t_em_hgt", "id", "adrhg", ort, "ort", ort, "jahr", 2022, "hgt", 3300.0)
         Insert("t_em_zuw_bezgr_ebb", "id", "bezgr_id", 1, "ebb_id", ebb, "menge", 1000.0, "datumvon", "201001010000", "datumbis", "")
-        Dim z = NewMeter(NewTarif(), ebb)
+        Dim z = NewTarifMeter(NewPricedTarif(), ebb)
         NewRecord(z, "202101010000", "202112310000", 120000, 24000)
         NewRecord(z, "202201010000", "202212310000", 132000, 26400)
         Return z
@@ -32,7 +32,7 @@ Public Class MeterReportTests
         Dim ebb As Integer
         NewReportMeter(ebb)
         ' A second meter that does not count for the key figures.
-        Dim nebenzaehler = NewMeter(NewTarif(), ebb)
+        Dim nebenzaehler = NewTarifMeter(NewPricedTarif(), ebb)
         Execute("update t_em_zaehler set zaehl_ja = 'N' where zaehler_id = @p0", nebenzaehler)
         NewRecord(nebenzaehler, "202101010000", "202112310000", 1000, 200)
         Dim list = OpenMeterList(ebb)
@@ -59,7 +59,7 @@ Public Class MeterReportTests
     Public Sub R2_KeyFiguresOnlyForCountingMeters()
         Dim ebb As Integer
         NewReportMeter(ebb)
-        Dim nebenzaehler = NewMeter(NewTarif(), ebb)
+        Dim nebenzaehler = NewTarifMeter(NewPricedTarif(), ebb)
         Execute("update t_em_zaehler set zaehl_ja = 'N' where zaehler_id = @p0", nebenzaehler)
         NewRecord(nebenzaehler, "202101010000", "202112310000", 1000, 200)
         Dim list = OpenMeterList(ebb)

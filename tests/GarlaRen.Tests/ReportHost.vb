@@ -19,7 +19,7 @@ Public Module ReportHost
         Return report
     End Function
 
-    Public Iterator Function Nodes(list As TreeNodeCollection) As IEnumerable(Of TreeNode)
+    Private Iterator Function Nodes(list As TreeNodeCollection) As IEnumerable(Of TreeNode)
         For Each n As TreeNode In list
             Yield n
             For Each c In Nodes(n.Nodes) : Yield c : Next
