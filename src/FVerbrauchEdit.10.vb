@@ -313,13 +313,13 @@ Partial Public Class FVerbrauchEdit
             dgVerbrauch.Columns("colZaehlerkonstante").Visible = True
             dgVerbrauch.Columns("colZeitVon").Visible = True
             dgVerbrauch.Columns("colZeitBis").Visible = True
-            dgVerbrauch.Columns("colMeFaktor").Visible = True
+            dgVerbrauch.Columns("colMefaktor").Visible = True
             dgVerbrauch.Columns("colImgArtikelOrig").Visible = True
         Else
             dgVerbrauch.Columns("colZaehlerkonstante").Visible = False
             dgVerbrauch.Columns("colZeitVon").Visible = False
             dgVerbrauch.Columns("colZeitBis").Visible = False
-            dgVerbrauch.Columns("colMeFaktor").Visible = False
+            dgVerbrauch.Columns("colMefaktor").Visible = False
             dgVerbrauch.Columns("colImgArtikelOrig").Visible = False
         End If
 

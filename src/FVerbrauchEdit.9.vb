@@ -320,7 +320,7 @@ Partial Public Class FVerbrauchEdit
                                             ' inclusive day count of the query dates.
                                             beizeit = DateDiff("d", m_query_datum_von, m_query_datum_bis)
                                             m_MonDif2 = DateDiff(DateInterval.Month, m_query_datum_von, m_query_datum_bis)
-                                            mefaktor2Alt = dgVerbrauch("colMeFaktor", z).Value
+                                            mefaktor2Alt = dgVerbrauch("colMefaktor", z).Value
                                             ' And binds tighter than Or. A code above 9990 is
                                             ' applied when the factor is still 0, and any stored
                                             ' factor above 9990 is always recomputed.
@@ -351,19 +351,19 @@ Partial Public Class FVerbrauchEdit
                                         ' original. It is locked only when it equals the original
                                         ' and is 1.
                                         If dgVerbrauch("colMeFaktorALT", z).Value <> cell.Value Then
-                                            dgVerbrauch("colMeFaktor", z).ReadOnly = False
-                                            dgVerbrauch("colMeFaktor", z).Style.BackColor = m_colorActive
+                                            dgVerbrauch("colMefaktor", z).ReadOnly = False
+                                            dgVerbrauch("colMefaktor", z).Style.BackColor = m_colorActive
                                         Else
                                             If cell.Value = 1 Then
                                             Else
-                                                dgVerbrauch("colMeFaktor", z).ReadOnly = False
-                                                dgVerbrauch("colMeFaktor", z).Style.BackColor = m_colorActive
+                                                dgVerbrauch("colMefaktor", z).ReadOnly = False
+                                                dgVerbrauch("colMefaktor", z).Style.BackColor = m_colorActive
                                             End If
                                             If cell.Value <> 1 Then
-                                                dgVerbrauch("colMeFaktor", z).ReadOnly = False
-                                                dgVerbrauch("colMeFaktor", z).Style.BackColor = m_colorActive
+                                                dgVerbrauch("colMefaktor", z).ReadOnly = False
+                                                dgVerbrauch("colMefaktor", z).Style.BackColor = m_colorActive
                                             Else
-                                                dgVerbrauch("colMeFaktor", z).ReadOnly = True
+                                                dgVerbrauch("colMefaktor", z).ReadOnly = True
                                             End If
                                         End If
 
@@ -393,14 +393,14 @@ Partial Public Class FVerbrauchEdit
                                                 dr("Menge") = (menge_alt - menge_neu)
                                             End If
                                             ' A start price of 0 leaves the row's price unchanged.
-                                            If Not dgVerbrauch("colPreisA", z).Value = 0 Then
-                                                dr("preis") = FormatNumber(dgVerbrauch("colPreisA", z).Value, 6)
+                                            If Not dgVerbrauch("colpreisA", z).Value = 0 Then
+                                                dr("preis") = FormatNumber(dgVerbrauch("colpreisA", z).Value, 6)
                                             End If
                                         Else
                                             ' These are column-wide settings, so a single non-LA
                                             ' row hides both price columns for every row.
-                                            dgVerbrauch.Columns("colPreisA").Visible = False
-                                            dgVerbrauch.Columns("colPreisE").Visible = False
+                                            dgVerbrauch.Columns("ColPreisA").Visible = False
+                                            dgVerbrauch.Columns("ColPreisE").Visible = False
                                             If Not myart = "ZD" Then
                                                 dgVerbrauch("colPreis", z).ReadOnly = False
                                                 dgVerbrauch("colPreis", z).Style.BackColor = m_colorActive

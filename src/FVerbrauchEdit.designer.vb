@@ -846,7 +846,7 @@ Partial Class FVerbrauchEdit
     Friend WithEvents cms As System.Windows.Forms.ContextMenuStrip
     Friend WithEvents cmsVerbrauchBerrechnen As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents chkSpaltenEinblenden As System.Windows.Forms.CheckBox
-    Friend WithEvents dgVerbrauch As System.Windows.Forms.DataGridView
+    Friend WithEvents dgVerbrauch As TORTERIO.TORTERIO_DataGridView
     Friend WithEvents tbLagerErstpreis As System.Windows.Forms.TextBox
     Friend WithEvents Label12 As System.Windows.Forms.Label
     Friend WithEvents Label13 As System.Windows.Forms.Label
