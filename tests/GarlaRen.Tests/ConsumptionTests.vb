@@ -244,6 +244,7 @@ Public Class ConsumptionTests
             Field(Of ToolStripMenuItem)(edit, "cmsVerbrauchBerrechnen").PerformClick()
             Field(Of ComboBox)(edit, "cbEnergieversorger").SelectedValue = anderer
             Field(Of TextBox)(edit, "tbAnmerkung").Text = "abgelesen"
+            Field(Of TextBox)(edit, "tbPeriode").Text = "2021"
             Field(Of Button)(edit, "cmdSave").PerformClick()
             Dim r = Verbrauch(vb)
             Assert.Equal(1500.0, CDbl(r("gmeh")))
@@ -251,6 +252,7 @@ Public Class ConsumptionTests
             Assert.Equal(432.0, CDbl(r("gmko")))
             Assert.Equal(366, CInt(r("tage")))
             Assert.Equal("abgelesen", r("anmerkung"))
+            Assert.Equal(2021, CInt(r("jahr")))
             Assert.Equal(anderer, CInt(r("versorger_id")))
             Assert.Equal(1500.0, CDbl(Detail(vb, 10)("menge_e")))
             Assert.Equal(1500.0, CDbl(Detail(vb, 10)("menge")))
