@@ -1,6 +1,6 @@
 ' Stand-in for the host's themed WinForms controls (TORTERIO_DataGridView, TORTERIO_TreeView,
 ' TORTERIO_LinkColumn, the *CellStyleDG cell styles) and the plug-in header (TORTERIO.PlugInLib.ucHeader):
-' the WinForms base classes plus the Theme the designers assign.
+' the WinForms base classes plus the Theme the designers assign; the grid does what .NET's grid does where Mono's differs.
 Imports TORTERIO.TORTERIO_Theming.Themes
 
 Namespace TORTERIO

@@ -3,12 +3,6 @@ Imports GarlaRen
 ' The meter views of a building (ucZaehler and what it opens) as a user runs them from the pool.
 Public Class MeterTests
 
-    ' The meter list of a new building, opened from its tree node.
-    Private Function OpenMeters(ebb As Integer, Optional allowWrite As Boolean = True, Optional groupLevel As Integer = 100) As ucZaehler
-        Dim pool = OpenPool(allowWrite, groupLevel)
-        Return OpenView(Of ucZaehler)(pool, NodeOf(Of EbbNode)(pool, ebb))
-    End Function
-
     Private Function Grid(meters As ucZaehler) As DataGridView
         Return Field(Of DataGridView)(meters, "dgZaehler")
     End Function
@@ -31,7 +25,7 @@ Public Class MeterTests
         Dim active = NewZaehler(ebb)
         Dim inactive = NewZaehler(ebb)
         Execute("update t_em_zaehler set datum_ende = '201912310000' where zaehler_id = @p0", inactive)
-        Dim meters = OpenMeters(ebb)
+        Dim meters = OpenMeterList(ebb)
         Assert.Equal({active}, Ids(meters))
         Assert.Equal("Z", CStr(Grid(meters).Rows(0).Cells("colZaehlerBeschr").Value).Substring(0, 1))
 
@@ -53,7 +47,7 @@ Public Class MeterTests
     <Fact>
     Public Sub Z2_QuickAddMeter()
         Dim ebb = NewEbbOnProperty(NewEbbTyp())
-        Dim meters = OpenMeters(ebb)
+        Dim meters = OpenMeterList(ebb)
         Dim name = Unique("Hauptzähler")
         Field(Of TextBox)(meters, "TextBox1").Text = name
         Field(Of ComboBox)(meters, "cbGruppe").SelectedValue = 10
@@ -72,7 +66,7 @@ Public Class MeterTests
         Dim ebb = NewEbbOnProperty(NewEbbTyp())
         Dim z = NewZaehler(ebb)
         Dim tarif = Insert("t_em_tarif", "tarif_id", "gruppe", 10, "bezeichnung", Unique("Tarif"), "tarifabkuerz", Unique("T"))
-        Dim meters = OpenMeters(ebb)
+        Dim meters = OpenMeterList(ebb)
         ClickCell(Grid(meters), "colEdit", RowOf(Grid(meters), "colZaehlerID", z))
         Dim editor = All(Of FZaehlerEdit)(meters).Single()
         Dim nr = Unique("ZNR")
@@ -101,7 +95,7 @@ Public Class MeterTests
     Public Sub Z4_DeleteMeter()
         Dim ebb = NewEbbOnProperty(NewEbbTyp())
         Dim z = NewZaehler(ebb)
-        Dim meters = OpenMeters(ebb)
+        Dim meters = OpenMeterList(ebb)
         Using d As New Dialogs(DialogResult.Yes)
             ClickCell(Grid(meters), "colDelete", RowOf(Grid(meters), "colZaehlerID", z))
             Assert.Equal({"Wollen Sie den Eintrag wirklich löschen?"}, d.Messages)
@@ -115,7 +109,7 @@ Public Class MeterTests
     Public Sub Z5_InitialReadings()
         Dim ebb = NewEbbOnProperty(NewEbbTyp())
         Dim z = NewZaehler(ebb, 10, NewTarifMitZaehlerstand(10))
-        Dim meters = OpenMeters(ebb)
+        Dim meters = OpenMeterList(ebb)
         Dim row = RowOf(Grid(meters), "colZaehlerID", z)
         Assert.Equal("(1)  zugewiesen", Grid(meters).Rows(row).Cells("lnkSpalte").Value)
         ClickCell(Grid(meters), "lnkSpalte", row)
@@ -142,7 +136,7 @@ Public Class MeterTests
         Dim ebb = NewEbbOnProperty(NewEbbTyp())
         Dim z = NewZaehler(ebb)
         Dim file = IO.Path.GetTempFileName()
-        Dim meters = OpenMeters(ebb)
+        Dim meters = OpenMeterList(ebb)
         Using d As New Dialogs(DialogResult.OK, Sub(f)
                                                     Field(Of TextBox)(f, "m_path").Text = file
                                                     Dim add = Field(Of LinkLabel)(f, "m_add")
@@ -166,7 +160,7 @@ Public Class MeterTests
         Execute("insert into torterio_dox.sec_assign (id1, id2, xid) values (@p0, 'APP-1', 10)", uid & "root")
         Execute("insert into torterio_dox.plans (hid, ref_type, dwf_name, rkv_id, handle) values (@p0, 'Grundriss', 'EG.dwf', '', 'A1'), (@p0, 'Zeichnungsreferenz', 'OG.dwf', 'RKV-9', '')", hid & ".7")
         Execute("update t_em_zaehler set pidx_uid = @p0 where zaehler_id = @p1", uid, z)
-        Dim meters = OpenMeters(ebb)
+        Dim meters = OpenMeterList(ebb)
         Dim row = RowOf(Grid(meters), "colZaehlerID", z)
         Using d As New Dialogs(DialogResult.OK)
             ClickCell(Grid(meters), "colGoToDox", row)
@@ -181,7 +175,7 @@ Public Class MeterTests
         Dim ebb = NewEbbOnProperty(NewEbbTyp())
         Dim summe = NewZaehler(ebb)
         Dim teil = NewZaehler(ebb)
-        Dim meters = OpenMeters(ebb)
+        Dim meters = OpenMeterList(ebb)
         ClickCell(Grid(meters), "colEdit", RowOf(Grid(meters), "colZaehlerID", summe))
         Dim editor = All(Of FZaehlerEdit)(meters).Single()
         Field(Of CheckBox)(editor, "chkSummenzaehler").Checked = True
@@ -208,7 +202,7 @@ Public Class MeterTests
         Dim ebb = NewEbbOnProperty(NewEbbTyp())
         Dim referenz = NewZaehler(ebb)
         Dim other = NewZaehler(NewEbbOnProperty(NewEbbTyp()))
-        Dim meters = OpenMeters(ebb)
+        Dim meters = OpenMeterList(ebb)
         ClickCell(Grid(meters), "colEdit", RowOf(Grid(meters), "colZaehlerID", referenz))
         Dim editor = All(Of FZaehlerEdit)(meters).Single()
         Dim listed As New List(Of String)
@@ -229,7 +223,7 @@ Public Class MeterTests
     <Fact>
     Public Sub Z10_EnergyMeasuresOfTheBuilding()
         Dim ebb = NewEbbOnProperty(NewEbbTyp())
-        Dim meters = OpenMeters(ebb)
+        Dim meters = OpenMeterList(ebb)
         Dim name = Unique("Fenstertausch")
         Dim shown = -1
         Using New Dialogs(DialogResult.Yes, Sub(f)
@@ -252,7 +246,7 @@ Public Class MeterTests
         Dim ebb = NewEbbOnProperty(NewEbbTyp())
         Dim z = NewZaehler(ebb, 20)
         Execute("update t_em_zaehler set datum_lverbrauch = '202103150000' where zaehler_id = @p0", z)
-        Dim meters = OpenMeters(ebb)
+        Dim meters = OpenMeterList(ebb)
         Dim row = Grid(meters).Rows(RowOf(Grid(meters), "colZaehlerID", z))
         Assert.Equal("15.03.2021", row.Cells("colDatum").Value)
         Close(meters)
@@ -262,7 +256,7 @@ Public Class MeterTests
     Public Sub MeterList_ReadersAndLevel500AddNoMeters()
         Dim ebb = NewEbbOnProperty(NewEbbTyp())
         Dim z = NewZaehler(ebb)
-        Dim reader = OpenMeters(ebb, allowWrite:=False)
+        Dim reader = OpenMeterList(ebb, allowWrite:=False)
         Assert.False(Field(Of Button)(reader, "cmdAdd").Enabled)
         Assert.False(Grid(reader).Columns.Contains("colGenerateVerbrauch"))
         Using d As New Dialogs(DialogResult.Yes)
@@ -272,7 +266,7 @@ Public Class MeterTests
         Assert.Equal(1, CInt(Scalar("select count(*) from t_em_zaehler where zaehler_id = " & z)))
         Close(reader)
 
-        Dim level500 = OpenMeters(ebb, groupLevel:=500)
+        Dim level500 = OpenMeterList(ebb, groupLevel:=500)
         Assert.False(Field(Of Button)(level500, "cmdAdd").Enabled)
         Assert.False(Field(Of TextBox)(level500, "TextBox1").Enabled)
         Assert.False(Field(Of ComboBox)(level500, "cbGruppe").Enabled)
@@ -284,7 +278,7 @@ Public Class MeterTests
     Public Sub EditMeter_NoChoiceIsStoredEmptyAndReadersCannotSave()
         Dim ebb = NewEbbOnProperty(NewEbbTyp())
         Dim z = NewZaehler(ebb, 10, NewTarifMitZaehlerstand(10))
-        Dim meters = OpenMeters(ebb)
+        Dim meters = OpenMeterList(ebb)
         ClickCell(Grid(meters), "colEdit", RowOf(Grid(meters), "colZaehlerID", z))
         Dim editor = All(Of FZaehlerEdit)(meters).Single()
         Field(Of ComboBox)(editor, "cbTarif").SelectedValue = -1
@@ -295,7 +289,7 @@ Public Class MeterTests
         Assert.Equal(0, CInt(row("subzaehler_id")))
         Close(meters)
 
-        Dim reader = OpenMeters(ebb, allowWrite:=False)
+        Dim reader = OpenMeterList(ebb, allowWrite:=False)
         ClickCell(Grid(reader), "colEdit", RowOf(Grid(reader), "colZaehlerID", z))
         Assert.False(Field(Of Button)(All(Of FZaehlerEdit)(reader).Single(), "cmdSave").Enabled)
         Close(reader)
@@ -307,7 +301,7 @@ Public Class MeterTests
         Dim without = NewZaehler(ebb)
         Dim unknown = NewZaehler(ebb)
         Execute("update t_em_zaehler set pidx_uid = @p0 where zaehler_id = @p1", Unique("UID"), unknown)
-        Dim meters = OpenMeters(ebb)
+        Dim meters = OpenMeterList(ebb)
         Using d As New Dialogs(DialogResult.OK)
             ClickCell(Grid(meters), "colGoToDox", RowOf(Grid(meters), "colZaehlerID", without))
             ClickCell(Grid(meters), "colGoToPlan", RowOf(Grid(meters), "colZaehlerID", unknown))
@@ -322,7 +316,7 @@ Public Class MeterTests
         Dim z = NewZaehler(ebb, 10, NewTarifMitZaehlerstand(10))
         Dim artikel = CInt(Scalar("select artikel_id from q_zd_artikel where zaehler_id = " & z))
         Execute("insert into t_em_zaehler_stand (zaehler_id, artikel_id, menge, datum) values (@p0, @p1, 10, '20200101')", z, artikel)
-        Dim meters = OpenMeters(ebb)
+        Dim meters = OpenMeterList(ebb)
         ClickCell(Grid(meters), "lnkSpalte", RowOf(Grid(meters), "colZaehlerID", z))
         Dim erst = All(Of FZaehlerErst)(meters).Single()
         Dim readings = Field(Of DataGridView)(erst, "dgErstzaehler")
@@ -355,7 +349,7 @@ Public Class MeterTests
         Execute("update t_em_zaehler set issummenzaehler = true where zaehler_id = @p0", z)
         Insert("t_em_zaehler_aufsummierung", "autoid", "zaehler_id", z, "zaehler_idsum", other)
         Insert("t_em_zaehler_subzaehler_mehrfach", "autoid", "zaehlerrefid", z, "zaehlerid", other)
-        Dim meters = OpenMeters(ebb)
+        Dim meters = OpenMeterList(ebb)
         ClickCell(Grid(meters), "colEdit", RowOf(Grid(meters), "colZaehlerID", z))
         Dim editor = All(Of FZaehlerEdit)(meters).Single()
         For Each button In {"cmdAufsummierung", "cmdMehrfach"}
