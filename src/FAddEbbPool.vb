@@ -131,7 +131,7 @@ Public Class FAddEbbPool
             Dim p_sSQl As String = "SELECT liegid,  wirtschaftskoerper  + ' - '+  liegid + '  (' + strasse + ')' as anzeige   FROM T_LIEGENSCHAFT where liegid > '000000' "
 
             ' Sql String
-            If chkAufgelassen.Checked = True Then
+            If chkAufgelassen.Checked = False Then
                 p_sSQl &= " and eigentuemer not like 'AUFGELASSEN'   "
             End If
             p_sSQl &= " order by wirtschaftskoerper,LIEGID"

@@ -371,6 +371,8 @@ Public Class FBezugsgroessen
                 If dt.Rows.Count > 0 Then
                     m_SumNetto += GetNettoFlaeche(m_datasource, dt.Rows(0)("rkv_id").ToString.Substring(0, 6), tmpnettoDt, True)
                 End If
+                m_SumBrutto = GesammtGesFl
+                m_sumBehFl = GesammtBehflNetto
                 lbBrutto.Text = "Bruttofläche : " & FormatNumber(GesammtGesFl, 2) & " m²"
                 lbNetto.Text = "Nettofläche : " & FormatNumber(m_SumNetto, 2) & " m²"
                 lbFaktor.Text = "Umrechnungsfaktor : " & FormatNumber(GesammtGesFl / m_SumNetto, 2)

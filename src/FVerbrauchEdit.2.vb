@@ -270,6 +270,13 @@ Partial Public Class FVerbrauchEdit
         Try
             If m_AddErfolgreich = True Then
                 dgVerbrauch.DefaultCellStyle.BackColor = Color.PaleGoldenrod
+                ' The user's colours from "Farben" (ucColor): 1st row, 2nd row and input cells.
+                Dim farben = m_datasource.RunQuery("select * from t_em_color where uid = @uid", {m_datasource.GetNewParameter("uid", m_UID)})
+                If farben.Rows.Count > 0 Then
+                    dgVerbrauch.DefaultCellStyle.BackColor = ColorTranslator.FromHtml(farben.Rows(0)("color1"))
+                    dgVerbrauch.AlternatingRowsDefaultCellStyle.BackColor = ColorTranslator.FromHtml(farben.Rows(0)("color2"))
+                    m_colorActive = ColorTranslator.FromHtml(farben.Rows(0)("selectedcolor"))
+                End If
                 dgVerbrauch.DefaultCellStyle.SelectionBackColor = Color.LightGray
                 FormatGrid()
                 cmsVerbrauchRechnen(True)

@@ -189,7 +189,7 @@ Public Class ucEBBMain
             Next
 
             strSQL = "select distinct LIEGID,ebb.ebb_id ,'99999' + convert(nvarchar,ebb.ebb_id) as id, bezeichnung as name,typ_id as PID,30 as classid " & vbNewLine
-            strSQL &= ",(select distinct LIEGID + ',' as [text()] from T_EM_EBB_RKV rkv where rkv.EBB_ID = ebb.EBB_ID for XML path('')) as liegids" & vbNewLine
+            strSQL &= ",(select distinct LIEG_ID + ',' as [text()] from T_EM_EBB_RKV rkv where rkv.EBB_ID = ebb.EBB_ID for XML path('')) as liegids" & vbNewLine
             strSQL &= "from t_em_ebb ebb" & vbNewLine
             strSQL &= " where len(bezeichnung + '') > 0 and (ausblenden = 0 or ausblenden is null)" & vbNewLine
             strSQL &= "order by bezeichnung" & vbNewLine

@@ -53,13 +53,14 @@ INSERT INTO t_em_lookup (type, short, long) VALUES
     ('abteilung_OEN', '86.10', 'Krankenhäuser');
 
 -- ent_id 6 is gas (the supplier's calorific correction applies to it); en_art W heat, E electricity, WA water.
-INSERT INTO t_em_energie (ent_id, name, kurzbez, einheit, en_art, gruppe, eh) VALUES
-    (1, 'Fernwärme', 'FW', 'kWh', 'W', 1, 'kWh'),
-    (2, 'Heizöl', 'HÖ', 'l', 'W', 2, 'l'),
-    (3, 'Holz', 'HO', 'kg', 'W', 3, 'kg'),
-    (6, 'Erdgas', 'GA', 'm³', 'W', 2, 'm³'),
-    (10, 'Strom', 'ST', 'kWh', 'E', 10, 'kWh'),
-    (20, 'Wasser', 'WA', 'm³', 'WA', 20, 'm³');
+-- heizwert: kWh per unit, which the reports divide by when converting into a chosen unit (water has none: 1).
+INSERT INTO t_em_energie (ent_id, name, kurzbez, einheit, en_art, gruppe, eh, heizwert) VALUES
+    (1, 'Fernwärme', 'FW', 'kWh', 'W', 1, 'kWh', 1),
+    (2, 'Heizöl', 'HÖ', 'l', 'W', 2, 'l', 10),
+    (3, 'Holz', 'HO', 'kg', 'W', 3, 'kg', 4),
+    (6, 'Erdgas', 'GA', 'm³', 'W', 2, 'm³', 10),
+    (10, 'Strom', 'ST', 'kWh', 'E', 10, 'kWh', 1),
+    (20, 'Wasser', 'WA', 'm³', 'WA', 20, 'm³', 1);
 
 -- Supplier 2 is given to every new meter.
 INSERT INTO t_em_versorger (versorger_id, name) VALUES (2, 'Standardversorger');

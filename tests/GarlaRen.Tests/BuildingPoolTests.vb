@@ -47,6 +47,8 @@ Public Class BuildingPoolTests
         Dim without = NewEbb(typ)
         Dim deniedLieg = NewLiegenschaft()
         Dim denied = NewEbbOnProperty(typ, deniedLieg)
+        ' Its own liegid is readable; the link to the denied property (t_em_ebb_rkv) decides.
+        Execute("update t_em_ebb set liegid = @p0 where ebb_id = @p1", NewLiegenschaft(), denied)
         Dim deniedTyp = NewEbbTyp()
         NewEbbOnProperty(deniedTyp, deniedLieg)
         TORTERIO.DRARALIOSecurityProvider.ProjectRights(deniedLieg) = New TORTERIO.DRARALIOSecurityPolicy With {.AllowRead = False, .GroupLevel = 120}
@@ -369,6 +371,21 @@ Public Class BuildingPoolTests
         Assert.Equal({"Bitte wählen Sie eine Liegenschaft aus!", "Bitte wählen Sie ein Objekt aus.", "Bitte geben Sie einen Wirtschaftskörper an. "}, d.Messages)
         Assert.Equal(Scalar("select wirtschaftskoerper from t_liegenschaft where liegid = '" & liegid & "'"), kept)
         Assert.Equal(0, CInt(Scalar("select count(*) from t_em_ebb where typ_id = " & typ)))
+    End Sub
+
+    <Fact>
+    Public Sub AddBuilding_AbandonedPropertiesListedOnlyWhenTicked()
+        Dim aufgelassen = NewLiegenschaft()
+        Execute("update t_liegenschaft set eigentuemer = 'AUFGELASSEN' where liegid = @p0", aufgelassen)
+        Dim listed As New List(Of Boolean)
+        AddBuilding(NewEbbTyp(), Sub(f)
+                                     Dim liste = Field(Of ComboBox)(f, "cbLiegID")
+                                     listed.Add(DirectCast(liste.DataSource, DataTable).Select("liegid = '" & aufgelassen & "'").Length > 0)
+                                     Field(Of CheckBox)(f, "chkAufgelassen").Checked = True
+                                     listed.Add(DirectCast(liste.DataSource, DataTable).Select("liegid = '" & aufgelassen & "'").Length > 0)
+                                     Field(Of Button)(f, "cmdClose").PerformClick()
+                                 End Sub)
+        Assert.Equal({False, True}, listed)
     End Sub
 
     <Fact>

@@ -560,7 +560,16 @@ Public Class ConsumptionTests
                 Assert.Equal({"Formular muss neu geladen werden."}, d.Messages)
             End Using
             Assert.Equal("PaleGoldenrod", Scalar("select color1 from t_em_color where uid = 1"))
+            ' Reloaded, the editor shows the user's colours: 1st row, 2nd row and input cells.
+            Execute("update t_em_color set selectedcolor = 'Yellow' where uid = 1")
+            Dim vb = LastRecord(z)
+            Field(Of Button)(edit, "cmdExit").PerformClick()
+            Dim grid = Field(Of DataGridView)(EditRecord(v, vb), "dgVerbrauch")
+            Assert.Equal(Drawing.Color.PaleGoldenrod, grid.DefaultCellStyle.BackColor)
+            Assert.Equal(Drawing.Color.Cornsilk, grid.AlternatingRowsDefaultCellStyle.BackColor)
+            Assert.Equal(Drawing.Color.Yellow, grid.Rows(0).Cells("colMenge").Style.BackColor)
         Finally
+            Execute("delete from t_em_color where uid = 1")
             CloseAll(v)
         End Try
     End Sub

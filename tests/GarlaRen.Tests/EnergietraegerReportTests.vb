@@ -25,6 +25,25 @@ Public Class EnergietraegerReportTests
         End Try
     End Sub
 
+    ''' <summary>A unit chosen: a seeded carrier's amount is divided by its heating value (Heizöl: 10 kWh/l) and multiplied by the unit's factor.</summary>
+    <Fact>
+    Public Sub J13_SeededCarrierInTheChosenUnit()
+        Dim p = TraegerPool.Create()
+        Dim eid = Insert("t_em_energie_einheiten_def", "id", "name", Unique("Einheit"), "beschr", "J13", "einheit", "MJ")
+        Insert("t_em_energie_einheiten", "id", "eid", eid, "ent_id", 2, "einheit", "MJ", "faktor", 3.6)
+        Insert("t_em_emission", "id", "em_id", 5, "ent_id", 2, "jahr", 2020, "faktor", 300.0)
+        p.AddZaehler(p.Ebb, 2, 1000)
+        Dim report = OpenReport({p.Ebb})
+        Try
+            Field(Of ComboBox)(report, "cbEinheit").SelectedValue = eid
+            TraegerPool.Run(report, 2020, 2020, "cmdReport")
+            Dim ws = TraegerPool.Sheet("Grunddaten")
+            Assert.Equal(360.0, CDbl(TraegerPool.Cell(ws, TraegerPool.Row(ws, "Heizöl", p.TypName), 85)), 6)
+        Finally
+            TraegerPool.Close(report)
+        End Try
+    End Sub
+
     <Fact>
     Public Sub J14_Knotenreport()
         Dim p = TraegerPool.Create()

@@ -173,7 +173,14 @@ Public Class MasterDataDialogTests
     <Fact>
     Public Sub D07_BezugsgroessenBearbeitenUndLoeschen()
         Watch()
-        Dim ebb = NewEbbOnProperty(NewEbbTyp())
+        Dim liegid = NewLiegenschaft()
+        Dim ebb = NewEbbOnProperty(NewEbbTyp(), liegid)
+        ' gross 500 m², net 350 m², of which 275 m² heated: Bezugsgröße 1 prefills 500 / 350 * 275
+        Dim geschoss = liegid & "-001-001"
+        TestData.Execute("insert into qrr_geschossflaeche (rkv_id, geschossflaeche) values (@p0, '500')", geschoss)
+        TestData.Execute("insert into qrr_raum (rkv_id, flaeche) values (@p0, 275), (@p1, 75)", geschoss & "-0001", geschoss & "-0002")
+        TestData.Execute("insert into t_items_area (rkv_id) values (@p0), (@p1)", geschoss & "-0001", geschoss & "-0002")
+        TestData.Execute("insert into t_em_energieflaechen (rkv_id, bereichsid, percent) values (@p0, 1, 100)", geschoss & "-0001")
         Dim erste = TestData.Insert("t_em_zuw_bezgr_ebb", "id", "bezgr_id", 6, "ebb_id", ebb, "menge", 3.0, "datumvon", "202001010000", "datumbis", "202012310000")
         Dim zweite = TestData.Insert("t_em_zuw_bezgr_ebb", "id", "bezgr_id", 6, "ebb_id", ebb, "menge", 3.2, "datumvon", "202101010000", "datumbis", "")
         Dim typ = CInt(Scalar("select typ_id from t_em_ebb where ebb_id = " & ebb))
@@ -182,6 +189,8 @@ Public Class MasterDataDialogTests
         Dim messages As New List(Of String)
         Using Answer(DialogResult.OK, Sub(f)
                                           Dim g = Field(Of DataGridView)(f, "dgBezug")
+                                          Field(Of ComboBox)(f, "cbBezug").SelectedValue = 1
+                                          Assert.Equal("392,86", Field(Of TextBox)(f, "tbMenge").Text)
                                           Assert.Equal("01.01.2020", CStr(g.Rows(RowOf(g, "colID", erste)).Cells("colCalendar").Value))
                                           EditCell(g, RowOf(g, "colID", erste), "colMenge", "3,4")
                                           EditCell(g, RowOf(g, "colID", erste), "colKommentar", "Zubau")
