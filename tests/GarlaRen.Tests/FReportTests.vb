@@ -101,6 +101,8 @@ Public Class FReportTests
         Assert.Equal(2021, CInt(Cell(sheet, 3, 8)))
         Dim summen As Excel.Worksheet = book.Worksheets(2)
         Assert.Equal(4000.0, CDbl(Cell(summen, 2, 2)))
+        ' The annual sums are SUMPRODUCTs over the matching Grunddaten rows.
+        Assert.Equal({50000.0, 50000.0, 4000.0}, {Cell(summen, 2, 3), Cell(summen, 2, 7), Cell(summen, 2, 8)}.Select(Function(v) CDbl(v)))
         Dim gebaeude As Excel.Worksheet = book.Worksheets("Gebäudeübersicht")
         Assert.Equal(Scalar("select bezeichnung from t_em_ebb where ebb_id = " & ebb) & " (" & ebb & ")", Cell(gebaeude, 20, 1))
         Assert.Equal("2021", CStr(Cell(gebaeude, 42, 3)))

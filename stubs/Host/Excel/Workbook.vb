@@ -14,6 +14,7 @@ Namespace Microsoft.Office.Interop.Excel
         Friend Sub New(app As Application, package As ExcelPackage)
             Application = app
             Me.Package = package
+            package.Workbook.FormulaParserManager.AddOrReplaceFunction("sumproduct", New SumProduct(package.Workbook))
             Worksheets = New Sheets(Me)
             ActiveSheet = Worksheets.List(0)
             m_dirty = True
