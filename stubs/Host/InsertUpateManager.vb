@@ -49,7 +49,8 @@ Namespace TORTERIO.BLL
 
         ''' <summary>
         ''' A number the plug-in hands over as text, with a decimal point or, formatted by the user's
-        ''' culture, a decimal comma, is written to a numeric column as that number.
+        ''' culture, a decimal comma, is written to a numeric column as that number; an empty text
+        ''' as 0, as SQL Server converts it.
         ''' </summary>
         Private Function ColumnValue(column As String, value As Object) As Object
             Dim text = TryCast(value, String)
@@ -61,6 +62,7 @@ Namespace TORTERIO.BLL
             End If
             Dim type = If(columns.Contains(column), columns(column).DataType, Nothing)
             Dim number As Double
+            If (type Is GetType(Double) OrElse type Is GetType(Single)) AndAlso text.Trim() = "" Then Return 0.0
             If (type Is GetType(Double) OrElse type Is GetType(Single) OrElse type Is GetType(Decimal)) AndAlso
                Double.TryParse(text.Replace(",", "."), NumberStyles.Float, CultureInfo.InvariantCulture, number) Then Return number
             Return value

@@ -158,13 +158,17 @@ Public Class MasterDataTariffTests
         Assert.Equal("1,5 kWh 20 ME", CStr(Query("select faktor::text || ' ' || mengeneinheit || ' ' || mwst || ' ' || art from t_em_artikel where artikel_id = " & artikel).Rows(0)(0)).Replace(".", ","))
         Assert.Equal("kWh", g.Rows(RowOf(g, "colID", artikel)).Cells("colMenge").Value)
 
+        Dim messages As List(Of String) = Nothing
         Using d = Answer(DialogResult.OK, Sub(f)
                                                     Field(Of ComboBox)(f, "cmbCopyArtikel").Text = "Ja"
-                                                    Field(Of Button)(f, "cmdAbschliessen").PerformClick()
+                                                    Pick(Field(Of ComboBox)(f, "cbMwst"), "Bitte wählen")
+                                                    messages = Inner(Sub() Field(Of Button)(f, "cmdAbschliessen").PerformClick())
                                                 End Sub)
             ClickCell(g, "colEdit", RowOf(g, "colID", artikel))
         End Using
-        Assert.Equal(1.5, CDbl(Scalar("select faktor from t_em_artikel where gruppe = 10 and name = '" & name & " (Duplikat)'")))
+        Assert.Empty(messages)
+        ' MwSt left on "Bitte wählen" is stored as 0.
+        Assert.Equal("1.5 0", Query("select faktor || ' ' || mwst from t_em_artikel where gruppe = 10 and name = '" & name & " (Duplikat)'").Rows(0)(0))
 
         ' A factor of 0 is refused and nothing is written, though the dialog closes.
         Using d = Answer(DialogResult.OK, Sub(f)
