@@ -87,6 +87,14 @@ Namespace TORTERIO
             End Property
         End Class
 
+        ' A bound column sorts by its property whatever the case of its DataPropertyName, as WinForms on .NET does
+        ' (Mono looks the property up case-sensitively and fails).
+        Public Overrides Sub Sort(dataGridViewColumn As DataGridViewColumn, direction As ComponentModel.ListSortDirection)
+            Dim found = If(DataSource Is Nothing, Nothing, BindingContext(DataSource, DataMember).GetItemProperties().Find(dataGridViewColumn.DataPropertyName, True))
+            If found IsNot Nothing Then dataGridViewColumn.DataPropertyName = found.Name
+            MyBase.Sort(dataGridViewColumn, direction)
+        End Sub
+
         ' Leaving the grid commits the edited row to its data source, as WinForms on .NET does (Mono keeps the row in edit).
         Protected Overrides Sub OnValidating(e As System.ComponentModel.CancelEventArgs)
             MyBase.OnValidating(e)

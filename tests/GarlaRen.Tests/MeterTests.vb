@@ -33,6 +33,11 @@ Public Class MeterTests
         Assert.Equal({active, inactive}.OrderBy(Function(z) z), Ids(meters).OrderBy(Function(z) z))
         Dim row = Grid(meters).Rows(RowOf(Grid(meters), "colZaehlerID", inactive))
         Assert.EndsWith("INAKTIV", CStr(row.Cells("colDatum").FormattedValue))
+        ' Two clicks on the header "NR. / Bezeichnung" sort by it, the second one descending.
+        Dim header = New DataGridViewCellMouseEventArgs(Grid(meters).Columns("colZaehlerBeschr").Index, -1, 0, 0, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
+        Invoke(Grid(meters), "OnColumnHeaderMouseClick", header)
+        Invoke(Grid(meters), "OnColumnHeaderMouseClick", header)
+        Assert.Equal({active, inactive}.OrderByDescending(Function(z) CStr(Scalar("select zaehler_nr from t_em_zaehler where zaehler_id = " & z))), Ids(meters))
 
         Field(Of TextBox)(meters, "DataGridFilterBox1").Text = CStr(Scalar("select zaehler_name from t_em_zaehler where zaehler_id = " & inactive))
         Dim until = Now.AddMilliseconds(800)
