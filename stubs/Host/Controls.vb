@@ -52,13 +52,40 @@ Namespace TORTERIO
             MyBase.OnCellFormatting(e)
             Dim col = TryCast(If(e.ColumnIndex >= 0, Columns(e.ColumnIndex), Nothing), DataGridViewImageColumn)
             If col IsNot Nothing AndAlso Not col.ValuesAreIcons AndAlso TypeOf e.Value Is Icon Then e.Value = DirectCast(e.Value, Icon).ToBitmap()
+            Dim shown = ComboItem(e.ColumnIndex, e.Value, False)
+            If shown IsNot Nothing Then
+                e.Value = shown
+                e.FormattingApplied = True
+            End If
         End Sub
+
+        ' A combo-box cell with a display member shows the display text of its value's item (OnCellFormatting) and
+        ' stores the value of the item chosen (ComboCell), as WinForms on .NET does (Mono shows the value and stores the display text).
+        ''' <summary>The value (fromDisplay) or the display text of the item of a combo-box column's list matching the given one; Nothing if none.</summary>
+        Friend Function ComboItem(columnIndex As Integer, given As Object, fromDisplay As Boolean) As Object
+            Dim col = TryCast(If(columnIndex >= 0, Columns(columnIndex), Nothing), DataGridViewComboBoxColumn)
+            If col Is Nothing OrElse given Is Nothing OrElse String.IsNullOrEmpty(col.ValueMember) OrElse String.IsNullOrEmpty(col.DisplayMember) Then Return Nothing
+            Dim list = If(TypeOf col.DataSource Is ComponentModel.IListSource, DirectCast(col.DataSource, ComponentModel.IListSource).GetList(), TryCast(col.DataSource, IList))
+            For Each entry In If(list, New Object() {})
+                Dim props = ComponentModel.TypeDescriptor.GetProperties(entry)
+                Dim value = props.Find(col.ValueMember, True).GetValue(entry), display = props.Find(col.DisplayMember, True).GetValue(entry)
+                If Convert.ToString(If(fromDisplay, display, value)) = Convert.ToString(given) Then Return If(fromDisplay, value, display)
+            Next
+            Return Nothing
+        End Function
+
 
         ' An emptied text cell gives its data the null value, as WinForms on .NET does (Mono stores an empty text).
         ' A cell the plug-in opens for input in a read-only column (cell.ReadOnly = False) opens the column and
         ' keeps its other cells read-only, as WinForms on .NET does (Mono leaves the column closed).
         Protected Overrides Sub OnColumnAdded(e As DataGridViewColumnEventArgs)
             If e.Column.CellTemplate IsNot Nothing AndAlso e.Column.CellTemplate.GetType() Is GetType(DataGridViewTextBoxCell) Then e.Column.CellTemplate = New TextCell()
+            Dim combo = TryCast(e.Column.CellTemplate, DataGridViewComboBoxCell)
+            If combo IsNot Nothing AndAlso combo.GetType() Is GetType(DataGridViewComboBoxCell) Then
+                Dim cell As New ComboCell With {.DataSource = combo.DataSource, .DisplayMember = combo.DisplayMember, .ValueMember = combo.ValueMember, .DisplayStyle = combo.DisplayStyle}
+                cell.Items.AddRange(combo.Items.Cast(Of Object)().ToArray())
+                e.Column.CellTemplate = cell
+            End If
             MyBase.OnColumnAdded(e)
         End Sub
 
@@ -94,6 +121,15 @@ Namespace TORTERIO
             If found IsNot Nothing Then dataGridViewColumn.DataPropertyName = found.Name
             MyBase.Sort(dataGridViewColumn, direction)
         End Sub
+
+        Private Class ComboCell
+            Inherits DataGridViewComboBoxCell
+
+            Public Overrides Function ParseFormattedValue(formattedValue As Object, cellStyle As DataGridViewCellStyle, formattedValueTypeConverter As ComponentModel.TypeConverter, valueTypeConverter As ComponentModel.TypeConverter) As Object
+                Dim grid = TryCast(DataGridView, TORTERIO_DataGridView)
+                Return If(If(grid Is Nothing, Nothing, grid.ComboItem(ColumnIndex, formattedValue, True)), MyBase.ParseFormattedValue(formattedValue, cellStyle, formattedValueTypeConverter, valueTypeConverter))
+            End Function
+        End Class
 
         ' Leaving the grid commits the edited row to its data source, as WinForms on .NET does (Mono keeps the row in edit).
         Protected Overrides Sub OnValidating(e As System.ComponentModel.CancelEventArgs)

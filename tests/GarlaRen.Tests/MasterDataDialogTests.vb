@@ -250,6 +250,7 @@ Public Class MasterDataDialogTests
                                           EditCell(g, row, "colEinsparpotential", "1250,5")
                                           EditCell(g, row, "colKategorie", "Gebäudehülle")
                                           Inner(Sub() ClickCell(g, "colImgZaehler", row), onForm:=pickMeter)
+                                          Assert.Equal(nr & " / " & CStr(Scalar("select zaehler_name from t_em_zaehler where zaehler_id = " & zaehler)), g.Rows(row).Cells("colZaehlerID").FormattedValue)
                                           EditCell(g, row, "colAnmerkung", "Nordseite")
                                           messages.AddRange(Inner(Sub() Field(Of Button)(f, "Button1").PerformClick(), DialogResult.Yes))
                                       End Sub)

@@ -47,6 +47,11 @@ Public Module MasterData
         If TypeOf g.CurrentCell Is DataGridViewTextBoxCell AndAlso g.BeginEdit(True) Then
             g.EditingControl.Text = Convert.ToString(value)
             ok = g.EndEdit()
+        ElseIf TypeOf g.CurrentCell Is DataGridViewComboBoxCell AndAlso g.BeginEdit(True) Then
+            ' The item with the value is chosen from the cell's list.
+            Dim combo = DirectCast(g.EditingControl, ComboBox)
+            If combo.DataSource Is Nothing Then combo.SelectedItem = value Else combo.SelectedValue = value
+            ok = g.EndEdit()
         Else
             g.CurrentCell.Value = value
             ok = True
