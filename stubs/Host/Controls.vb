@@ -59,9 +59,11 @@ Namespace TORTERIO
             End If
         End Sub
 
-        ' A combo-box cell with a display member shows the display text of its value's item (OnCellFormatting) and
-        ' stores the value of the item chosen (ComboCell), as WinForms on .NET does (Mono shows the value and stores the display text).
-        ''' <summary>The value (fromDisplay) or the display text of the item of a combo-box column's list matching the given one; Nothing if none.</summary>
+        ''' <summary>
+        ''' The value (fromDisplay) or the display text of the item of a combo-box column's list matching the given one; Nothing if none.
+        ''' A combo-box cell with a display member shows the display text of its value's item (OnCellFormatting) and stores the value
+        ''' of the item chosen (ComboCell), as WinForms on .NET does (Mono shows the value and stores the display text).
+        ''' </summary>
         Friend Function ComboItem(columnIndex As Integer, given As Object, fromDisplay As Boolean) As Object
             Dim col = TryCast(If(columnIndex >= 0, Columns(columnIndex), Nothing), DataGridViewComboBoxColumn)
             If col Is Nothing OrElse given Is Nothing OrElse String.IsNullOrEmpty(col.ValueMember) OrElse String.IsNullOrEmpty(col.DisplayMember) Then Return Nothing
@@ -73,7 +75,6 @@ Namespace TORTERIO
             Next
             Return Nothing
         End Function
-
 
         ' An emptied text cell gives its data the null value, as WinForms on .NET does (Mono stores an empty text).
         ' A cell the plug-in opens for input in a read-only column (cell.ReadOnly = False) opens the column and
@@ -113,6 +114,27 @@ Namespace TORTERIO
                 End Set
             End Property
         End Class
+
+        ' A text cell shows its text where the row is lower than a line of its font (the 15 px rows of ucZaehler's
+        ' report grid), as WinForms on .NET does (Mono leaves such a cell blank).
+        Protected Overrides Sub OnCellPainting(e As DataGridViewCellPaintingEventArgs)
+            MyBase.OnCellPainting(e)
+            Dim text = Convert.ToString(e.FormattedValue)
+            If e.Handled OrElse e.RowIndex < 0 OrElse e.ColumnIndex < 0 OrElse text = "" OrElse Not TypeOf Columns(e.ColumnIndex).CellTemplate Is DataGridViewTextBoxCell Then Return
+            ' Mono draws into the cell less 2 px and lays out only whole lines.
+            Dim fitted, lines As Integer
+            Using format As New StringFormat(StringFormatFlags.LineLimit)
+                e.Graphics.MeasureString(text, e.CellStyle.Font, New SizeF(e.CellBounds.Width - 2, e.CellBounds.Height - 2), format, fitted, lines)
+            End Using
+            If lines > 0 Then Return
+            e.Paint(e.ClipBounds, e.PaintParts And Not DataGridViewPaintParts.ContentForeground)
+            Dim align = e.CellStyle.Alignment.ToString()
+            Dim flags = TextFormatFlags.VerticalCenter Or TextFormatFlags.SingleLine Or TextFormatFlags.EndEllipsis Or
+                        If(align.EndsWith("Right"), TextFormatFlags.Right, If(align.EndsWith("Center"), TextFormatFlags.HorizontalCenter, TextFormatFlags.Left))
+            Dim selected = (e.State And DataGridViewElementStates.Selected) <> 0
+            TextRenderer.DrawText(e.Graphics, text, e.CellStyle.Font, e.CellBounds, If(selected, e.CellStyle.SelectionForeColor, e.CellStyle.ForeColor), flags)
+            e.Handled = True
+        End Sub
 
         ' A bound column sorts by its property whatever the case of its DataPropertyName, as WinForms on .NET does
         ' (Mono looks the property up case-sensitively and fails).
