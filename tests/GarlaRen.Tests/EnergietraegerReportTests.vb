@@ -31,7 +31,7 @@ Public Class EnergietraegerReportTests
         Dim p = TraegerPool.Create()
         Dim eid = Insert("t_em_energie_einheiten_def", "id", "name", Unique("Einheit"), "beschr", "J13", "einheit", "MJ")
         Insert("t_em_energie_einheiten", "id", "eid", eid, "ent_id", 2, "einheit", "MJ", "faktor", 3.6)
-        Insert("t_em_emission", "id", "em_id", 5, "ent_id", 2, "jahr", 2020, "faktor", 300.0)
+        Execute("insert into t_em_emission (em_id, ent_id, jahr, faktor) select 5, 2, 2020, 300 where not exists (select 1 from t_em_emission where ent_id = 2 and jahr = 2020)")
         p.AddZaehler(p.Ebb, 2, 1000)
         Dim report = OpenReport({p.Ebb})
         Try
