@@ -13,11 +13,13 @@ Public Class CalendarCell
         If Type.GetType("Mono.Runtime") Is Nothing Then MyBase.InitializeEditingControl(rowIndex, initialFormattedValue, dataGridViewCellStyle)
         Dim control As CalendarEditingControl = DirectCast(Me.DataGridView.EditingControl, CalendarEditingControl)
         Try
-            ' A null or unconvertible cell value throws here; the exception is swallowed and the
-            ' picker keeps its previous date.
-            control.Value = CDate(Me.Value.ToString)
+            ' A null or unconvertible cell value shows the default new-row date instead of the
+            ' previous cell's. An exception here (the picker's ValueChanged before the grid is
+            ' set) is swallowed.
+            control.Value = If(IsDate(Me.Value), CDate(Me.Value.ToString), CDate(Me.DefaultNewRowValue))
         Catch ex As Exception
         End Try
+        RemoveHandler control.KeyDown, AddressOf CalendarEditingControl_KeyDown
         AddHandler control.KeyDown, AddressOf CalendarEditingControl_KeyDown
         m_EditControl = control
     End Sub
