@@ -403,8 +403,10 @@ Public Class Dblayer
                 If dt.Rows.Count > 0 Then
                     Dim dr As DataRow = dt.Rows(0)
 
-                    ' The chain stops at a NULL or empty successor, or when the ID has no row.
-                    If IsDBNull(dr("nachfolgezaehler")) = False AndAlso dr("nachfolgezaehler").ToString <> String.Empty Then
+                    ' The chain stops at a NULL or empty successor, when the ID has no row, or when
+                    ' the successor is already listed in ZaehlerIDS.
+                    If IsDBNull(dr("nachfolgezaehler")) = False AndAlso dr("nachfolgezaehler").ToString <> String.Empty _
+                        AndAlso ("," & ZaehlerIDS).Contains("," & dr("nachfolgezaehler").ToString & ",") = False Then
                         GetNachfolgezaehler(ds, ZaehlerIDS, dr("nachfolgezaehler"))
                     End If
                 End If
