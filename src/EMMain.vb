@@ -30,6 +30,8 @@ Public Class EMMain
 
     Private m_pluginmanager As PlugInLib.PlugInManager
 
+    Private Declare Function DestroyIcon Lib "user32.dll" (ByVal hIcon As IntPtr) As Boolean
+
 
     Public Const ProvidedName As String = "Energiemanagement"        'Provided skey
 
@@ -88,11 +90,13 @@ Public Class EMMain
     Private Sub EMMain_Load(sender As Object, e As System.EventArgs) Handles Me.Load
         ' Load picks the start view by rights: write access with GroupLevel up to 100 gets the
         ' navigation tree, while write access above 100 and read-only access open the building
-        ' pool straight away. Any exception ends Load silently, and the steps after the failing
-        ' one do not run.
+        ' pool straight away. Any exception ends Load with an error message, and the steps after
+        ' the failing one do not run.
         Try
             LoadHeader()
-            ContainerForm.Icon = Drawing.Icon.FromHandle(My.Resources.PlugInIcon.GetHicon)
+            Dim hIcon As IntPtr = My.Resources.PlugInIcon.GetHicon
+            ContainerForm.Icon = CType(Drawing.Icon.FromHandle(hIcon).Clone(), Drawing.Icon)
+            DestroyIcon(hIcon)
 
 
             If m_SecPolicy.AllowWrite Then  'wenn Schreibrecht vorhanden, dann Treestruktur laden
@@ -129,7 +133,7 @@ Public Class EMMain
             ' MOD BASE-177 Es wird kontrolliert ob die Menüitems aktiviert werden können
             CheckStatisitcs()
         Catch ex As Exception
-
+            MsgBox("Fehler beim Laden. " & ex.Message, MsgBoxStyle.Exclamation)
         End Try
     End Sub
 
@@ -401,7 +405,11 @@ Public Class EMMain
                 Dim ebbtyp = New ucStammdaten(m_ds, CInt(i), StammdatenLaden.ebbtypen, m_pluginmanager)
                 ' Panel2.Controls.Clear also removes splEBB, so it is added back here. The other
                 ' cases leave it out of Panel2.
-                splMain.Panel2.Controls.Clear()
+                Do While splMain.Panel2.Controls.Count > 0
+                    Dim oldCtrl As Control = splMain.Panel2.Controls(0)
+                    splMain.Panel2.Controls.Remove(oldCtrl)
+                    If oldCtrl IsNot splEBB Then oldCtrl.Dispose()
+                Loop
                 splMain.Panel2.Controls.Add(splEBB)              '(ucebb)
                 splEBB.Panel1.Controls.Clear()
                 splEBB.Panel1.Controls.Add(ebbtyp)
@@ -648,7 +656,7 @@ Public Class EMMain
             Dim dt_daten As DataTable = ds.RunQuery(strSQL)
             Return dt_daten
         Catch ex As Exception
-            MsgBox("Fehler beim Auslesen der Daten. " & ex.Message & " " & ex.InnerException.Message)
+            MsgBox("Fehler beim Auslesen der Daten. " & ex.Message & " " & If(ex.InnerException IsNot Nothing, ex.InnerException.Message, ""))
             Return Nothing
         End Try
 
@@ -1152,9 +1160,11 @@ Public Class EMMain
                 testImport.StartImport()
             Catch ex As Exception
                 LogHandler.LogDebug(GetType(EMMain), "Importfehler" & ex.Message, ex)
+                MsgBox("Importfehler " & ex.Message, MsgBoxStyle.Exclamation)
+                Exit Sub
             End Try
-            ' This message is shown whether or not the import threw. Import errors only reach the
-            ' debug log.
+            ' This message is shown only when the import did not throw. Import errors are logged
+            ' and shown to the user.
             MsgBox("Lastgangimport fertig!", MsgBoxStyle.Information)
         End If
 
@@ -1183,8 +1193,7 @@ Public Class EMMain
             Dim jahr As Object = 0
             Dim jahrAuswahl As New FJahrAuswahl
             ' Cancel leaves the prices unchanged. The selected combo item is passed as the
-            ' parameter Jahr without conversion. Errors are only logged, so the user sees no
-            ' message when the update fails.
+            ' parameter Jahr without conversion. Errors are logged and shown to the user.
             If jahrAuswahl.ShowDialog = DialogResult.OK Then
                 jahr = jahrAuswahl.cmbJahr.SelectedItem
                 Dim plist As New List(Of Data.Common.DbParameter)
@@ -1194,6 +1203,7 @@ Public Class EMMain
             End If
         Catch ex As Exception
             LogHandler.LogError(MyBase.GetType(), "Fehler beim aktualisieren der Preise", ex)
+            MsgBox("Fehler beim aktualisieren der Preise. " & ex.Message, MsgBoxStyle.Exclamation)
         End Try
 
     End Sub
