@@ -60,6 +60,7 @@ Partial Public Class Energietraeger
             If TypIDs <> String.Empty Then
                 Dim array As String() = TypIDs.ToString.Split(CChar(","))
                 For i As Integer = 0 To array.Length - 1
+                    If array(i).Trim() = String.Empty Then Continue For
                     m_TypIDsList.Add(array(i))
                     Dim strSQL As String = "select * from t_em_ebbtyp where  typ_id=" & array(i)
                     Dim tblEbbTypDs = m_ds.RunQuery(strSQL)
@@ -612,7 +613,7 @@ Partial Public Class Energietraeger
 
                                     If ebbidpooltypenok = True AndAlso m_EbbIDTyp <> String.Empty Then
                                         Dim strsql As String = ""
-                                        strsql &= "select distinct gid,T_EM_ENERGIE_GRUPPE.kbez, gmeh as summe,t_em_verbrauch.jahr as verbrauchsjahr,t_em_emission.jahr as emissionsjahr,T_EM_ENERGIE_GRUPPE_DEF.NAME,T_EM_ENERGIE.EINHEIT, ZAEHL_JA,t_em_verbrauch.gmko as gmko," & vbCrLf
+                                        strsql &= "select gid,T_EM_ENERGIE_GRUPPE.kbez, gmeh as summe,t_em_verbrauch.jahr as verbrauchsjahr,t_em_emission.jahr as emissionsjahr,T_EM_ENERGIE_GRUPPE_DEF.NAME,T_EM_ENERGIE.EINHEIT, ZAEHL_JA,t_em_verbrauch.gmko as gmko," & vbCrLf
                                         strsql &= " case when  T_EM_EMISSION_VERSORGER.Faktor IS null or T_EM_EMISSION_VERSORGER.Faktor = 0  then T_EM_EMISSION.faktor Else T_EM_EMISSION_VERSORGER.faktor end as tfaktor " & vbCrLf
                                         If m_einheitenID <> -1 Then
                                             strsql &= " ,T_EM_ENERGIE_EINHEITEN.FAKTOR as einheitenfaktor"
@@ -625,7 +626,7 @@ Partial Public Class Energietraeger
                                         strsql &= " left join T_EM_VERBRAUCH On T_EM_VERBRAUCH.ZAEHLER_ID = T_EM_ZAEHLER.ZAEHLER_ID" & vbCrLf
                                         strsql &= " left join  T_EM_EMISSION On T_EM_EMISSION.ENT_ID = T_EM_ENERGIE.ENT_ID " & vbCrLf
                                         strsql &= " left join T_EM_EMISSION_VERSORGER On T_EM_EMISSION.ENT_ID = T_EM_EMISSION_VERSORGER.ENT_ID And T_EM_EMISSION_VERSORGER.Versorger_ID = T_EM_ZAEHLER.VERSORGER_ID And T_EM_emission.JAHR = T_EM_EMISSION_VERSORGER.jahr " & vbCrLf
-                                        strsql &= " left join t_em_energie_einheiten On T_EM_ENERGIE_EINHEITEN.ENT_ID = T_EM_ENERGIE.ENT_ID " & vbCrLf
+                                        strsql &= " left join t_em_energie_einheiten On T_EM_ENERGIE_EINHEITEN.ENT_ID = T_EM_ENERGIE.ENT_ID And T_EM_ENERGIE_EINHEITEN.EID = " & m_einheitenID & " " & vbCrLf
                                         strsql &= " where GID =" & m_gruppenID & "  And t_em_verbrauch.jahr >='" & m_startjahr & "' and t_em_verbrauch.jahr <='" & m_endjahr & "' and t_em_zaehler.zaehl_me_ja='J'" & vbCrLf
                                         strsql &= "and T_EM_ZAEHLER.ZAEHL_JA='" & den(u) & "'"
                                         strsql &= " and t_em_verbrauch.ebb_id in(" & m_EbbIDTyp.TrimEnd(CChar(",")) & ")" & vbCrLf
@@ -637,7 +638,7 @@ Partial Public Class Energietraeger
                                             strsql &= " and eid=" & m_einheitenID
                                         End If
                                         If m_Berichtstyp = "EBB-Typen" Then
-                                            strsql &= "and t_em_verbrauch.ebb_id in (" & m_ebbids.TrimEnd(CChar(",")) & ")"
+                                            strsql &= "and t_em_verbrauch.ebb_id in (" & m_EbbIDTyp.TrimEnd(CChar(",")) & ")"
                                         ElseIf m_Berichtstyp = "EBB" Then
                                             strsql &= "and t_em_verbrauch.ebb_id in (" & m_ebbids.TrimEnd(CChar(",")) & ")"
                                         End If
@@ -659,7 +660,7 @@ Partial Public Class Energietraeger
 
                                             For Each dr As DataRow In tblVerbrauch.Rows
                                                 'Prüfung, ob vorhergehendes Verbrauchsjahr mit DemsEmissionsjahr übereinstimmt, bzw. ob überhaupt eines vorhanden ist
-                                                If dr("verbrauchsjahr") = dr("emissionsjahr") Then
+                                                If Not IsDBNull(dr("emissionsjahr")) AndAlso dr("verbrauchsjahr") = dr("emissionsjahr") Then
 
                                                     ' The carrier sheet gets one row per member short
                                                     ' name. dicKbezLaufendeNummer keeps the unit text
@@ -674,7 +675,10 @@ Partial Public Class Energietraeger
                                                             ' units; the group by together with GetFirstRow
                                                             ' takes one of them.
                                                             Dim strsqlvergleich As String = "select me_vergleich from t_em_tarif where tarif_id in (select tarif_id from t_em_zaehler where energietraeger in (select ent_id from t_em_energie_gruppe where gid=" & dr("gid") & " and kbez='" & drEnergietraeger("kbez") & "')) and me_vergleich is not null group by me_vergleich"
-                                                            meVergleich = m_ds.GetFirstRow(strsqlvergleich)("me_vergleich").ToString
+                                                            Dim rVergleich As DataRow = m_ds.GetFirstRow(strsqlvergleich)
+                                                            If Not rVergleich Is Nothing Then
+                                                                meVergleich = rVergleich("me_vergleich").ToString
+                                                            End If
                                                         Else
                                                             Dim strsql3 As String = "select einheit from t_em_energie_einheiten where eid=" & m_einheitenID & " and ent_id = " & dr("ent_id")
                                                             Dim rEinheit As DataRow = m_ds.GetFirstRow(strsql3)
@@ -876,7 +880,7 @@ Partial Public Class Energietraeger
                             Schleifenzeile += 1
                         Next
                     ElseIf m_Berichtstyp = "EBB" Then
-                        Dim strsql As String = "select bezeichnung from t_em_ebb where ebb_id in (" & m_ebbids & ") order by bezeichnung"
+                        Dim strsql As String = "select bezeichnung from t_em_ebb where ebb_id in (" & m_ebbids.TrimEnd(CChar(",")) & ") order by bezeichnung"
                         Dim tbl = m_ds.RunQuery(strsql)
                         For Each dr As DataRow In tbl.Rows
 
@@ -887,7 +891,7 @@ Partial Public Class Energietraeger
                     ElseIf m_Berichtstyp = "EBB-Typen" Then
                         ' Uses the IDs as entered, so a subtype is listed under its own name
                         ' although its figures were gathered under its group.
-                        Dim strsql As String = "select typbezeichnung from t_em_ebbtyp where typ_id in (" & m_TypIDs & ")"
+                        Dim strsql As String = "select typbezeichnung from t_em_ebbtyp where typ_id in (" & m_TypIDs.TrimEnd(CChar(",")) & ")"
                         Dim tbl = m_ds.RunQuery(strsql)
                         For Each dr As DataRow In tbl.Rows
 
