@@ -254,7 +254,9 @@ Partial Public Class Energietraeger
                         arr(Rows, Cols) = r("kosten")
                         Cols = Cols + 1
 
-                        If m_einheitenID <> -1 Then
+                        If r("summe") = 0 Then
+                            ' The cell stays empty when there is no amount.
+                        ElseIf m_einheitenID <> -1 Then
                             ' Cost per amount times 100, also divided by the heating value when a
                             ' unit is chosen. For example, 1500 / 10000 / 10 * 100 gives 1.50, or
                             ' 15.00 without a unit.
