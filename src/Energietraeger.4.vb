@@ -113,6 +113,9 @@ Partial Public Class Energietraeger
                             DataRow("summelieferung") = aktdatensatz("summeLieferung")
                             DataRow("kosten") += aktdatensatz("kosten")
                             aktdatenverbrauch(schlüssel) = DataRow
+                        Else
+                            aktdatensatz("summe") += DataRow("summe")
+                            aktdatensatz("kosten") += DataRow("kosten")
                         End If
                     End If
                 Next
@@ -206,6 +209,9 @@ Partial Public Class Energietraeger
                             DataRow("summelieferung") = aktdatensatz("summeLieferung")
                             DataRow("kosten") += aktdatensatz("kosten")
                             aktdatenverbrauch(schlüssel) = DataRow
+                        Else
+                            aktdatensatz("summe") += DataRow("summe")
+                            aktdatensatz("kosten") += DataRow("kosten")
                         End If
                     End If
                 Next
@@ -276,6 +282,9 @@ Partial Public Class Energietraeger
                     Next
                     xlWorksheet.Range("A1:Z" & dt.Rows.Count + 10 & "").Value2 = configarray
                 End If
+            Else
+                MsgBox("Keine Vorlage vorhanden." & vbNewLine & vorlageeinzelne)
+                Return False
             End If
 
             FReport.WriteToProgressbar(progr, "", "Bericht fertiggestellt.")
