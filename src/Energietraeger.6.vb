@@ -36,6 +36,7 @@ Partial Public Class Energietraeger
                 dialog.ShowDialog()
 
                 Dim ArtikelIDs As String = dialog.m_artikelId
+                dialog.Dispose()
 
                 If ArtikelIDs <> String.Empty Then
                     Dim myProgress As New FProgress()
@@ -76,7 +77,13 @@ Partial Public Class Energietraeger
 
                     Dim dt As DataTable = m_ds.RunQuery(sql)
 
-                    If dt.Rows.Count <= 0 Then Exit Function
+                    If dt.Rows.Count <= 0 Then
+                        objBooks.Close(False)
+                        excelapp.Quit()
+                        FReport.WriteToProgressbar(myProgress, "", "Keine Verbrauchsdaten vorhanden.")
+                        MsgBox("Keine Verbrauchsdaten vorhanden.")
+                        Exit Function
+                    End If
 
                     Dim vArray As Array
                     vArray = ExcelSheet.UsedRange.Value2

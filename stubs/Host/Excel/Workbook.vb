@@ -49,6 +49,14 @@ Namespace Microsoft.Office.Interop.Excel
             End Try
         End Sub
 
+        ''' <summary>Closes the workbook unsaved; the application keeps its other workbooks.</summary>
+        Public Sub Close(Optional SaveChanges As Object = Nothing)
+            With Application.Workbooks
+                .List.Remove(Me)
+                If .Active Is Me Then .Active = If(.List.Count > 0, .List(.List.Count - 1), Nothing)
+            End With
+        End Sub
+
         Friend Sub CalculateIfChanged()
             If m_dirty Then Calculate()
         End Sub
