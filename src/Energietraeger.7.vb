@@ -31,6 +31,7 @@ Partial Public Class Energietraeger
             If TypIDs <> String.Empty Then
                 Dim findtypids As String() = TypIDs.ToString().Split(",")
                 For i = 0 To findtypids.Length - 1
+                    If findtypids(i).Trim() = String.Empty Then Continue For
                     m_TypIDsList.Add(findtypids(i))
                     Dim dt_checktyp As DataTable
                     Dim query = "select * from t_em_ebbtyp where  typ_id=" & findtypids(i)
@@ -164,7 +165,7 @@ Partial Public Class Energietraeger
                         ' building ID.
                         Dim querytyp As String = "select  bezeichnung as typgruppe,ebb_id as typ_id,t_em_ebbtyp.typgruppe as EBBTypGruppe from t_em_ebb left join t_em_ebbtyp on  t_em_ebbtyp.typ_id=t_em_ebb.typ_id"
                         querytyp &= vbNewLine & "where t_em_ebb.BEZEICHNUNG <> ''"
-                        querytyp &= "and t_em_ebb.ebb_id in (" & m_ebbids & ")"
+                        querytyp &= "and t_em_ebb.ebb_id in (" & m_ebbids.TrimEnd(",") & ")"
                         querytyp &= vbNewLine & "order by typbezeichnung"
                         Dim dt_typ As DataTable = m_ds.RunQuery(querytyp)
                         dtUebersicht = dt_typ
@@ -256,7 +257,7 @@ Partial Public Class Energietraeger
                                     alterTagtyp = row_typ("typ_id")
                                     'Bezugsgröße
                                     Dim queryVerbrauch As String = ""
-                                    queryVerbrauch &= "select distinct gid,T_EM_ENERGIE_GRUPPE.kbez, gmeh as summe,t_em_verbrauch.jahr as verbrauchsjahr,t_em_emission.jahr as emissionsjahr,T_EM_ENERGIE_GRUPPE_DEF.NAME,T_EM_ENERGIE.EINHEIT, ZAEHL_JA,t_em_verbrauch.gmko as gmko," & vbNewLine
+                                    queryVerbrauch &= "select gid,T_EM_ENERGIE_GRUPPE.kbez, gmeh as summe,t_em_verbrauch.jahr as verbrauchsjahr,t_em_emission.jahr as emissionsjahr,T_EM_ENERGIE_GRUPPE_DEF.NAME,T_EM_ENERGIE.EINHEIT, ZAEHL_JA,t_em_verbrauch.gmko as gmko," & vbNewLine
                                     ' The supplier-specific factor wins unless it is missing or
                                     ' zero; otherwise the general factor of the energy carrier is
                                     ' used.
@@ -275,7 +276,7 @@ Partial Public Class Energietraeger
                                     ' consumption row repeats once per emission year. The loop
                                     ' keeps only the copy whose two years match.
                                     queryVerbrauch &= " left join T_EM_EMISSION_VERSORGER On T_EM_EMISSION.ENT_ID = T_EM_EMISSION_VERSORGER.ENT_ID And T_EM_EMISSION_VERSORGER.Versorger_ID = T_EM_ZAEHLER.VERSORGER_ID And T_EM_emission.JAHR = T_EM_EMISSION_VERSORGER.jahr " & vbNewLine
-                                    queryVerbrauch &= " left join t_em_energie_einheiten On T_EM_ENERGIE_EINHEITEN.ENT_ID = T_EM_ENERGIE.ENT_ID " & vbNewLine
+                                    queryVerbrauch &= " left join t_em_energie_einheiten On T_EM_ENERGIE_EINHEITEN.ENT_ID = T_EM_ENERGIE.ENT_ID And T_EM_ENERGIE_EINHEITEN.EID = " & m_einheitenID & " " & vbNewLine
                                     queryVerbrauch &= " where GID =" & m_gruppenID & "  And t_em_verbrauch.jahr >='" & m_startjahr & "' and t_em_verbrauch.jahr <='" & m_endjahr & "' and t_em_zaehler.zaehl_me_ja='J'" & vbNewLine
                                     queryVerbrauch &= "and T_EM_ZAEHLER.ZAEHL_JA='" & zaehlpunktList(e) & "'"
                                     queryVerbrauch &= " and t_em_verbrauch.ebb_id in(" & row_typ("typ_id") & ")" & vbNewLine
@@ -311,7 +312,7 @@ Partial Public Class Energietraeger
 
                                         For Each row_verbrauch As DataRow In dt_Verbrauch.Rows
                                             'gibt es eine Emission im gleichen Jahr wie die Verbrauchsjahr
-                                            If row_verbrauch("verbrauchsjahr") = row_verbrauch("emissionsjahr") Then
+                                            If Not IsDBNull(row_verbrauch("emissionsjahr")) AndAlso row_verbrauch("verbrauchsjahr") = row_verbrauch("emissionsjahr") Then
                                                 ' Only the copy whose emission year equals the
                                                 ' consumption year is summed. Consumption in a year
                                                 ' without an emission factor is skipped entirely.
@@ -320,7 +321,10 @@ Partial Public Class Energietraeger
                                                     'Gründfläche
                                                     If m_einheitenID = -1 Then
                                                         Dim queryMe As String = "select me_vergleich from t_em_tarif where tarif_id in (select tarif_id from t_em_zaehler where energietraeger in (select ent_id from t_em_energie_gruppe where gid=" & row_verbrauch("gid") & " and kbez='" & row_egt("kbez").ToString.Replace("'", "''") & "')) and me_vergleich is not null group by me_vergleich"
-                                                        strTflaeche = m_ds.GetFirstRow(queryMe)("me_vergleich").ToString
+                                                        Dim dr_me As DataRow = m_ds.GetFirstRow(queryMe)
+                                                        If Not dr_me Is Nothing Then
+                                                            strTflaeche = dr_me("me_vergleich").ToString
+                                                        End If
                                                     Else
                                                         Dim querytFlaeche As String = "select einheit from t_em_energie_einheiten where eid=" & m_einheitenID & " and ent_id = " & row_verbrauch("ent_id")
                                                         Dim dr_tflaeche As DataRow = m_ds.GetFirstRow(querytFlaeche)
@@ -540,17 +544,19 @@ Partial Public Class Energietraeger
 
                         ' One name per row from row 7 in column A; the source list depends on the
                         ' report type.
-                        For Each rowLieg As DataRow In dtUebersicht.Rows
-                            FReport.WriteToExcelzelle(appSheetStatistikAustria, appRangeMrkStatistikAustria, "A" & posTyp, rowLieg("typgruppe")) : posTyp = posTyp + 1
-                        Next
+                        If Not dtUebersicht Is Nothing Then
+                            For Each rowLieg As DataRow In dtUebersicht.Rows
+                                FReport.WriteToExcelzelle(appSheetStatistikAustria, appRangeMrkStatistikAustria, "A" & posTyp, rowLieg("typgruppe")) : posTyp = posTyp + 1
+                            Next
+                        End If
                     ElseIf m_Berichtstyp = "EBB" Then
-                        Dim querylieg As String = "select bezeichnung from t_em_ebb where ebb_id in (" & m_ebbids & ") order by bezeichnung"
+                        Dim querylieg As String = "select bezeichnung from t_em_ebb where ebb_id in (" & m_ebbids.TrimEnd(",") & ") order by bezeichnung"
                         Dim dt_lieg As DataTable = m_ds.RunQuery(querylieg)
                         For Each rowEbb As DataRow In dt_lieg.Rows
                             FReport.WriteToExcelzelle(appSheetStatistikAustria, appRangeMrkStatistikAustria, "A" & posTyp, rowEbb("bezeichnung")) : posTyp = posTyp + 1
                         Next
                     ElseIf m_Berichtstyp = "EBB-Typen" Then
-                        Dim querylieg As String = "select typbezeichnung from t_em_ebbtyp where typ_id in (" & m_TypIDs & ")"
+                        Dim querylieg As String = "select typbezeichnung from t_em_ebbtyp where typ_id in (" & m_TypIDs.TrimEnd(",") & ")"
                         Dim dt_lieg As DataTable = m_ds.RunQuery(querylieg)
                         For Each rowEbb As DataRow In dt_lieg.Rows
                             FReport.WriteToExcelzelle(appSheetStatistikAustria, appRangeMrkStatistikAustria, "A" & posTyp, rowEbb("typbezeichnung")) : posTyp = posTyp + 1
