@@ -171,9 +171,9 @@ Partial Public Class Energietraeger
                             Dim dtbezug As DataTable = m_ds.RunQuery(sql)
                             If dtbezug.Rows.Count > 0 Then
                                 Dim drKFL() As DataRow = dtbezug.Select("bezgr_id=10")
-                                ' Here KFL is assigned rather than added, so it holds the value of
-                                ' the last matching building.
-                                If drKFL.Length > 0 Then KFL = drKFL(0)("menge")
+                                ' KFL is added across buildings here as well, so it holds the sum
+                                ' over all matching buildings.
+                                If drKFL.Length > 0 Then KFL += drKFL(0)("menge")
 
                                 Dim drwirkungsgrad() As DataRow = dtbezug.Select("bezgr_id=6")
                                 If drwirkungsgrad.Length > 0 Then umrechnung = drwirkungsgrad(0)("menge")
