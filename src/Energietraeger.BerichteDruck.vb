@@ -77,7 +77,7 @@ Partial Public Class Energietraeger
                 Dim cnt = 1
                 Dim iRow = i
                 Dim iCell = cnt
-                ' Carrier columns start at column 6 (F). The SUMMENPRODUKT header range $F$1:$BZ$1
+                ' Carrier columns start at column 6 (F). The SUMPRODUCT header range $F$1:$BZ$1
                 ' depends on this.
                 iCell = iCell + 5
 
@@ -136,7 +136,7 @@ Partial Public Class Energietraeger
                     iCell = iCell + 1
                     vDat(iRow, iCell) = dr.Item("zaehler_nr").ToString()
                     iCell = iCell + 1
-                    vDat(iRow, 80) = dr.Item("zaehler_nr").ToString()
+                    vDat(iRow, iCell - 1) = dr.Item("zaehler_nr").ToString()
 
 
                     Dim c = 0
@@ -211,7 +211,7 @@ Partial Public Class Energietraeger
 
                 ' ms is A1 of the EBB sheet, so ms(2, 3) is C2. The formula adds up Zähler values
                 ' in rows 2–100 whose unit matches A2 and whose header matches C1.
-                ms(2, 3) = "=+SUMMENPRODUKT((Zähler!$A$2:$A$100=EBB!$A2)*(Zähler!$F$1:$BZ$1 = EBB!C$1)*(Zähler!$F$2:$BZ$100))"
+                ms(2, 3) = "=+SUMPRODUCT((Zähler!$A$2:$A$100=EBB!$A2)*(Zähler!$F$1:$BZ$1 = EBB!C$1)*(Zähler!$F$2:$BZ$100))"
 
 
                 FReport.WriteToProgressbar(x, "", "Bericht fertiggestellt.")
