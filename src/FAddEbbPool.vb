@@ -978,7 +978,7 @@ Public Class FAddEbbPool
 
     Private Sub cmdHGTZuw_Click(sender As Object, e As EventArgs) Handles cmdHGTZuw.Click
         Try
-            Dim frmHGT As New FHGTOrtZuw(m_datasource)
+            Using frmHGT As New FHGTOrtZuw(m_datasource)
             frmHGT.StartPosition = FormStartPosition.CenterParent
             frmHGT.ShowDialog()
             ' The selected location must match an adrhg value in cbHgt. Otherwise the combo ends
@@ -986,6 +986,7 @@ Public Class FAddEbbPool
             If frmHGT.DialogResult = Windows.Forms.DialogResult.OK Then
                 cbHgt.SelectedValue = frmHGT.pHGTOrt
             End If
+            End Using
         Catch ex As Exception
             TORTERIO.LogHandler.ShowError(GetType(FAddEbbPool), "Fehler beim Zuweisen " & ex.Message, ex)
         End Try
