@@ -46,6 +46,7 @@ Partial Class FArtikelAuflistung
         Me.dgArtikel.AllowUserToDeleteRows = False
         Me.dgArtikel.AllowUserToResizeRows = False
         DataGridViewCellStyle1.BackColor = System.Drawing.Color.Cornsilk
+        Me.dgArtikel.AlternatingRowsDefaultCellStyle = DataGridViewCellStyle1
         Me.dgArtikel.BackgroundColor = System.Drawing.Color.White
         Me.dgArtikel.BorderStyle = System.Windows.Forms.BorderStyle.None
         DataGridViewCellStyle2.Alignment = System.Windows.Forms.DataGridViewContentAlignment.MiddleLeft
@@ -55,6 +56,7 @@ Partial Class FArtikelAuflistung
         DataGridViewCellStyle2.SelectionBackColor = System.Drawing.Color.FromArgb(CType(CType(252, Byte), Integer), CType(CType(185, Byte), Integer), CType(CType(151, Byte), Integer))
         DataGridViewCellStyle2.SelectionForeColor = System.Drawing.SystemColors.ControlText
         DataGridViewCellStyle2.WrapMode = System.Windows.Forms.DataGridViewTriState.[True]
+        Me.dgArtikel.ColumnHeadersDefaultCellStyle = DataGridViewCellStyle2
         Me.dgArtikel.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
         Me.TableLayoutPanel1.SetColumnSpan(Me.dgArtikel, 2)
         DataGridViewCellStyle3.Alignment = System.Windows.Forms.DataGridViewContentAlignment.MiddleLeft
@@ -64,6 +66,7 @@ Partial Class FArtikelAuflistung
         DataGridViewCellStyle3.SelectionBackColor = System.Drawing.Color.Khaki
         DataGridViewCellStyle3.SelectionForeColor = System.Drawing.SystemColors.ControlText
         DataGridViewCellStyle3.WrapMode = System.Windows.Forms.DataGridViewTriState.[False]
+        Me.dgArtikel.DefaultCellStyle = DataGridViewCellStyle3
         Me.dgArtikel.Dock = System.Windows.Forms.DockStyle.Fill
         Me.dgArtikel.EnableHeadersVisualStyles = False
         Me.dgArtikel.Location = New System.Drawing.Point(0, 40)
