@@ -69,7 +69,7 @@ Public Class FArtikelAuflistung
             dgArtikel.DataSource = dt
 
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
 
