@@ -46,13 +46,19 @@ Public Class FArtikelPreisEdit
                 lbueberschrift.Text = "Artikelwartung (bearbeiten)"
             Else
                 lbueberschrift.Text = "Artikelwartung (erstellen)"
+                FEnergieEdit.LoadLookupCombo("PreisFaktor", cmbPreisfaktor, m_datasource, "short", "long")
+                cmbPreisfaktor.SelectedValue = "Bitte wählen"
             End If
             cbDuplizieren.Text = "Nein"
             ' A tariff passed in by the caller overrides the one LoadTarifFilter derived from the
             ' stored article. Checking the box reloads the articles with that filter.
             If m_TarifIDFuerFilter > 0 Then
+                Dim artikelAuswahl As Object = cbArtikel.SelectedValue
                 cmbArtikelFilter.SelectedValue = m_TarifIDFuerFilter
                 chkFilter.Checked = True
+                If artikelAuswahl IsNot Nothing Then
+                    cbArtikel.SelectedValue = artikelAuswahl
+                End If
             End If
             ' Filling and preselecting the controls fires the change handlers, which enable both
             ' buttons, so they are reset here to mean "no user change yet".
@@ -175,7 +181,7 @@ Public Class FArtikelPreisEdit
             cbTarif.DisplayMember = "Tarifkurzlang"
             Dim dr As DataRow = dt.NewRow
             dr.Item("Tarif_id") = -1
-            dr.Item("tarifabkuerz") = "Bitte wählen"
+            dr.Item("Tarifkurzlang") = "Bitte wählen"
             dt.Rows.InsertAt(dr, 0)
             cbTarif.DataSource = dt
         Catch
@@ -220,12 +226,13 @@ Public Class FArtikelPreisEdit
 
     Private Sub cmdExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdExit.Click
         If cmdSave.Enabled = True Then
-            ' cmdSave.Enabled serves as the unsaved-changes flag. Both answers close with OK, and
-            ' with "No" the changes are discarded.
+            ' cmdSave.Enabled serves as the unsaved-changes flag. "Yes" closes with OK only when
+            ' the save succeeded; with "No" the changes are discarded.
             If MsgBox("Änderungen wurden noch nicht gespeichert. Wollen Sie vor dem Schließen speichern? ", MsgBoxStyle.Question + MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
                 Speichern()
-                Me.DialogResult = Windows.Forms.DialogResult.OK
-                Me.Close()
+                If Me.DialogResult = Windows.Forms.DialogResult.OK Then
+                    Me.Close()
+                End If
             Else
                 Me.DialogResult = Windows.Forms.DialogResult.OK
                 Me.Close()
@@ -238,8 +245,9 @@ Public Class FArtikelPreisEdit
 
     Private Sub cmdAbschliessen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdAbschliessen.Click
         Speichern()
-        Me.DialogResult = Windows.Forms.DialogResult.OK
-        Me.Close()
+        If Me.DialogResult = Windows.Forms.DialogResult.OK Then
+            Me.Close()
+        End If
     End Sub
     Private Sub Speichern()
         Try
@@ -316,7 +324,7 @@ Public Class FArtikelPreisEdit
             End If
             ' No factor chosen means a factor of 1 is stored.
             Dim preisfaktor As Double = 1
-            If cmbPreisfaktor.SelectedValue <> "Bitte wählen" Then
+            If cmbPreisfaktor.SelectedValue IsNot Nothing AndAlso cmbPreisfaktor.SelectedValue <> "Bitte wählen" Then
                 preisfaktor = CDbl(cmbPreisfaktor.SelectedValue)
             End If
 
@@ -331,9 +339,9 @@ Public Class FArtikelPreisEdit
                         Dim neuesDatumBis As String = ""
                         If tbDatumBis.Text.Length = 10 Then
                             Dim bis As Date
-                            bis = CDate(tbDatumBis.Text)
+                            bis = dtDatumbis
                             bis = bis.AddDays(1) 'Hier ist 1 und nicht 0 gefragt
-                            neuesDatumBis = bis.ToString.Substring(6, 4) & bis.ToString.Substring(3, 2) & bis.ToString.Substring(0, 2) & "0000"
+                            neuesDatumBis = bis.ToString("yyyyMMdd", Globalization.CultureInfo.InvariantCulture) & "0000"
                         Else
                             neuesDatumBis = ""
                         End If
