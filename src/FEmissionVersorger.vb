@@ -48,7 +48,7 @@ Public Class FEmissionVersorger
             txtFilter.Text = My.Resources.strFilterBox
 
         Catch ex As Exception
-
+            MsgBox("Fehler beim Laden. " & ex.Message, vbInformation)
         End Try
     End Sub
     Private Sub loadDGStruktur()
@@ -69,7 +69,7 @@ Public Class FEmissionVersorger
             Dim strSql As String = "select t_em_versorger.versorger_id,t_em_versorger.name as versorgername,convert(nvarchar,faktor) as faktor from t_em_versorger " & vbNewLine
             ' The left join keeps suppliers that have no factor yet. Their faktor is DBNull and
             ' shows as an empty cell.
-            strSql &= " left join T_EM_EMISSION_VERSORGER on T_EM_EMISSION_VERSORGER.versorger_id = t_em_versorger.versorger_id and ent_id =" & m_EntID & "  and jahr='" & m_jahr & "'" & vbNewLine
+            strSql &= " left join T_EM_EMISSION_VERSORGER on T_EM_EMISSION_VERSORGER.versorger_id = t_em_versorger.versorger_id and ent_id =" & m_EntID & "  and jahr='" & m_jahr & "' and T_EM_EMISSION_VERSORGER.em_id = " & m_EmissionID & vbNewLine
             ' Only suppliers with at least one meter for this energy carrier are listed.
             strSql &= " where t_em_versorger.versorger_id in (select distinct zae.versorger_id from t_em_zaehler zae where zae.energietraeger = " & m_EntID & ")" '<--mit beachtung Energieträger
             Dim dt As DataTable = m_datasource.RunQuery(strSql)
@@ -96,6 +96,8 @@ Public Class FEmissionVersorger
 
     Private Sub cmdAbschliessen_Click(sender As Object, e As EventArgs) Handles cmdAbschliessen.Click
         Speichern()
+        ' Speichern disables the save button only when saving succeeded.
+        If cmdSave.Enabled Then Return
         DialogResult = Windows.Forms.DialogResult.OK
         Close()
     End Sub
@@ -119,8 +121,10 @@ Public Class FEmissionVersorger
                         If dtcheck.Rows.Count = 0 Then 'Insert
                             ' The decimal comma is turned into a point before parsing with the
                             ' invariant culture, e.g. "1,5" becomes "1.5".
-                            Dim newCommand As String = "insert into T_EM_EMISSION_VERSORGER(ent_id,versorger_id,jahr,faktor,em_id) values(" & m_EntID & "," & dr("versorger_id") & ",'" & m_jahr & "'," & SqlZahl(dr("faktor").ToString.Replace(",", ".")) & "," & m_EmissionID & ")"
-                            m_datasource.ExcecuteNonQuery(newCommand)
+                            If Not IsDBNull(dr("faktor")) AndAlso dr("faktor").ToString <> "" Then
+                                Dim newCommand As String = "insert into T_EM_EMISSION_VERSORGER(ent_id,versorger_id,jahr,faktor,em_id) values(" & m_EntID & "," & dr("versorger_id") & ",'" & m_jahr & "'," & SqlZahl(dr("faktor").ToString.Replace(",", ".")) & "," & m_EmissionID & ")"
+                                m_datasource.ExcecuteNonQuery(newCommand)
+                            End If
                         Else 'Update
                             Dim strfaktor As String = "''"
                             If Not IsDBNull(dr("faktor")) Then
@@ -159,6 +163,21 @@ Public Class FEmissionVersorger
         ' The validated text is returned unchanged, not the parsed Double, so the number reaches
         ' SQL exactly as entered.
         Return wert
+    End Function
+
+    Private Shared Function LikeText(ByVal wert As String) As String
+        Dim sb As New System.Text.StringBuilder
+        For Each c As Char In wert
+            Select Case c
+                Case "*"c, "%"c, "["c, "]"c
+                    sb.Append("[").Append(c).Append("]")
+                Case "'"c
+                    sb.Append("''")
+                Case Else
+                    sb.Append(c)
+            End Select
+        Next
+        Return sb.ToString
     End Function
 
 #Region "Filter und Suche"
@@ -231,7 +250,7 @@ Public Class FEmissionVersorger
                         If (column.DataType.FullName = GetType(String).FullName) Then
                             ' Each string column adds "col Like '*x*' OR ". Non-string columns are
                             ' compared with = only when the filter is numeric.
-                            strfilter &= column.ColumnName & " Like '*" & Filter & "*' OR "
+                            strfilter &= column.ColumnName & " Like '*" & LikeText(Filter) & "*' OR "
                         ElseIf (column.DataType.FullName = GetType(Date).FullName) Then
                         ElseIf (IsNumeric(Filter)) Then
                             strfilter &= column.ColumnName & " =" & Filter.Replace(",", ".") & " OR "
@@ -268,6 +287,8 @@ Public Class FEmissionVersorger
     Private Sub dgEnergietraeger_CellFormatting(sender As Object, e As DataGridViewCellFormattingEventArgs) Handles dgEnergietraeger.CellFormatting
         ' faktor holds text with a decimal point from the query, and this shows it with a comma,
         ' e.g. "0.25" as "0,25".
-        e.Value = e.Value.ToString.Replace(".", ",")
+        If dgEnergietraeger.Columns(e.ColumnIndex).Name = "colFaktor" Then
+            e.Value = e.Value.ToString.Replace(".", ",")
+        End If
     End Sub
 End Class
