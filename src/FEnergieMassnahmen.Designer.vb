@@ -160,6 +160,7 @@ Partial Class FEnergieMassnahmen
         Me.dgMassnahmen.AllowUserToDeleteRows = False
         Me.dgMassnahmen.AllowUserToResizeRows = False
         DataGridViewCellStyle4.BackColor = System.Drawing.Color.Cornsilk
+        Me.dgMassnahmen.AlternatingRowsDefaultCellStyle = DataGridViewCellStyle4
         Me.dgMassnahmen.BackgroundColor = System.Drawing.Color.White
         Me.dgMassnahmen.BorderStyle = System.Windows.Forms.BorderStyle.None
         DataGridViewCellStyle5.Alignment = System.Windows.Forms.DataGridViewContentAlignment.MiddleLeft
@@ -169,6 +170,7 @@ Partial Class FEnergieMassnahmen
         DataGridViewCellStyle5.SelectionBackColor = System.Drawing.Color.FromArgb(CType(CType(252, Byte), Integer), CType(CType(185, Byte), Integer), CType(CType(151, Byte), Integer))
         DataGridViewCellStyle5.SelectionForeColor = System.Drawing.SystemColors.ControlText
         DataGridViewCellStyle5.WrapMode = System.Windows.Forms.DataGridViewTriState.[True]
+        Me.dgMassnahmen.ColumnHeadersDefaultCellStyle = DataGridViewCellStyle5
         Me.dgMassnahmen.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
         Me.TableLayoutPanel1.SetColumnSpan(Me.dgMassnahmen, 3)
         DataGridViewCellStyle6.Alignment = System.Windows.Forms.DataGridViewContentAlignment.MiddleLeft
@@ -178,6 +180,7 @@ Partial Class FEnergieMassnahmen
         DataGridViewCellStyle6.SelectionBackColor = System.Drawing.Color.Khaki
         DataGridViewCellStyle6.SelectionForeColor = System.Drawing.SystemColors.ControlText
         DataGridViewCellStyle6.WrapMode = System.Windows.Forms.DataGridViewTriState.[False]
+        Me.dgMassnahmen.DefaultCellStyle = DataGridViewCellStyle6
         Me.dgMassnahmen.Dock = System.Windows.Forms.DockStyle.Fill
         Me.dgMassnahmen.EnableHeadersVisualStyles = False
         Me.dgMassnahmen.Location = New System.Drawing.Point(0, 42)
