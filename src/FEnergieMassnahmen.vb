@@ -13,6 +13,8 @@ Public Class FEnergieMassnahmen
     Private m_EBBID As Integer
     Private m_SecPol As DRARALIOSecurityPolicy
 
+    Private Declare Function DestroyIcon Lib "user32.dll" (ByVal hIcon As IntPtr) As Boolean
+
     Public Sub New(ByVal ds As TORTERIODataSource, ByVal EBBID As Integer, SecPol As DRARALIOSecurityPolicy)
 
         ' Dieser Aufruf ist für den Designer erforderlich.
@@ -148,23 +150,35 @@ Public Class FEnergieMassnahmen
                     dtSpalten.AddNeueSpalte("colKostenID", "Kosten ID", "id", 80, DataGridViewAutoSizeColumnMode.None)
                     dtSpalten.AddNeueSpalte("colKostenstellle", "Kostenstelle", "name", 180, DataGridViewAutoSizeColumnMode.Fill)
                     Dim dtKostenstellen As DataTable = FMKostenLayer.GetAlleKostenstellen(m_ds, False, True)
-                    Dim frmAuswahl As New FAuswahl(m_ds, "Auswahl Kostenstelle", Icon.FromHandle(My.Resources.PlugInIcon.GetHicon), "Kostenstellenauswahl", dtKostenstellen, dtSpalten, "id")
-                    frmAuswahl.StartPosition = FormStartPosition.CenterParent
-                    frmAuswahl.RueckgabeNumericOrString = EnumRueckgabeNumericOrString.String
-                    frmAuswahl.ShowDialog()
-                    ' Setting the cell raises CellValueChanged, which marks the row Modified and
-                    ' enables saving.
-                    Me.dgMassnahmen.Rows(e.RowIndex).Cells("colKostenID").Value = frmAuswahl.AuswahlString
+                    Dim hIcon As IntPtr = My.Resources.PlugInIcon.GetHicon
+                    Try
+                        Using frmAuswahl As New FAuswahl(m_ds, "Auswahl Kostenstelle", Icon.FromHandle(hIcon), "Kostenstellenauswahl", dtKostenstellen, dtSpalten, "id")
+                            frmAuswahl.StartPosition = FormStartPosition.CenterParent
+                            frmAuswahl.RueckgabeNumericOrString = EnumRueckgabeNumericOrString.String
+                            frmAuswahl.ShowDialog()
+                            ' Setting the cell raises CellValueChanged, which marks the row Modified and
+                            ' enables saving.
+                            Me.dgMassnahmen.Rows(e.RowIndex).Cells("colKostenID").Value = frmAuswahl.AuswahlString
+                        End Using
+                    Finally
+                        DestroyIcon(hIcon)
+                    End Try
                 ElseIf Me.dgMassnahmen.Columns(e.ColumnIndex).Name = "colImgZaehler" Then
                     Dim dtSpalten As New dtSpalten
                     dtSpalten.AddNeueSpalte("colZaehlerNr", "Zähler Nummer", "zaehler_nr", 100, DataGridViewAutoSizeColumnMode.None)
                     dtSpalten.AddNeueSpalte("colZaehlername", "Zähler_name", "zaehler_name", 180, DataGridViewAutoSizeColumnMode.Fill)
                     Dim dtZaehler As DataTable = FMEnergiemanagement.GetAlleZaehler(m_ds, m_EBBID)
-                    Dim frmAuswahl As New FAuswahl(m_ds, "Auswahl Zähler", Icon.FromHandle(My.Resources.PlugInIcon.GetHicon), "Zählerauswahl", dtZaehler, dtSpalten, "zaehler_id")
-                    frmAuswahl.StartPosition = FormStartPosition.CenterParent
-                    frmAuswahl.RueckgabeNumericOrString = EnumRueckgabeNumericOrString.String
-                    frmAuswahl.ShowDialog()
-                    Me.dgMassnahmen.Rows(e.RowIndex).Cells("colZaehlerID").Value = frmAuswahl.AuswahlString
+                    Dim hIcon As IntPtr = My.Resources.PlugInIcon.GetHicon
+                    Try
+                        Using frmAuswahl As New FAuswahl(m_ds, "Auswahl Zähler", Icon.FromHandle(hIcon), "Zählerauswahl", dtZaehler, dtSpalten, "zaehler_id")
+                            frmAuswahl.StartPosition = FormStartPosition.CenterParent
+                            frmAuswahl.RueckgabeNumericOrString = EnumRueckgabeNumericOrString.String
+                            frmAuswahl.ShowDialog()
+                            Me.dgMassnahmen.Rows(e.RowIndex).Cells("colZaehlerID").Value = frmAuswahl.AuswahlString
+                        End Using
+                    Finally
+                        DestroyIcon(hIcon)
+                    End Try
                 End If
             End If
         Catch ex As Exception
@@ -221,11 +235,13 @@ Public Class FEnergieMassnahmen
 
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
         ' cmdSave.Enabled serves as the flag for unsaved changes. The form closes after Speichern
-        ' even if saving failed, since Speichern catches and reports its own errors.
+        ' only if saving succeeded; Speichern reports its own errors and leaves cmdSave enabled.
         If cmdSave.Enabled Then
             If MsgBox("Daten wurden noch nicht gespeichert." & vbCrLf & "Wollen Sie die Daten vorher speichern?", vbQuestion + vbYesNo) = vbYes Then
                 Speichern()
-                Me.Close()
+                If Not cmdSave.Enabled Then
+                    Me.Close()
+                End If
             Else
                 Me.Close()
             End If
@@ -241,6 +257,7 @@ Public Class FEnergieMassnahmen
     End Sub
 
     Private Sub dgMassnahmen_CellToolTipTextNeeded(sender As Object, e As DataGridViewCellToolTipTextNeededEventArgs) Handles dgMassnahmen.CellToolTipTextNeeded
+        If e.ColumnIndex < 0 Then Exit Sub
         If dgMassnahmen.Columns(e.ColumnIndex).Name = "colImgKosten" Then
             e.ToolTipText = "Auswahl Kostenstelle"
         ElseIf dgMassnahmen.Columns(e.ColumnIndex).Name = "colImgZaehler" Then
