@@ -52,7 +52,8 @@ Public Class FEnergietraegerAuflistung
 
             dgEnergietraeger.DataSource = dt_Energie
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            cmdSave.Enabled = False
         End Try
     End Sub
 
