@@ -46,12 +46,15 @@ Public Class FGenerateVerbrauchEnergie
             Dim verbraeuche As DataTable = m_ds.RunQuery(select_verbrauch, {m_ds.GetNewParameter("zaehlerID", m_zaehlerRow("ZAEHLER_ID"))})
 
 
-            For Each kvp As KeyValuePair(Of DateTime, DateTime) In CreateMonate()
-
+            Dim monate As Dictionary(Of DateTime, DateTime) = CreateMonate()
+            For Each kvp As KeyValuePair(Of DateTime, DateTime) In monate
                 If VerbrauchExists(kvp.Key, kvp.Value, verbraeuche) Then
                     MessageBox.Show(Parent, "Die Verbräuche existieren schon", "Fehler", MessageBoxButtons.OK)
                     Return
                 End If
+            Next
+
+            For Each kvp As KeyValuePair(Of DateTime, DateTime) In monate
 
             ' Any exception in the loop closes the form and shows only the generic save error.
             Dim insserter As New InsertUpateManager(ds, "T_EM_VERBRAUCH")
