@@ -77,6 +77,7 @@ Partial Class FGrpZuw
         Me.dgGruppe.AllowUserToDeleteRows = False
         Me.dgGruppe.AllowUserToResizeRows = False
         DataGridViewCellStyle25.BackColor = System.Drawing.Color.Cornsilk
+        Me.dgGruppe.AlternatingRowsDefaultCellStyle = DataGridViewCellStyle25
         Me.dgGruppe.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
             Or System.Windows.Forms.AnchorStyles.Left) _
             Or System.Windows.Forms.AnchorStyles.Right, System.Windows.Forms.AnchorStyles)
@@ -89,6 +90,7 @@ Partial Class FGrpZuw
         DataGridViewCellStyle26.SelectionBackColor = System.Drawing.Color.FromArgb(CType(CType(252, Byte), Integer), CType(CType(185, Byte), Integer), CType(CType(151, Byte), Integer))
         DataGridViewCellStyle26.SelectionForeColor = System.Drawing.SystemColors.ControlText
         DataGridViewCellStyle26.WrapMode = System.Windows.Forms.DataGridViewTriState.[True]
+        Me.dgGruppe.ColumnHeadersDefaultCellStyle = DataGridViewCellStyle26
         Me.dgGruppe.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
         Me.TableLayoutPanel1.SetColumnSpan(Me.dgGruppe, 5)
         DataGridViewCellStyle27.Alignment = System.Windows.Forms.DataGridViewContentAlignment.MiddleLeft
@@ -98,6 +100,7 @@ Partial Class FGrpZuw
         DataGridViewCellStyle27.SelectionBackColor = System.Drawing.Color.Khaki
         DataGridViewCellStyle27.SelectionForeColor = System.Drawing.SystemColors.ControlText
         DataGridViewCellStyle27.WrapMode = System.Windows.Forms.DataGridViewTriState.[False]
+        Me.dgGruppe.DefaultCellStyle = DataGridViewCellStyle27
         Me.dgGruppe.EnableHeadersVisualStyles = False
         Me.dgGruppe.Location = New System.Drawing.Point(6, 72)
         Me.dgGruppe.Margin = New System.Windows.Forms.Padding(6, 0, 6, 0)
