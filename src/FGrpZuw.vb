@@ -135,6 +135,7 @@ Public Class FGrpZuw
                 Dim dt As DataTable = m_datasource.RunQuery(SQL)
                 Dim row As DataRow = dt.Rows(0)
                 Dim strkbez() As String = row.Item("einheit").ToString.Split(",")
+                Dim strlbez() As String = row.Item("lbez").ToString.Split(",")
                 Dim dt2 As DataTable = dt.Clone
                 Dim newrow As DataRow
                 For i = 0 To strkbez.Length - 1
@@ -144,6 +145,8 @@ Public Class FGrpZuw
                         newrow("id") = row("id")
                         newrow("Name") = row("name").ToString
                         newrow("einheit") = strkbez(i)
+                        Dim strLang As String = If(i < strlbez.Length, strlbez(i), "")
+                        newrow("lbez") = strLang
 
                         Dim SQL2 As String = "select count(id) as cnt from t_em_energie_einheiten where t_em_energie_einheiten.eid =" & m_GrpId & " and Einheit='" & strkbez(i).Replace("'", "''") & "'"
                         Dim row2 As DataRow = m_datasource.GetFirstRow(SQL2)
@@ -151,6 +154,7 @@ Public Class FGrpZuw
                         newrow("cnt") = row2("cnt")
 
                         m_Abk += strkbez(i) & ","
+                        m_Langtext += strLang & ","
                         dt2.Rows.Add(newrow)
                     End If
                 Next
@@ -295,24 +299,30 @@ Public Class FGrpZuw
                 Dim strAbk As String = dgGruppe.Rows(e.RowIndex).Cells("colAbk").Value
                 If (DirectCast(Me.dgGruppe.Columns(e.ColumnIndex), DataGridViewColumn).Name = "colDelete") Then
 
-                    If Me.m_secPolicy.AllowWrite Then
+                    If Me.m_secPolicy.AllowWrite AndAlso dgGruppe.Rows(e.RowIndex).Cells("ColCnt").Value = 0 Then
                         If MsgBox("Wollen Sie den Eintrag wirklich löschen?", MsgBoxStyle.Question + MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
                             ' All entries equal to the clicked code are dropped. This match is
                             ' case-sensitive, unlike the duplicate check in cmdAdd_Click.
                             Dim strKbez() As String = m_Abk.Split(",")
                             Dim strNeuKbez As String = ""
+                            Dim strLbez() As String = m_Langtext.Split(",")
+                            Dim strNeuLbez As String = ""
                             For i As Integer = 0 To strKbez.Length - 1
                                 If strKbez(i) <> strAbk Then
                                     strNeuKbez += strKbez(i) & ","
+                                    If i < strLbez.Length Then
+                                        strNeuLbez += strLbez(i) & ","
+                                    End If
                                 End If
                             Next
                             strNeuKbez = strNeuKbez.TrimEnd(",")
+                            strNeuLbez = strNeuLbez.TrimEnd(",")
                             If m_GrpEin = EnergietraegerEnum.Gruppen Then
 
-                                Dim strsql As String = "update  t_em_energie_gruppe_def set kbez='" & strNeuKbez.Replace("'", "''") & "' where id=" & m_GrpId
+                                Dim strsql As String = "update  t_em_energie_gruppe_def set kbez='" & strNeuKbez.Replace("'", "''") & "',lbez='" & strNeuLbez.Replace("'", "''") & "' where id=" & m_GrpId
                                 m_datasource.ExcecuteNonQuery(strsql)
                             ElseIf m_GrpEin = EnergietraegerEnum.Einheiten Then
-                                Dim strsql As String = "update  t_em_energie_einheiten_def set einheit='" & strNeuKbez.Replace("'", "''") & "' where id=" & m_GrpId
+                                Dim strsql As String = "update  t_em_energie_einheiten_def set einheit='" & strNeuKbez.Replace("'", "''") & "',lbez='" & strNeuLbez.Replace("'", "''") & "' where id=" & m_GrpId
                                 m_datasource.ExcecuteNonQuery(strsql)
                             End If
 
