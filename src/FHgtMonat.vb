@@ -44,17 +44,17 @@ Public Class FHgtMonat
                 ' empty.
                 If Not IsDBNull(drow("jan")) Then
                     tbJan.Text = drow("jan")
-                    tbFeb.Text = drow("feb")
-                    tbMar.Text = drow("mar")
-                    tbApril.Text = drow("apr")
-                    tbMai.Text = drow("mai")
-                    tbJuni.Text = drow("jun")
-                    tbJuli.Text = drow("jul")
-                    tbAugust.Text = drow("aug")
-                    tbSeptember.Text = drow("sep")
-                    tbOktober.Text = drow("okt")
-                    tbNovember.Text = drow("nov")
-                    tbDezember.Text = drow("dez")
+                    tbFeb.Text = drow("feb").ToString()
+                    tbMar.Text = drow("mar").ToString()
+                    tbApril.Text = drow("apr").ToString()
+                    tbMai.Text = drow("mai").ToString()
+                    tbJuni.Text = drow("jun").ToString()
+                    tbJuli.Text = drow("jul").ToString()
+                    tbAugust.Text = drow("aug").ToString()
+                    tbSeptember.Text = drow("sep").ToString()
+                    tbOktober.Text = drow("okt").ToString()
+                    tbNovember.Text = drow("nov").ToString()
+                    tbDezember.Text = drow("dez").ToString()
                 End If
             End If
 
@@ -76,9 +76,11 @@ Public Class FHgtMonat
     End Sub
 
     Private Sub cmdAbschliessen_Click(sender As Object, e As EventArgs) Handles cmdAbschliessen.Click
-        ' Saves, then closes the dialog.
+        ' Saves, then closes the dialog if saving succeeded.
         speichern()
-        Me.Close()
+        If Not cmdAbschliessen.Enabled Then
+            Me.Close()
+        End If
     End Sub
     Private Sub speichern()
         Try
@@ -139,7 +141,7 @@ Public Class FHgtMonat
             strSQL = "update t_em_hgt set jan=" & Jan.ToString.Replace(",", ".") & ", feb=" & Feb.ToString.Replace(",", ".") & ",mar=" & Mar.ToString.Replace(",", ".") & ",apr=" & Apr.ToString.Replace(",", ".") & vbCrLf
             strSQL = strSQL & ",mai=" & Mai.ToString.Replace(",", ".") & ",jun=" & Jun.ToString.Replace(",", ".") & ",jul=" & Jul.ToString.Replace(",", ".") & vbCrLf
             strSQL = strSQL & ",aug=" & Aug.ToString.Replace(",", ".") & ",sep=" & Sep.ToString.Replace(",", ".") & ",okt=" & okt.ToString.Replace(",", ".") & vbCrLf
-            strSQL = strSQL & ",Nov=" & nov.ToString.Replace(",", ".") & ",dez=" & dez.ToString.Replace(",", ".") & " where ort='" & Replace(m_adresse, "'", "''") & "' and jahr=" & m_jahr
+            strSQL = strSQL & ",Nov=" & nov.ToString.Replace(",", ".") & ",dez=" & dez.ToString.Replace(",", ".") & " where ADRHG='" & Replace(m_adresse, "'", "''") & "' and jahr=" & m_jahr
             m_datasource.ExcecuteNonQuery(strSQL)
             ' After the update, both save buttons stay disabled until the next edit.
             cmdSave.Enabled = False
@@ -147,7 +149,7 @@ Public Class FHgtMonat
 
 
         Catch ex As Exception
-
+            MsgBox("Fehler beim Speichern." & ex.Message)
         End Try
     End Sub
     Private Sub tbJuni_TextChanged(sender As Object, e As EventArgs) Handles tbApril.TextChanged, tbAugust.TextChanged, tbDezember.TextChanged, tbFeb.TextChanged, tbJan.TextChanged, tbJuli.TextChanged, tbJuni.TextChanged, tbMai.TextChanged, tbMar.TextChanged, tbNovember.TextChanged, tbOktober.TextChanged, tbSeptember.TextChanged
@@ -176,5 +178,6 @@ Public Class FHgtMonat
 
         ' Fenster aufrufen
         frmMonatHGT.ShowDialog()
+        frmMonatHGT.Dispose()
     End Sub
 End Class
