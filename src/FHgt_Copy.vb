@@ -26,8 +26,8 @@ Public Class FHgt_Copy
         Try
             Dim resp As MsgBoxResult = MsgBox("Wollen Sie die Daten wirklich kopieren?", MsgBoxStyle.YesNo Or MsgBoxStyle.Question)
             If resp = MsgBoxResult.Yes Then
-                ' Only an exactly empty name is rejected; a name of spaces passes.
-                If tbNeuerOrt.Text.ToString = String.Empty Then
+                ' An empty name or a name of only spaces is rejected.
+                If tbNeuerOrt.Text.Trim = String.Empty Then
                     MsgBox("Bitte füllen Sie eine neue HGT-Adresse aus", MsgBoxStyle.Information)
                     Exit Sub
                 End If
@@ -41,9 +41,13 @@ Public Class FHgt_Copy
                 End If
 
                 ' Both year bounds are inclusive. If vonJahr exceeds bisJahr, nothing matches,
-                ' nothing is inserted, and success is still reported.
+                ' nothing is inserted, and the user is told so.
                 Dim sqlQuery As String = String.Format("select * from t_em_hgt where adrhg='{0}' and jahr >='{1}' and jahr <='{2}'", tbOrt.Text.Replace("'", "''"), CStr(vonJahr.Value), CStr(bisJahr.Value))
                 Dim dt As DataTable = m_ds.RunQuery(sqlQuery)
+                If dt.Rows.Count = 0 Then
+                    MsgBox("Im gewählten Zeitraum wurden keine Daten gefunden. Es wurde nichts kopiert.", MsgBoxStyle.Information)
+                    Exit Sub
+                End If
                 For Each dr As DataRow In dt.Rows
                     Dim im As New InsertUpateManager(m_ds, "t_em_hgt")
 
