@@ -18,6 +18,8 @@ Public Class FModellAddArtikel
     Dim m_secPolicy As DRARALIOSecurityPolicy
     Dim m_secPolicyArtikelaufsummierung As DRARALIOSecurityPolicy
     Dim m_listArtikelIDS As New List(Of Integer)
+
+    Private Declare Function DestroyIcon Lib "user32.dll" (ByVal hIcon As IntPtr) As Boolean
     ''' <summary>
     ''' id is the tariff whose articles are shown, grpid the article group that limits every article
     ''' query. The two policies read here are used later for the button rights and for the summing
@@ -255,7 +257,7 @@ Public Class FModellAddArtikel
                 lbueberschrift.Text = "Tarifwartung - Artikel bearbeiten" & " (" & dvrow("bezeichnung").ToString & ")"
             End If
         Catch ex As Exception
-
+            LogHandler.ShowError(GetType(FModellAddArtikel), "Fehler beim Laden der Daten " + vbNewLine + ex.Message, ex)
         End Try
 
     End Sub
@@ -303,10 +305,10 @@ Public Class FModellAddArtikel
     Private Sub cmdExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdExit.Click
         Try
             ' cmdSave is enabled only after a cell change with write rights, so the prompt appears
-            ' only for pending edits. The window closes whatever the answer.
+            ' only for pending edits. The window closes unless a requested save fails.
             If Me.cmdSave.Enabled = True Then
                 If MsgBox("Änderungen wurden noch nicht gespeichert" & vbNewLine & "Wollen Sie Speichern und schließen?", MsgBoxStyle.Question Or MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
-                    speichern()
+                    If Not speichern() Then Exit Sub
                 End If
             End If
             RaiseEvent CloseForm(Me, Nothing)
@@ -495,26 +497,34 @@ Public Class FModellAddArtikel
                             ' Deletion is written to the database at once and does not wait for
                             ' Speichern. posnr and artikelid were read from the row before it was
                             ' removed.
-                            Me.dgArtikel.Rows.Remove(dgrow)
+                            Dim drv As DataRowView = TryCast(dgrow.DataBoundItem, DataRowView)
+                            If drv IsNot Nothing AndAlso drv.Row.HasVersion(DataRowVersion.Original) Then
+                                posnr = CInt(drv.Row("posnr", DataRowVersion.Original))
+                            End If
 
                             Dim sqlCmd As String = "delete from t_em_tarif_artikel where tarif_id=" & m_TarifID & " and artikel_id =" & artikelid & " and posnr=" & posnr
 
                             m_datasource.ExcecuteNonQuery(sqlCmd)
+                            Me.dgArtikel.Rows.Remove(dgrow)
 
                             EMMain.AnpassungHoeheFormular(dgArtikel, Me)
 
-                            Me.cmdSave.Enabled = False
-                            Me.cmdAbschliessen.Enabled = False
+                            Dim pending As Boolean = m_secPolicy.AllowWrite AndAlso m_dt IsNot Nothing AndAlso m_dt.GetChanges(DataRowState.Modified) IsNot Nothing
+                            Me.cmdSave.Enabled = pending
+                            Me.cmdAbschliessen.Enabled = pending
                             RaiseEvent CloseForm(Me, Nothing)
                         End If
                     End If
                 ElseIf Me.dgArtikel.Columns(e.ColumnIndex).Name = "colBezeichnung" Then
 
                     Dim fArtikel As New FArtikelEdit(Me.m_datasource, artikelid, Me.m_grpid)
-                    fArtikel.Icon = System.Drawing.Icon.FromHandle(My.Resources.PlugInIcon.GetHicon)
+                    Dim hIcon As IntPtr = My.Resources.PlugInIcon.GetHicon
+                    fArtikel.Icon = System.Drawing.Icon.FromHandle(hIcon)
                     fArtikel.FormBorderStyle = Windows.Forms.FormBorderStyle.FixedDialog
                     fArtikel.StartPosition = FormStartPosition.CenterParent
                     fArtikel.ShowDialog()
+                    fArtikel.Dispose()
+                    DestroyIcon(hIcon)
 
                 ElseIf Me.dgArtikel.Columns(e.ColumnIndex).Name = "colArtikelaufsummierung" Then
                     Dim f As New FArtikelaufsummierung(Me.m_datasource, m_TarifID, artikelid)
@@ -523,6 +533,7 @@ Public Class FModellAddArtikel
                 End If
             End If
         Catch ex As Exception
+            LogHandler.ShowError(GetType(FModellAddArtikel), "Fehler " + vbNewLine + ex.Message, ex)
         End Try
     End Sub
 
