@@ -136,11 +136,13 @@ Public Class FModellEdit
         ' writing is allowed.
         If cmdSave.Enabled = True Then
             If MsgBox("Änderungen wurden noch nicht gespeichert. Wollen Sie vor dem Schließen speichern? ", MsgBoxStyle.YesNo Or MsgBoxStyle.Question) = MsgBoxResult.Yes Then
-                ' The form closes with OK even when the save fails or the user declines the factor
-                ' change.
+                ' The form closes with OK only when the save succeeded, which clears cmdSave.Enabled;
+                ' otherwise it stays open with the edits.
                 Speichern()
-                DialogResult = DialogResult.OK
-                Close()
+                If Not cmdSave.Enabled Then
+                    DialogResult = DialogResult.OK
+                    Close()
+                End If
             Else
                 DialogResult = DialogResult.OK
                 Close()
@@ -153,8 +155,10 @@ Public Class FModellEdit
 
     Private Sub cmdAbschliessen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdAbschliessen.Click
         Speichern()
-        DialogResult = DialogResult.OK
-        Close()
+        If Not cmdSave.Enabled Then
+            DialogResult = DialogResult.OK
+            Close()
+        End If
     End Sub
 
     Private Sub Speichern()
@@ -195,8 +199,8 @@ Public Class FModellEdit
                     DuplParams.Add(New SqlParameter("@bezeichnung", tbBezeichnung.Text & " (Duplikat)"))
                     DuplParams.Add(New SqlParameter("@tarifabkuerz", tbKurzcode.Text))
                     DuplParams.Add(New SqlParameter("@anmerkung", tbAnmerkung.Text))
-                    DuplParams.Add(New SqlParameter("@mengeneinheit", cbEingabe.Text))
-                    DuplParams.Add(New SqlParameter("@me_vergleich", cbVergleich.Text))
+                    DuplParams.Add(New SqlParameter("@mengeneinheit", mengeneh))
+                    DuplParams.Add(New SqlParameter("@me_vergleich", mengevergl))
                     DuplParams.Add(New SqlParameter("@bereich", bereich))
                     m_datasource.ExcecuteNonQuery(strSqlDupl, DuplParams.ToArray)
 
