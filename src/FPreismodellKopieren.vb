@@ -134,6 +134,8 @@ Public Class FPreismodellKopieren
             Dim zeit_bis As String
             zeit_bis = ""
             For Each row As DataRow In m_dt.Rows
+                ' Rows without a start time cannot be shifted and are not copied.
+                If IsDBNull(row("zeit_von")) Then Continue For
                 Dim im As New BLL.InsertUpateManager(m_ds, "t_em_tarif_preise")
                 im.AddDataParameter("gruppe", m_TarifGrp)
                 im.AddDataParameter("artikel_id", row("artikel_id"))
@@ -142,8 +144,7 @@ Public Class FPreismodellKopieren
                 im.AddDataParameter("versorger_id", 0)
                 im.AddDataParameter("zaehler_id", 0)
 
-                ' A row without zeit_von throws here. Rows inserted before it stay saved, and the
-                ' success message is not shown.
+                ' Rows without zeit_von were skipped above, so every row here has a start time.
                 dValue = CDate(row("zeit_von"))
                 Dim zeit_von As String
                 ' The date is shifted by one year into the same 12-digit form, e.g. 1.1.2010
