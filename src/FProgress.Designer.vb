@@ -80,6 +80,7 @@ Partial Class FProgress
         Me.dgWarnung.AllowUserToAddRows = False
         Me.dgWarnung.AllowUserToDeleteRows = False
         DataGridViewCellStyle1.BackColor = System.Drawing.Color.Cornsilk
+        Me.dgWarnung.AlternatingRowsDefaultCellStyle = DataGridViewCellStyle1
         Me.dgWarnung.Anchor = CType((((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
             Or System.Windows.Forms.AnchorStyles.Left) _
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
@@ -92,6 +93,7 @@ Partial Class FProgress
         DataGridViewCellStyle3.SelectionBackColor = System.Drawing.Color.FromArgb(CType(CType(252, Byte), Integer), CType(CType(185, Byte), Integer), CType(CType(151, Byte), Integer))
         DataGridViewCellStyle3.SelectionForeColor = System.Drawing.SystemColors.ControlText
         DataGridViewCellStyle3.WrapMode = System.Windows.Forms.DataGridViewTriState.[True]
+        Me.dgWarnung.ColumnHeadersDefaultCellStyle = DataGridViewCellStyle3
         Me.dgWarnung.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
         DataGridViewCellStyle2.Alignment = System.Windows.Forms.DataGridViewContentAlignment.MiddleLeft
         DataGridViewCellStyle2.BackColor = System.Drawing.SystemColors.Window
@@ -100,6 +102,7 @@ Partial Class FProgress
         DataGridViewCellStyle2.SelectionBackColor = System.Drawing.Color.Khaki
         DataGridViewCellStyle2.SelectionForeColor = System.Drawing.SystemColors.ControlText
         DataGridViewCellStyle2.WrapMode = System.Windows.Forms.DataGridViewTriState.[False]
+        Me.dgWarnung.DefaultCellStyle = DataGridViewCellStyle2
         Me.dgWarnung.EnableHeadersVisualStyles = False
         Me.dgWarnung.Location = New System.Drawing.Point(25, 201)
         Me.dgWarnung.Margin = New System.Windows.Forms.Padding(0)
