@@ -15,6 +15,7 @@ Partial Public Class FReport
     ''' later sheets get year rows for the charts. The workbook is left open in Excel.
     ''' </summary>
     Private Sub ebbReport()
+        Dim currentCulture As CultureInfo = Thread.CurrentThread.CurrentCulture
         Try
 
 
@@ -39,7 +40,7 @@ Partial Public Class FReport
             strSQL &= " where zae.ebb_id in (" & m_EbbID & ")  and vb.jahr >= '" & startjahr & "' and vb.jahr <= '" & endjahr & "'" & vbNewLine
             ' This order also puts a meter's periods in time order, so the row that closes a span
             ' comes after the rows it sums.
-            strSQL &= " order by zae.ebb_id,jahr,t_em_energie.en_art,wetterabhaengig,zae.sortierung,t_em_energie.ent_id,zeit_von,zae.zaehler_id"
+            strSQL &= " order by zae.ebb_id,jahr,t_em_energie.en_art,wetterabhaengig,zae.sortierung,t_em_energie.ent_id,zae.zaehler_id,zeit_von"
 
 
             Dim tblEbbData As DataTable = m_datasource.RunQuery(strSQL)
@@ -55,7 +56,6 @@ Partial Public Class FReport
             Dim excelpfadvorlage As String = Path.Combine(TORTERIO.PlugInLib.PlugInManager.AppDataPath, "Templates\EnergieReportVorlage.xlt")
 
             If File.Exists(excelpfadvorlage) Then
-                Dim currentCulture As CultureInfo = Thread.CurrentThread.CurrentCulture
                 ' Excel is driven under en-US, which also makes FormatNumber use "." as its
                 ' decimal separator. The saved culture is put back after the sheets are filled.
                 Thread.CurrentThread.CurrentCulture = New CultureInfo("en-US")
@@ -688,7 +688,7 @@ Partial Public Class FReport
                     Next
 
                 Catch ex As Exception
-
+                    Throw
                 End Try
                 m_excalsheet.Range("A1:H" & Rowcount).Value = arrValues
                 Dim rowind As Integer
@@ -840,9 +840,8 @@ Partial Public Class FReport
 
                 Else
                     ' If no photo is stored for the property, its folders are searched two levels
-                    ' deep for a folder whose name starts with the six-character lieg_id. A folder
-                    ' name shorter than six characters makes Substring throw, and the Catch then
-                    ' ends this block, including the object list.
+                    ' deep for a folder whose name starts with the six-character lieg_id. Folder
+                    ' names shorter than six characters are skipped.
                     Try
 
                         'Rings herum stehen die anderen Bilder:
@@ -872,7 +871,7 @@ Partial Public Class FReport
 
                                     For Each indDir2 As DirectoryInfo In rootDirLieg2.GetDirectories()
 
-                                        If indDir2.Name.ToString.Substring(0, 6) = rowobj.Item("lieg_id") Then
+                                        If indDir2.Name.Length >= 6 AndAlso indDir2.Name.ToString.Substring(0, 6) = rowobj.Item("lieg_id") Then
                                             Dim pic As String = Searchreportstring & indDir.Name & "\" & indDir2.Name & "\Bilderarchiv\" & rowobj.Item("lieg_id") & "_Titelfoto.jpg"
                                             If File.Exists(pic) Then
                                                 Dim bild As Object = m_excalsheet.Pictures.Insert(pic)
@@ -1317,15 +1316,15 @@ Partial Public Class FReport
 
                     'Formatierung
 
-                    m_excalsheet.Columns("C:C").NumberFormat = "0,000"
-                    m_excalsheet.Columns("E:E").NumberFormat = "0,000"
-                    m_excalsheet.Columns("G:G").NumberFormat = "0,000"
-                    m_excalsheet.Columns("I:I").NumberFormat = "0,000"
-                    m_excalsheet.Columns("K:K").NumberFormat = "0,000"
-                    m_excalsheet.Columns("M:M").NumberFormat = "0,000"
-                    m_excalsheet.Columns("R:R").NumberFormat = "0,000"
-                    m_excalsheet.Columns("S:S").NumberFormat = "0,000"
-                    m_excalsheet.Columns("T:T").NumberFormat = "0,000"
+                    m_excalsheet.Columns("C:C").NumberFormat = "0.000"
+                    m_excalsheet.Columns("E:E").NumberFormat = "0.000"
+                    m_excalsheet.Columns("G:G").NumberFormat = "0.000"
+                    m_excalsheet.Columns("I:I").NumberFormat = "0.000"
+                    m_excalsheet.Columns("K:K").NumberFormat = "0.000"
+                    m_excalsheet.Columns("M:M").NumberFormat = "0.000"
+                    m_excalsheet.Columns("R:R").NumberFormat = "0.000"
+                    m_excalsheet.Columns("S:S").NumberFormat = "0.000"
+                    m_excalsheet.Columns("T:T").NumberFormat = "0.000"
                 Catch ex As Exception
 
                 End Try
@@ -1342,10 +1341,11 @@ Partial Public Class FReport
                 '---------------------------------------Ende Liegenschaftsdaten Reports-------------------------------------------
                 Thread.CurrentThread.CurrentCulture = currentCulture
 
-                ' TopMost is set only while the message is shown, to keep it in front.
+                ' TopMost is set while the message is shown, to keep it in front, and then
+                ' returns to the state chosen in the stay-on-top checkbox.
                 TopMost = True
                 MsgBox("Erfolgreich", MsgBoxStyle.Information)
-                TopMost = False
+                TopMost = chkVordergrund.Checked
                 m_excalapp.Calculation = Excel.XlCalculation.xlCalculationAutomatic
 
 
@@ -1356,6 +1356,8 @@ Partial Public Class FReport
 
         Catch ex As Exception
             TORTERIO.LogHandler.ShowError(GetType(FReport), "Fehler beim Report. " & ex.Message, ex)
+        Finally
+            Thread.CurrentThread.CurrentCulture = currentCulture
         End Try
 
 
