@@ -262,6 +262,8 @@ Partial Public Class FReport
                 sql &= " where  len(Datum_ende) <> 12 and typgruppe <> 'Kuranstalt' and typgruppe <> 'Sonstiges' "
                 If m_EbbID.ToString <> String.Empty Then
                     sql &= " and t_em_ebb.ebb_id in (" & m_EbbID & ") "
+                ElseIf m_ebbTypIDs.Count > 0 Then
+                    sql &= " and 1 = 0 "
                 End If
                 sql &= "order by t_em_ebbtyp.typgruppe,t_em_ebbtyp.typbezeichnung,t_em_ebb.bezeichnung,en.kurzbez,zaehler_name " & vbNewLine
 
@@ -271,7 +273,7 @@ Partial Public Class FReport
                 ' Sizes the array as meters times years plus one extra row per meter. For example,
                 ' 10 meters over 2020 to 2022 give 10 * 3 + 10 = 40 rows, which covers the header
                 ' row and 30 data rows.
-                gesamtAnzahlExcelZeilen = datatable.Rows.Count * anzahlJahre + datatable.Rows.Count
+                gesamtAnzahlExcelZeilen = Math.Max(datatable.Rows.Count * anzahlJahre + datatable.Rows.Count, 1)
 
                 Dim x As System.Array
                 x = xLSheet.UsedRange.Value2
@@ -317,10 +319,10 @@ Partial Public Class FReport
                     For y As Integer = CInt(tbStartjahr.Text) To CInt(tbendjahr.Text)
                         Dim jahr As Integer = tbStartjahr.Text + index
                         indexSpalteExcel = indexlogik
-                        x(indexexcel, indexSpalteExcel) = jahr
                         indexSpalteExcel += 1
                         If Not IsDBNull(datarow("datum_lverbrauch")) Then
                             If Trim(datarow("datum_lverbrauch")) <> String.Empty Then
+                                x(indexexcel, indexlogik) = jahr
 
                                 ' Runs one query per meter and year. Any consumption row for this
                                 ' building, meter and year counts as recorded.
