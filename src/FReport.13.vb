@@ -6,6 +6,7 @@ Partial Public Class FReport
     Inherits Form
 
     Private Sub cmdReportGebaudepool_Click(sender As Object, e As EventArgs) Handles cmdReportGebaudepool.Click, cmdKnotenReport.Click
+        Dim tUrspruenglicheKultur As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
         Try
             Dim tEbbFlaechenIDList As String = ""
             Dim tKnotenreportOderGebäudepool As String = ""
@@ -800,13 +801,15 @@ Partial Public Class FReport
                             tAuflistungTyp(tZeileAnfangErgebisTyp, tSpalteAnfangErgebisTyp) = tVerteilungFernwaermeKWB
                             tSpalteAnfangErgebisTyp += 1
                         Else ' nach witterungsbereingt
-                            tVerteilungFernwaermeKwkKWK_ToCo2 += FormatNumber(VerbrauchsZeile.Item("gmko") * tGasAnstatzFaktorEbb * tSummeHgt103 / tSummeHGT, 2)
-                            tSummeTWKWK += FormatNumber(VerbrauchsZeile.Item("gmko") * tGasAnstatzFaktorEbb * tSummeHgt103 / tSummeHGT, 2)
-                            tSummeTWKWK_k += FormatNumber(VerbrauchsZeile.Item("gmko") * tGasAnstatzFaktorEbb * tSummeHgt103 / tSummeHGT, 2)
+                            If tSummeHGT <> 0 Then
+                                tVerteilungFernwaermeKwkKWK_ToCo2 += FormatNumber(VerbrauchsZeile.Item("gmko") * tGasAnstatzFaktorEbb * tSummeHgt103 / tSummeHGT, 2)
+                                tSummeTWKWK += FormatNumber(VerbrauchsZeile.Item("gmko") * tGasAnstatzFaktorEbb * tSummeHgt103 / tSummeHGT, 2)
+                                tSummeTWKWK_k += FormatNumber(VerbrauchsZeile.Item("gmko") * tGasAnstatzFaktorEbb * tSummeHgt103 / tSummeHGT, 2)
+                            End If
                             tAuflistungTyp(tZeileAnfangErgebisTyp, tSpalteAnfangErgebisTyp) = tVerteilungFernwaermeKwkKWK_ToCo2
                             tSpalteAnfangErgebisTyp += 1
 
-                            If tSummeHgt103 <> 0 Then
+                            If tSummeHGT <> 0 Then
                                 tVerteilungFernwaermeTWBRO += FormatNumber(tGemeKonvert * tSummeHgt103 / tSummeHGT, 2)
                                 tSummeTWBRO += FormatNumber(tGemeKonvert * tSummeHgt103 / tSummeHGT, 2)
                                 tSummeTWBRO_k += FormatNumber(tGemeKonvert * tSummeHgt103 / tSummeHGT, 2)
@@ -814,9 +817,11 @@ Partial Public Class FReport
                             tAuflistungTyp(tZeileAnfangErgebisTyp, tSpalteAnfangErgebisTyp) = tVerteilungFernwaermeTWBRO
                             tSpalteAnfangErgebisTyp += 1
 
-                            tVerteilungFernwaermeKWB += FormatNumber(tGemeKonvert * tCO2ACTJAHR * tSummeHgt103 / tSummeHGT / 1000, 2)
-                            tSummeKWB += FormatNumber(tGemeKonvert * tCO2ACTJAHR * tSummeHgt103 / tSummeHGT / 1000, 2)
-                            tSummeKWB_k += FormatNumber(tGemeKonvert * tCO2ACTJAHR * tSummeHgt103 / tSummeHGT / 1000, 2)
+                            If tSummeHGT <> 0 Then
+                                tVerteilungFernwaermeKWB += FormatNumber(tGemeKonvert * tCO2ACTJAHR * tSummeHgt103 / tSummeHGT / 1000, 2)
+                                tSummeKWB += FormatNumber(tGemeKonvert * tCO2ACTJAHR * tSummeHgt103 / tSummeHGT / 1000, 2)
+                                tSummeKWB_k += FormatNumber(tGemeKonvert * tCO2ACTJAHR * tSummeHgt103 / tSummeHGT / 1000, 2)
+                            End If
                             tAuflistungTyp(tZeileAnfangErgebisTyp, tSpalteAnfangErgebisTyp) = tVerteilungFernwaermeKWB
                             tSpalteAnfangErgebisTyp += 1
                         End If
@@ -871,7 +876,7 @@ Partial Public Class FReport
                         tAuflistungTyp(tZeileAnfangErgebisTyp, tSpalteAnfangErgebisTyp) = tVerteilungFernwaermeKWBTeiflast
                         tSpalteAnfangErgebisTyp += 1
                         If VerbrauchsZeile.Item("en_art") = "W" Then
-                            If tBasisSum > 0 Then
+                            If tBasisSum > 0 AndAlso tSummeHGT <> 0 Then
                                 tVerteilungFernwaermeKWBKWK += FormatNumber(VerbrauchsZeile.Item("gmko") * tGasAnstatzFaktorEbb * tSummeHgt103 / tSummeHGT / tBasisSum, 2)
                                 tSummeKWBKWK += FormatNumber(VerbrauchsZeile.Item("gmko") * tGasAnstatzFaktorEbb * tSummeHgt103 / tSummeHGT / tBasisSum, 2)
                                 tSummeKWBKWK_k += FormatNumber(VerbrauchsZeile.Item("gmko") * tGasAnstatzFaktorEbb * tSummeHgt103 / tSummeHGT / tBasisSum, 2)
@@ -884,7 +889,7 @@ Partial Public Class FReport
                         tAuflistungTyp(tZeileAnfangErgebisTyp, tSpalteAnfangErgebisTyp) = tVerteilungFernwaermeKWBKWK
                         tSpalteAnfangErgebisTyp += 1
                         If VerbrauchsZeile.Item("en_art") = "W" Then
-                            If tBasisSum > 0 Then
+                            If tBasisSum > 0 AndAlso tSummeHGT <> 0 Then
                                 tVerteilungFernwaermeKWKWK += FormatNumber(tGemeKonvert * tSummeHgt103 / tSummeHGT / tBasisSum, 2)
                                 tSummeKWKWK += FormatNumber(tGemeKonvert * tSummeHgt103 / tSummeHGT / tBasisSum, 2)
                                 tSummeKWKWK_k += FormatNumber(tGemeKonvert * tSummeHgt103 / tSummeHGT / tBasisSum, 2)
@@ -911,8 +916,6 @@ Partial Public Class FReport
                             tSummeM2KWBNU_k += tCo2EmBasisjahr
                         Else
                             tVerteilungFernwaermeM2KWBNU = tCo2EmBasisjahr
-                            tSummeM2KWBNU = tCo2EmBasisjahr
-                            tSummeM2KWBNU_k = tCo2EmBasisjahr
                         End If
                         tAuflistungTyp(tZeileAnfangErgebisTyp, tSpalteAnfangErgebisTyp) = tVerteilungFernwaermeM2KWBNU
                         tSpalteAnfangErgebisTyp += 1
@@ -1020,11 +1023,11 @@ Partial Public Class FReport
                             tBeginnTypZeile = tZeileAnfangErgebisTyp
                         End If
                         If VerbrauchsZeile.Item("en_art") <> tKeyEnergieArt AndAlso tLetzteEbbID <> 0 Then
-                            tOperationTypen = "=+Summe(AQ" & tBeginnTypZeile & ":AQ" & tZeileAnfangErgebisTyp & ")"
+                            tOperationTypen = "=+Sum(AQ" & tBeginnTypZeile & ":AQ" & tZeileAnfangErgebisTyp & ")"
                             tBeginnTypZeile = tZeileAnfangErgebisTyp
                         End If
                         If VerbrauchsZeile.Item("typ_id") <> tSumTypZeile AndAlso tSumTypZeile <> 0 Then
-                            tOperationTypen_k = "=+Summe(AQ" & tEndeTypZeile & ":AQ" & tZeileAnfangErgebisTyp & ")"
+                            tOperationTypen_k = "=+Sum(AQ" & tEndeTypZeile & ":AQ" & tZeileAnfangErgebisTyp & ")"
                             tEndeTypZeile = tZeileAnfangErgebisTyp
                         End If
                         tAuflistungTyp(tZeileAnfangErgebisTyp, tSpalteAnfangErgebisTyp) = tDicSumme("tSumAQ")
@@ -1063,14 +1066,14 @@ Partial Public Class FReport
                     For Each tSumBetrag As KeyValuePair(Of String, Double) In tGesamtGeb
                         tSummeGesamtGeb += tSumBetrag.Value
                     Next
-                    tOperationTypen_k = "=+Summe(AQ" & tBeginnTypZeile & ":AQ" & (tZeileAnfangErgebisTyp - 1) & ")"
+                    tOperationTypen_k = "=+Sum(AQ" & tBeginnTypZeile & ":AQ" & (tZeileAnfangErgebisTyp - 1) & ")"
 
                     If tSumEBB = tbhgtbasis.Value.ToString Then
                         tDicKnotenBasisjahr.Add(tSumTypZeile & "_" & tKeyEnergieArt & "_" & tWitterung, tZeileAnfangErgebisTyp)
                     End If
                     tAuflistungTyp = SchreibenGesamtsumme(tAuflistungTyp, tZeileAnfangErgebisTyp, tSumEBB, tKeyEnergieArt, tBasisPotenzial, tSummeHGT, tSummeTWB_k, tSummeTWBNU_k, tSummeTWBDP_k, tSummeTWBHB_k, tSummeTWBTeiflast_k, tSummeTWBKWK_k, tSummeTWKWK_k, tSummeTWBRO_k, tSummeKWB_k, tSummengasmantrag, tSummeV_k, tSummeKWBNU_k, tSummeKWBDP_k, tSummeKWBHB_k, tSummeKWBTeiflast_k, tSummeKWBKWK_k, tSummeKWKWK_k, tSummeM2KWB_k, tSummeM2KWBNU_k, tSummeM2KWBDP_k, tSummeCO2EMKWKWKWasser_k, tSummeCO2EMEKZStrom_k, tbhgtbasis.Text, tSumTypZeile, tSummeVban_k, tWitterung, tDicKsumme, "K", tOperationTypen_k, tDicKnotenBasisjahr)
                     tZeileAnfangErgebisTyp += 1
-                    tOperationTypen = "=+Summe(AQ" & tBeginnTypZeile & ":AQ" & (tZeileAnfangErgebisTyp - 2) & ")"
+                    tOperationTypen = "=+Sum(AQ" & tBeginnTypZeile & ":AQ" & (tZeileAnfangErgebisTyp - 2) & ")"
                     tBeginnTypZeile = tZeileAnfangErgebisTyp
 
                     ' Gesamtsummenzeile
@@ -1150,6 +1153,8 @@ Partial Public Class FReport
 
         Catch ex As Exception
             MsgBox("Fehler beim Report. " & ex.Message, MsgBoxStyle.Critical)
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = tUrspruenglicheKultur
         End Try
     End Sub
 
