@@ -259,7 +259,7 @@ Partial Public Class FReport
                     ElseIf monatA = "11" Or monatA = "11" Then
                         tmpMonat = "Nov+Dez"
                     ElseIf monatA = "12" Or monatA = "12" Then
-                        tmpMonat = ""
+                        tmpMonat = "Dez"
                     End If
 
                     tmpMonat = tmpMonat & " as summe"
