@@ -42,6 +42,10 @@ Partial Public Class FReport
                 t1Date = tAnfangswert.AddMonths(1)
             End If
 
+            If t1Date.Year > tEndwert.Year Then
+                Return tEbb2
+            End If
+
             ' auf den Vormonat kappen. Sonst wuerden wir fuer den letzten Monat viel zu viel Grad-Tage
             ' rechnen 
             If Not IstLetzterTagImMonat(tEndwert) Then
@@ -165,7 +169,7 @@ Partial Public Class FReport
                         End If
 
                         Dim row As DataRow = ds.GetFirstRow(tsql)
-                        If Not IsDBNull(row("wert")) Then
+                        If row IsNot Nothing AndAlso Not IsDBNull(row("wert")) Then
                             tEbb2 += row("wert")
                         End If
 
@@ -216,7 +220,7 @@ Partial Public Class FReport
                             End If
 
                             Dim row As DataRow = ds.GetFirstRow(tsql)
-                            If Not IsDBNull(row("wert")) Then
+                            If row IsNot Nothing AndAlso Not IsDBNull(row("wert")) Then
                                 tEbb2 += row("wert")
                             End If
 
@@ -264,9 +268,9 @@ Partial Public Class FReport
                 End If
 
 
-                ' spezialfall wenn 1.1.2010 - 31.1.2011
+                ' spezialfall wenn 1.1.2010 - 15.1.2011 (Startjahr oben noch nicht gezaehlt)
 
-                If t2Date.Month = 1 AndAlso t1Date.Month = 1 AndAlso t1Date.Year <> t2Date.Year Then
+                If t2Date.Month = 1 AndAlso t1Date.Month = 1 AndAlso t1Date.Year <> t2Date.Year AndAlso (tAnfangswert.Month = 12 OrElse Not (bEndwertAbgekappt OrElse t2Date.Day = 31)) Then
 
                     For colCounter As Integer = 1 To 12
 
@@ -308,10 +312,12 @@ Partial Public Class FReport
 
                 If t2Date.Year - t1Date.Year > 1 Then
 
-                    ' The year before the end year is added as one yearly value from
+                    ' Each year between the first and the last year is added as one yearly value from
                     ' AbfrageHGTEBB_Jahreswert, which has its own location fallback. The months of
                     ' the first and last year are summed above.
-                    tEbb2 += AbfrageHGTEBB_Jahreswert(tOrt, tEndwert.Year - 1, ds)
+                    For tJahr As Integer = t1Date.Year + 1 To t2Date.Year - 1
+                        tEbb2 += AbfrageHGTEBB_Jahreswert(tOrt, tJahr, ds)
+                    Next
 
                 End If
 
