@@ -121,13 +121,13 @@ Partial Public Class FReport
             ' group A15:A101.
             ExcelZellenSpaltenGruppieren(xlblatt, xlzelle, "A" & (tablerecords1.Rows.Count + 10), "A101", "R")
             ExcelJahreGruppieren(xlblatt, xlzelle, tbhgtbasis.Value.ToString, tbStartjahr.Value.ToString, tbendjahr.Value.ToString) 'mit der option col
+            ' Row 102 in the end-year column holds the key figure. .Text returns what the cell
+            ' displays, so its column is fitted before the read and narrowed afterwards. An error
+            ' value is not numeric and leaves the overview cell blank.
+            xlblatt.Cells(102, GetColumnNumber(tbendjahr.Value.ToString)).EntireColumn.AutoFit()
+            charfeld0 = xlblatt.Cells(102, GetColumnNumber(tbendjahr.Value.ToString)).text
             xlblatt.columns("B:Z").ColumnWidth = 4.43 'oder den monaten werden fehlerhafte spalten zu langen ' 2019 breite ist 4.43
             xlblatt.Outline.ShowLevels(RowLevels:=1, ColumnLevels:=1)
-
-            ' Row 102 in the end-year column holds the key figure. .Text returns what the cell
-            ' displays, so an error value or a number too wide for the narrowed column is not
-            ' numeric and leaves the overview cell blank.
-            charfeld0 = xlblatt.Cells(102, GetColumnNumber(tbendjahr.Value.ToString)).text
 
             xlblatt = xlapp.Worksheets("KKZ-Wärme")
             xlblatt.Select()
@@ -139,10 +139,9 @@ Partial Public Class FReport
             Next
             ExcelZellenSpaltenGruppieren(xlblatt, xlzelle, "A" & (tablerecords1.Rows.Count + 10), "A101", "R")
             ExcelJahreGruppieren(xlblatt, xlzelle, tbhgtbasis.Value.ToString, tbStartjahr.Value.ToString, tbendjahr.Value.ToString) 'mit der option col
+            charfeld4 = xlblatt.Cells(102, GetColumnNumber(tbendjahr.Value.ToString)).text
             xlblatt.columns("B:Z").ColumnWidth = 4.43 'oder den monaten werden fehlerhafte spalten zu langen ' 2019 breite ist 4.43
             xlblatt.Outline.ShowLevels(RowLevels:=1, ColumnLevels:=1)
-
-            charfeld4 = xlblatt.Cells(102, GetColumnNumber(tbendjahr.Value.ToString)).text
 
             xlblatt = xlapp.Worksheets("EKZ-Strom")
             xlblatt.Select()
@@ -178,9 +177,9 @@ Partial Public Class FReport
             Next
             ExcelZellenSpaltenGruppieren(xlblatt, xlzelle, "A" & (tablerecords1.Rows.Count + 10), "A101", "R")
             ExcelJahreGruppieren(xlblatt, xlzelle, tbhgtbasis.Value.ToString, tbStartjahr.Value.ToString, tbendjahr.Value.ToString) 'mit der option col
+            charfeld2 = xlblatt.Cells(102, GetColumnNumber(tbendjahr.Value.ToString)).text
             xlblatt.columns("B:Z").ColumnWidth = 4.43 'oder den monaten werden fehlerhafte spalten zu langen ' 2019 breite ist 4.43
             xlblatt.Outline.ShowLevels(RowLevels:=1, ColumnLevels:=1)
-            charfeld2 = xlblatt.Cells(102, GetColumnNumber(tbendjahr.Value.ToString)).text
 
             xlblatt = xlapp.Worksheets("KKZ-Wasser")
             xlblatt.Select()
@@ -192,10 +191,10 @@ Partial Public Class FReport
             Next
             ExcelZellenSpaltenGruppieren(xlblatt, xlzelle, "A" & (tablerecords1.Rows.Count + 10), "A101", "R")
             ExcelJahreGruppieren(xlblatt, xlzelle, tbhgtbasis.Value.ToString, tbStartjahr.Value.ToString, tbendjahr.Value.ToString) 'mit der option col
+            charfeld6 = xlblatt.Cells(102, GetColumnNumber(tbendjahr.Value.ToString)).text
             xlblatt.columns("B:Z").ColumnWidth = 4.43 'oder den monaten werden fehlerhafte spalten zu langen ' 2019 breite ist 4.43
             xlblatt.Outline.ShowLevels(RowLevels:=1, ColumnLevels:=1)
 
-            charfeld6 = xlblatt.Cells(102, GetColumnNumber(tbendjahr.Value.ToString)).text
             xlblatt = xlapp.Worksheets("CO2")
             xlblatt.Select()
             ExcelZellenSpaltenGruppieren(xlblatt, xlzelle, "A" & (tablerecords1.Rows.Count + 10), "A101", "R")
