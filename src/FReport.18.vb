@@ -6,7 +6,7 @@ Partial Public Class FReport
 #Region "Funktionen"
 
     ''' <summary>
-    ''' Errors are swallowed, so a bad cell address writes nothing without notice.
+    ''' Errors are reported to the user, so a bad cell address does not fail without notice.
     ''' </summary>
     Public Shared Sub WriteToExcelzelle(ByVal xlblatt As Object, ByVal xlzelle As Object, ByVal Zelle As String, ByVal wert As String)
         Try
@@ -15,6 +15,7 @@ Partial Public Class FReport
             xlzelle.Select()
             xlzelle.value = wert
         Catch ex As Exception
+            MsgBox("Fehler beim Schreiben in Zelle " & Zelle & ": " & ex.Message, MsgBoxStyle.Critical)
 
         End Try
     End Sub
@@ -109,6 +110,7 @@ Partial Public Class FReport
             xlzelle.Select()
 
         Catch ex As Exception
+            MsgBox("Fehler beim Ergebnisse Sortieren " & ex.Message, MsgBoxStyle.Critical)
 
         End Try
 
