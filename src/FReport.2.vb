@@ -137,17 +137,17 @@ Partial Public Class FReport
                 Dim x As New Energietraeger
                 x.cmdReportGebaeudepool("EBB", m_datasource, tbStartjahr.Value.ToString, tbendjahr.Value.ToString, cbgruppe.SelectedValue, cbEinheit.SelectedValue, tbhgtbasis.Value.ToString, m_EbbID, cbEmission.SelectedValue, "")
 
-                ' The form is made topmost only while the message box is open and is set back to
-                ' not topmost afterwards.
+                ' The form is made topmost while the message box is open and afterwards returns to
+                ' the state chosen in the stay-on-top checkbox.
                 TopMost = True
                 MsgBox("Report erfolgreich.")
-                TopMost = False
+                TopMost = chkVordergrund.Checked
 
             Else
                 MsgBox("Kein EBB ausgewählt. ", MsgBoxStyle.Information)
             End If
         Catch ex As Exception
-
+            MsgBox("Fehler beim Erstellen des Reports: " & ex.Message, MsgBoxStyle.Exclamation)
         End Try
 
     End Sub
@@ -181,12 +181,12 @@ Partial Public Class FReport
 
                 TopMost = True
                 MsgBox("Report erfolgreich.")
-                TopMost = False
+                TopMost = chkVordergrund.Checked
             Else
                 MsgBox("Kein Knoten ausgewählt.", MsgBoxStyle.Information)
             End If
         Catch ex As Exception
-
+            MsgBox("Fehler beim Erstellen des Reports: " & ex.Message, MsgBoxStyle.Exclamation)
         End Try
     End Sub
 
@@ -218,12 +218,12 @@ Partial Public Class FReport
 
                 TopMost = True
                 MsgBox("Report erfolgreich.")
-                TopMost = False
+                TopMost = chkVordergrund.Checked
             Else
                 MsgBox("Kein Knoten ausgewählt.", MsgBoxStyle.Information)
             End If
         Catch ex As Exception
-
+            MsgBox("Fehler beim Erstellen des Reports: " & ex.Message, MsgBoxStyle.Exclamation)
         End Try
     End Sub
 
