@@ -7,8 +7,8 @@ Partial Public Class FReport
 		Try
 			xlzelle = xlblatt.Range("A1")
 			' Columns 19–24 are columns 5, 6, 8, 9, 11 and 12 divided by column 17, the same split
-			' SchreibenGesamtsumme uses. The first failure skips the remaining columns without
-			' notice.
+			' SchreibenGesamtsumme uses. The first failure skips the remaining columns and
+			' shows a message.
 			xlzelle(rowidx, 19) = Spaltenwertauslesen(rowidx, 5, xlzelle, xlblatt) / Spaltenwertauslesen(rowidx, 17, xlzelle, xlblatt)
 
 			xlzelle = xlblatt.Range("A1")
@@ -26,7 +26,7 @@ Partial Public Class FReport
 			xlzelle = xlblatt.Range("A1")
 			xlzelle(rowidx, 24) = Spaltenwertauslesen(rowidx, 12, xlzelle, xlblatt) / Spaltenwertauslesen(rowidx, 17, xlzelle, xlblatt)
 		Catch ex As Exception
-
+			MsgBox("Fehler: " & ex.Message, MsgBoxStyle.Critical)
 		End Try
 
 	End Sub
@@ -36,10 +36,10 @@ Partial Public Class FReport
 		Try
 			xlz = xlb.Range("A1")
 			xlz = xlz(rowidx, colidx)
-			' Select changes the sheet selection. An empty cell reads as 0, and any error also
-			' returns 0.
-			xlz.Select()
+			' Select changes the sheet selection. An empty cell reads as 0, and an error before
+			' the value is read returns 0.
 			Spaltenwertauslesen = xlz.Value
+			xlz.Select()
 		Catch ex As Exception
 
 		End Try
@@ -132,7 +132,7 @@ Partial Public Class FReport
 				Else
 					' The current value per m² is embedded as a number. For example, R 500 and m2
 					' 100 give =5/'2010'!P12.
-					x(idxRow, 33) = "=" & tgsumR / m2 & "/'" & thgtbasis & "'!P" & tdicKnotenBasisjahr(ebbid & "_" & tEnart & "_" & twitterung)
+					x(idxRow, 33) = "=" & (tgsumR / m2).ToString(System.Globalization.CultureInfo.InvariantCulture) & "/'" & thgtbasis & "'!P" & tdicKnotenBasisjahr(ebbid & "_" & tEnart & "_" & twitterung)
 				End If
 			End If
 
