@@ -91,7 +91,7 @@ Partial Public Class FReport
 
     ''' <summary>
     ''' Letters follow the same layout as GetColumnNumber, column 2 being "B". For example 2019
-    ''' gives "AA", column 27. The list ends at 2023, so 2024 and every other year give an empty
+    ''' gives "AA", column 27. The list ends at 2024, so every other year gives an empty
     ''' string.
     ''' </summary>
     Public Shared Function GetColumnName(ByVal tjahr As String) As String
@@ -156,6 +156,8 @@ Partial Public Class FReport
                 Return "AD"
             ElseIf CDbl(tjahr) = 2023 Then
                 Return "AE"
+            ElseIf CDbl(tjahr) = 2024 Then
+                Return "AF"
             Else
                 Return ""
             End If
@@ -183,7 +185,8 @@ Partial Public Class FReport
                     tformProgress.tbAusgabe.Text = tformProgress.tbAusgabe.Text & ControlChars.NewLine & tbText
                 End If
             End If
-            tformProgress.tbAusgabe.SelectionStart = tformProgress.tbAusgabe.SelectionLength
+            tformProgress.tbAusgabe.SelectionStart = tformProgress.tbAusgabe.Text.Length
+            tformProgress.tbAusgabe.ScrollToCaret()
             tformProgress.Refresh()
         Catch ex As Exception
 
@@ -230,7 +233,7 @@ Partial Public Class FReport
 
     ''' <summary>
     ''' An empty box clears the label. A single hit is spread over three lines, several hits get one
-    ''' line each. On error the label keeps its old text.
+    ''' line each. On error the label shows the error text.
     ''' </summary>
     Private Sub cmdZaehler_Click(sender As Object, e As EventArgs) Handles cmdZaehler.Click
         Try
@@ -255,7 +258,7 @@ Partial Public Class FReport
                 lbZaehler.Text = ""
             End If
         Catch ex As Exception
-
+            lbZaehler.Text = "Fehler: " & ex.Message
         End Try
     End Sub
 
@@ -322,10 +325,10 @@ Partial Public Class FReport
     Private Sub cmdImportHgtMonat_Click(sender As Object, e As EventArgs) Handles cmdImportHgtMonat.Click
         Try
             Dim cImport As New Importfunktionen(m_datasource)
-            ' Errors from the monthly import are swallowed, and no success message is shown.
+            ' Errors from the monthly import are shown, and no success message is shown.
             cImport.cmdImportHgtMonat_Click()
         Catch ex As Exception
-
+            MsgBox("Fehler: " & ex.Message, MsgBoxStyle.Critical)
         End Try
     End Sub
 
@@ -338,7 +341,8 @@ Partial Public Class FReport
             MsgBox("Import erfolgreich.")
             Me.TopMost = False
         Catch ex As Exception
-
+            Me.TopMost = False
+            MsgBox("Fehler: " & ex.Message, MsgBoxStyle.Critical)
         End Try
     End Sub
 
@@ -351,8 +355,8 @@ Partial Public Class FReport
 
     ''' <summary>
     ''' All work sits under Meldung = True, so a call with False changes nothing and shows no
-    ''' message. An exception ends the run silently, and updates already sent before it are not
-    ''' undone here.
+    ''' message. An exception ends the run with an error message, and updates already sent before
+    ''' it are not undone here.
     ''' </summary>
     Public Shared Sub Abgleich(ByVal ds As TORTERIODataSource, ByVal Meldung As Boolean)
         Try
@@ -383,7 +387,7 @@ Partial Public Class FReport
                                     ' A property whose owner is "AUFGELASSEN" still lends its
                                     ' name, but the area is hidden with ausblenden=1. Otherwise it
                                     ' is shown with ausblenden=0.
-                                    If dt4.Rows(0).Item("eigentuemer") = "AUFGELASSEN" Then
+                                    If Convert.ToString(dt4.Rows(0).Item("eigentuemer")) = "AUFGELASSEN" Then
                                         Dim str6 As String = "update t_em_ebb set bezeichnung ='" & SqlText(dt4.Rows(0).Item("Wirtschaftskoerper")) & "',ausblenden=1,liegid='" & SqlText(dt4.Rows(0).Item("liegid")) & "' where  ebb_id=" & d2("ebb_id")
                                         ds.ExcecuteNonQuery(str6)
                                     Else
@@ -414,7 +418,7 @@ Partial Public Class FReport
                         ' Renames the subtype only when all its links point to one single
                         ' property.
                         If dt5.Rows.Count = 1 Then
-                            Dim str4 = "select wirtschaftskoerper from t_liegenschaft where liegid=" & dt5.Rows(0).Item("lieg_id")
+                            Dim str4 = "select wirtschaftskoerper from t_liegenschaft where liegid='" & SqlText(dt5.Rows(0).Item("lieg_id")) & "'"
                             Dim dt_6 As DataTable = ds.RunQuery(str4)
                             If dt_6.Rows.Count > 0 Then
                                 Dim str8 = "update t_em_ebbtyp set typbezeichnung='" & SqlText(dt_6.Rows(0).Item("wirtschaftskoerper")) & "' where typ_id=" & d("typ_id")
@@ -426,7 +430,7 @@ Partial Public Class FReport
             End If
             If Meldung = True Then MsgBox("Abgleich durchgeführt.")
         Catch ex As Exception
-
+            MsgBox("Fehler: " & ex.Message, MsgBoxStyle.Critical)
         End Try
     End Sub
 
