@@ -35,7 +35,7 @@ Partial Public Class FReport
 
                                     ' The year is taken from the first four characters of
                                     ' datumvon. If they are not numeric, the conversion throws and
-                                    ' the whole call returns Nothing.
+                                    ' the error is passed to the caller.
                                     Dim svon As String = row("datumvon").ToString.Substring(0, 4)
                                     Dim vonjahr As Double = svon
 
@@ -80,9 +80,10 @@ Partial Public Class FReport
             End If
             Return tM2
         Catch ex As Exception
-            ' tM2 is a reference, so rows already added stay in the caller's dictionary even
-            ' though Nothing is returned.
-            Return Nothing
+            ' The entry for currentJahr was absent on entry, so it is removed before the error
+            ' is passed on.
+            If tM2 IsNot Nothing Then tM2.Remove(currentJahr)
+            Throw
         End Try
     End Function
     Private Sub GETHGT(ByRef tDicM2 As Dictionary(Of String, Double), ByRef tDicM2HGT As Dictionary(Of String, Double), ByRef tDicM2HGTBasisJahr As Dictionary(Of String, Double), ByRef tDicM2BasisJahr As Dictionary(Of String, Double), ByVal typgruppe As String, ByVal jahr As String, ByRef tListEbbIDs As List(Of Integer), ByRef tListEbbIDsBasis As List(Of Integer), ByVal EBBTypID As Integer)
@@ -100,7 +101,7 @@ Partial Public Class FReport
                 m_EbbID = ""
                 Dim dr As DataRow = m_datasource.GetFirstRow("select typ_id from t_em_ebbtyp where typbezeichnung='" & Replace(typgruppe, "'", "''") & "'")
 
-                ' If no type matches the name, dr is Nothing. The exception is swallowed and no
+                ' If no type matches the name, dr is Nothing. The exception is passed on and no
                 ' entries are added.
                 SetEbbID(dr("typ_id"))
 
@@ -154,14 +155,14 @@ Partial Public Class FReport
                 Next
 
                 ' All four dictionaries get the key together. If any Add throws, the error is
-                ' swallowed and later dictionaries stay without the entry.
+                ' passed on and later dictionaries stay without the entry.
                 tDicM2.Add(typgruppe, m2)
                 tDicM2HGT.Add(typgruppe, M2HGT)
                 tDicM2HGTBasisJahr.Add(typgruppe, M2HGTBasis)
                 tDicM2BasisJahr.Add(typgruppe, m2Basis)
             End If
         Catch ex As Exception
-
+            Throw
         End Try
     End Sub
 
@@ -251,10 +252,10 @@ Partial Public Class FReport
                 AKubatur += dr("brutto_volumen")
             Next
 
-            ' Any failure ends the function without a return value, so the caller gets 0.
+            ' Any failure is passed to the caller.
             Return AKubatur
         Catch ex As Exception
-
+            Throw
         End Try
     End Function
     Public Shared Function GetNachfolgezaehler(ByVal ds As TORTERIODataSource, ByVal zaehler_id As Integer, ByRef zaehler_nr As String, ByVal jahr As String) As String
@@ -266,7 +267,7 @@ Partial Public Class FReport
 
             If Not rw Is Nothing AndAlso Not IsDBNull(rw("zaehler_id")) Then
                 Dim strbase As String = "select zaehler_id,zaehler_nr from t_em_zaehler where NachfolgeZaehler='" & rw("zaehler_id") & "'"
-                strbase = strbase & " and nachfolgezaehler in (select zaehler_id from t_em_verbrauch where jahr='" & Replace(jahr, "'", "''") & "' and zaehler_id='" & zaehler_id & "')"
+                strbase = strbase & " and nachfolgezaehler in (select zaehler_id from t_em_verbrauch where jahr='" & Replace(jahr, "'", "''") & "' and zaehler_id='" & rw("zaehler_id") & "')"
                 Dim rwbase As DataRow = ds.GetFirstRow(strbase)
                 If Not rwbase Is Nothing Then
                     If Not IsDBNull(rwbase("zaehler_id")) Then
@@ -281,11 +282,11 @@ Partial Public Class FReport
                 zaehler_nr = rw("zaehler_nr")
                 Return rw("zaehler_id")
             End If
-            ' -1 is returned as the string "-1" when no meter matches. Nothing is returned on an
-            ' exception.
+            ' -1 is returned as the string "-1" when no meter matches. An exception is passed to
+            ' the caller.
             Return -1
         Catch ex As Exception
-
+            Throw
         End Try
     End Function
     Public Shared Function GetVorgaengerzaehler(ByVal ds As TORTERIODataSource, ByVal zaehler_id As Integer, ByVal jahr As String) As String
@@ -310,7 +311,7 @@ Partial Public Class FReport
             End If
             Return -1
         Catch ex As Exception
-
+            Throw
         End Try
     End Function
 
@@ -319,7 +320,7 @@ Partial Public Class FReport
 
             Dim str As String = "select "
             ' Monat is compared with string literals through implicit conversion. A month outside
-            ' 1 to 12 leaves no column name, the query fails, and the function returns 0.
+            ' 1 to 12 leaves no column name, the query fails, and the error is passed on.
             If Monat = "1" Then
                 str = str & " Jan "
             ElseIf Monat = "2" Then
@@ -356,7 +357,7 @@ Partial Public Class FReport
                 End If
             End If
         Catch ex As Exception
-
+            Throw
         End Try
     End Function
 
