@@ -44,6 +44,7 @@ Partial Public Class FReport
             MsgBox("Report erfolgreich.")
             Me.TopMost = False
         Catch ex As Exception
+            LogHandler.ShowError(GetType(FReport), "Fehler beim Erstellen des Berichts. " & ex.Message, ex)
         End Try
     End Sub
 
@@ -122,6 +123,7 @@ Partial Public Class FReport
             Me.TopMost = False
 
         Catch ex As Exception
+            LogHandler.ShowError(GetType(FReport), "Fehler beim Erstellen des Berichts (Umbau). " & ex.Message, ex)
         End Try
     End Sub
 
