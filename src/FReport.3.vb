@@ -192,7 +192,7 @@ Partial Public Class FReport
                                 ' consumption hold an empty Faktor, which cannot be multiplied.
                                 ' Example: 1200 * 0.5 writes 600.
                                 If Rw_daten("sgmeh") <> 0 Then cell(row, 6) = Rw_daten("sgmeh") * Rw_daten("faktor") Else cell(row, 6) = 0
-                                cell(row, 7) = Rw_daten("einheit")
+                                cell(row, 7) = Rw_daten("umrechnungseinheit")
 
                                 If row = 2 Then
                                     cell(1, 6) = "Menge * faktor"
@@ -253,7 +253,7 @@ Partial Public Class FReport
                                     ' lst_list_faktor holds the distinct factors seen for this
                                     ' abbreviation. A factor that differs from earlier ones marks
                                     ' the cell as mixed.
-                                    If lst_list_faktor.Contains(CDbl(Rw_in_ebb_untergruppe("faktor"))) Then
+                                    If lst_list_faktor.Contains(CDbl(Rw_in_ebb_untergruppe("faktor"))) AndAlso lst_list_faktor.Count = 1 Then
                                         cell(row, 5) = Rw_in_ebb_untergruppe("faktor")
                                     Else
                                         If lst_list_faktor.Count > 0 Then
@@ -266,7 +266,7 @@ Partial Public Class FReport
                                     ' the cell's current value. Example: 100 * 2 + 50 * 0.5 gives
                                     ' 225.
                                     If Rw_in_ebb_untergruppe("sgmeh") <> 0 Then cell(row, 6) = cell(row, 6).value + Rw_in_ebb_untergruppe("sgmeh") * Rw_in_ebb_untergruppe("faktor") Else cell(row, 6) = 0
-                                    cell(row, 7) = Rw_in_ebb_untergruppe("einheit")
+                                    cell(row, 7) = Rw_in_ebb_untergruppe("umrechnungseinheit")
 
                                     If row = 2 Then
                                         cell(1, 6) = "Menge * faktor"
@@ -305,7 +305,7 @@ Partial Public Class FReport
             ' TopMost keeps the message above the visible Excel window.
             Me.TopMost = True
             MsgBox("Export erfolgreich.", MsgBoxStyle.Information)
-            Me.TopMost = False
+            Me.TopMost = chkVordergrund.Checked
 
 
         Catch ex As Exception
