@@ -59,7 +59,7 @@ Partial Public Class FReport
                 ' A group's sum sheet is written when typgruppe changes, so dtEbb rows of one
                 ' group must be adjacent; otherwise a group gets several sum sheets.
                 If drEbb.Item("typgruppe").ToString <> vergleich AndAlso vergleich <> String.Empty Then
-                    Me.SummenblattAdd(dtEbb, drEbb, dtVerbrauch, vergleich, xlApp, xlMappe, xlBlatt, xlZelle, LetztesBlatt, summe_sgmeh, AnzahlSummeBlaetter, False)
+                    Me.SummenblattAdd(dtEbb, drEbb, dtVerbrauch, vergleich, xlApp, xlMappe, xlBlatt, xlZelle, AnzahlSummeBlaetter + 1, summe_sgmeh, AnzahlSummeBlaetter, False)
                     AnzahlSummeBlaetter += 1
                     summe_sgmeh.Clear()
                 End If
@@ -76,7 +76,7 @@ Partial Public Class FReport
                         verbrauch += " INNER JOIN T_EM_ZAEHLER ON T_EM_VERBRAUCH.ZAEHLER_ID = T_EM_ZAEHLER.ZAEHLER_ID "
                         verbrauch += " left join t_em_energie_gruppe on t_em_energie_gruppe.ent_id = t_em_zaehler.energietraeger"
                         verbrauch += " left join t_em_energie_einheiten on t_em_energie_einheiten.ent_id = t_em_zaehler.energietraeger "
-                        verbrauch += " WHERE T_EM_VERBRAUCH.EBB_ID in (" & drEbb.Item("ebb_id") & ") and t_em_verbrauch.jahr =" & tbStartjahr.Text
+                        verbrauch += " WHERE T_EM_VERBRAUCH.EBB_ID in (" & drEbb.Item("ebb_id") & ") and t_em_verbrauch.jahr =" & Integer.Parse(tbStartjahr.Text)
                         ' A meter counts only if its end date is after today, shorter than 8
                         ' characters, or null.
                         verbrauch += " and (substring(datum_ende,1,8) > '" & datum & "' or len(datum_ende) < 8 or datum_ende is null) "
@@ -94,7 +94,7 @@ Partial Public Class FReport
                         verbrauch += " FROM T_EM_VERBRAUCH  "
                         verbrauch += " INNER JOIN T_EM_ZAEHLER ON T_EM_VERBRAUCH.ZAEHLER_ID = T_EM_ZAEHLER.ZAEHLER_ID "
                         verbrauch += " left join t_em_energie_gruppe on t_em_energie_gruppe.ent_id = t_em_zaehler.energietraeger"
-                        verbrauch += " WHERE T_EM_VERBRAUCH.EBB_ID in (" & drEbb.Item("ebb_id") & ") and t_em_verbrauch.jahr =" & tbStartjahr.Text
+                        verbrauch += " WHERE T_EM_VERBRAUCH.EBB_ID in (" & drEbb.Item("ebb_id") & ") and t_em_verbrauch.jahr =" & Integer.Parse(tbStartjahr.Text)
                         verbrauch += " and (substring(datum_ende,1,8) > '" & datum & "' or len(datum_ende) < 8 or datum_ende is null) "
                         verbrauch += " and energietraeger = " & drVerbrauch("ent_id")
 
@@ -107,10 +107,11 @@ Partial Public Class FReport
 
                     Dim dtVerbrauchWerte As DataTable = m_datasource.RunQuery(verbrauch)
 
-                    ' Only the first result row is stored and summed, even if several EBB_IDs
-                    ' return several rows.
+                    ' Every result row is summed; the detail columns keep the values of the last
+                    ' row. Rows of another group repeat the same consumption and are skipped.
                     If dtVerbrauchWerte.Rows.Count > 0 Then
-                        Dim drNew As DataRow = dtVerbrauchWerte.Rows(0)
+                        For Each drNew As DataRow In dtVerbrauchWerte.Rows
+                        If drNew("gid").ToString <> dtVerbrauchWerte.Rows(0)("gid").ToString Then Continue For
 
                         drVerbrauch("SGMEH") = drNew("sgmeh").ToString
                         drVerbrauch("Jahr") = drNew("jahr").ToString
@@ -130,6 +131,7 @@ Partial Public Class FReport
                         Else
                             summe_sgmeh.Add(CInt(drNew.Item("energietraeger")), CDbl(drNew("sgmeh")))
                         End If
+                        Next
                     Else
                         ' A source with no consumption keeps SGMEH 0 and blank details, so it
                         ' still gets a line on the sum sheet.
@@ -145,12 +147,10 @@ Partial Public Class FReport
 
                 Dim liste As New List(Of String)
                 Dim neueliste As New Dictionary(Of Integer, Double)
-                If cbgruppe.SelectedValue = -1 Then
-                    ' richtig equals Count - 1 only on the last row, where the final group's sum
-                    ' sheet is written, and only when no group filter is set.
-                    If richtig = dtEbb.Rows.Count - 1 Then
-                        Me.SummenblattAddLetzte(dtEbb, drEbb, dtVerbrauch, vergleich, xlApp, xlMappe, xlBlatt, xlZelle, AnzahlSummeBlaetter, summe_sgmeh, AnzahlSummeBlaetter)
-                    End If
+                ' richtig equals Count - 1 only on the last row, where the final group's sum
+                ' sheet is written.
+                If richtig = dtEbb.Rows.Count - 1 Then
+                    Me.SummenblattAddLetzte(dtEbb, drEbb, dtVerbrauch, vergleich, xlApp, xlMappe, xlBlatt, xlZelle, AnzahlSummeBlaetter, summe_sgmeh, 0)
                 End If
                 richtig += 1
                 LetztesBlatt += 1
@@ -160,15 +160,15 @@ Partial Public Class FReport
             ' TopMost keeps the message above the Excel window that was just shown.
             TopMost = True
             MsgBox("Export erfolgreich", MsgBoxStyle.Information)
-            TopMost = False
+            TopMost = chkVordergrund.Checked
 
         Catch ex As Exception
             MsgBox("Fehler beim Excelexport " & ex.Message, MsgBoxStyle.Exclamation)
         End Try
     End Sub
     ''' <summary>
-    ''' Writes one group's per-source totals to a sum sheet and returns the sheet index used; after
-    ''' an exception it returns 0.
+    ''' Writes one group's per-source totals to a sum sheet and returns the sheet index used; an
+    ''' exception is passed on to the caller.
     ''' </summary>
     Private Function SummenblattAdd(dtEbb As DataTable, drEbb As DataRow, dtent As DataTable, typaenderung As String, xlApp As Object, xlMappe As Object, _
                                                               xlBlatt As Object, xlZelle As Object, ByVal i As Integer, summe_sgmeh As Dictionary(Of Integer, Double), AnzahlSummeBlaetter As Integer, LetztesBlatt As Boolean) As Integer
@@ -198,7 +198,7 @@ Partial Public Class FReport
             Me.ExcelBlattname(xlBlatt, "Summe - " & typaenderung, i)
             Return i
         Catch ex As Exception
-
+            Throw
         End Try
     End Function
 
@@ -228,7 +228,7 @@ Partial Public Class FReport
             Me.ExcelBlattname(xlBlatt, "Summe - " & typaenderung, i + 1)
             Return i
         Catch ex As Exception
-
+            Throw
         End Try
     End Function
 
@@ -300,7 +300,7 @@ Partial Public Class FReport
         bereich.cmdReportGebaeudepool("G", m_datasource, CInt(tbStartjahr.Value.ToString), CInt(tbendjahr.Value.ToString), cbgruppe.SelectedValue, cbEinheit.SelectedValue, CInt(tbhgtbasis.Value.ToString), m_EbbID, cbEmission.SelectedValue, "")
         TopMost = True
         MsgBox("Report erfolgreich.")
-        TopMost = False
+        TopMost = chkVordergrund.Checked
     End Sub
 
 #End Region
