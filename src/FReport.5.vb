@@ -34,6 +34,7 @@ Partial Public Class FReport
             ' For each group, collect its carrier ids as a comma-separated list for the IN clause
             ' below. Removing and re-adding replaces the stored list.
             For Each row As DataRow In dtgruppe.Rows
+                conditions = ""
                 Dim str As String = "select * from t_em_energie_gruppe where gid=" & row("id")
                 Dim dt = m_datasource.RunQuery(str)
                 For Each r As DataRow In dt.Rows
@@ -45,14 +46,15 @@ Partial Public Class FReport
                     entIDs.Remove(row("id"))
                     entIDs.Add(row("id"), conditions)
                 Next
+                If conditions = "" Then Continue For
 
 
                 query = " select Sum(T_EM_VERBRAUCH.GMEH) AS SGMEH, T_EM_VERBRAUCH.JAHR,t_em_zaehler.einheit"
                 query += " FROM T_EM_VERBRAUCH  "
                 query += " INNER JOIN T_EM_ZAEHLER ON T_EM_VERBRAUCH.ZAEHLER_ID = T_EM_ZAEHLER.ZAEHLER_ID "
-                query += " left join t_em_energie_gruppe on t_em_energie_gruppe.ent_id = t_em_zaehler.energietraeger"
+                query += " left join t_em_energie_gruppe on t_em_energie_gruppe.ent_id = t_em_zaehler.energietraeger and t_em_energie_gruppe.gid = " & row("id")
                 ' Only the year typed into tbStartjahr is exported.
-                query += " WHERE energietraeger in (" & conditions & ") and t_em_verbrauch.jahr =" & tbStartjahr.Text
+                query += " WHERE energietraeger in (" & conditions & ") and t_em_verbrauch.jahr =" & Integer.Parse(tbStartjahr.Text)
                 If (cbgruppe.SelectedValue <> -1) Then
                     query += " and t_em_energie_gruppe.gid = " & cbgruppe.SelectedValue
                 End If
@@ -70,6 +72,7 @@ Partial Public Class FReport
             Next
             MsgBox("Export erfolgreich", MsgBoxStyle.Information)
         Catch ex As Exception
+            MsgBox("Fehler beim Export:" & ex.Message)
         End Try
     End Sub
     Private Sub ExcelAusgabeGesamt(ByVal dtsumme As DataTable, ByVal xlBlatt As Object, ByVal xlzelle As Object, ByVal idxLetzteZeile As Integer, ByVal Letztespalte As String)
@@ -218,8 +221,8 @@ Partial Public Class FReport
                         liste2.Clear()
                         For Each drow2 As DataRow In dt1.Rows
                             If datarow("energietraeger") = drow2("energietraeger") Then
-                                If liste2.Contains(drow2("ergebnis").ToString()) = False Then
-                                    liste2.Add(drow2("ergebnis").ToString)
+                                If liste2.Contains(drow2("jahr").ToString()) = False Then
+                                    liste2.Add(drow2("jahr").ToString)
                                     Dim achse As Integer = dicspalte(drow2("jahr"))
                                     xlzelle(idxSpalteRohdata, achse) = FormatNumber(drow2("ergebnis"), 2)
                                     idxSpalte = idxSpalte + 1
@@ -316,7 +319,7 @@ Partial Public Class FReport
             ' while the message shows keeps it in front.
             TopMost = True
             MsgBox("Export erfolgreich.", MsgBoxStyle.Information)
-            TopMost = False
+            TopMost = chkVordergrund.Checked
         Catch ex As Exception
             MsgBox("Fehler beim Export:" & ex.Message)
         End Try
