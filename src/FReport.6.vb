@@ -35,12 +35,6 @@ Partial Public Class FReport
             Dim tag2 As String = tEndwert.Substring(6, 2)
             Dim monat2 As String = tEndwert.Substring(4, 2)
 
-            If monat2 = "12" Then
-                monat2 = monat1
-            Else
-                monat2 = monat1
-            End If
-
             ' Example: a start of 20230320 gives month "4", so Apr through Dez of 2023 are added.
             Dim XSumme As String = ""
             If monat1 = "01" Or monat1 = "1" Then
