@@ -19,7 +19,7 @@ Partial Public Class FReport
     ''' <summary>
     ''' Writes one sheet per year and opens a new Excel instance per building group, then adds the
     ''' HGT and M2 comparison sheets to the last workbook. The rows of dt must stay grouped by
-    ''' typgruppe and then jahr, because a new sheet starts only when jahr differs from the previous
+    ''' typgruppe and then jahr, because a new sheet starts only when jahr or typgruppe differs from the previous
     ''' row.
     ''' </summary>
     Private Sub ExcelExportReportKennzahlen(ByVal dt As DataTable, ByVal tVersorgerIDs As String)
@@ -63,7 +63,7 @@ Partial Public Class FReport
             For Each dr As DataRow In dt.Rows
                 OldCol = col
                 ' OldJahr = 0 marks the first row, where there is no previous sheet to close.
-                If OldJahr <> dr("jahr") Then
+                If OldJahr <> dr("jahr") OrElse dr("typgruppe").ToString <> OldGruppenBezeichnung Then
                     If OldJahr <> 0 Then
                         'Datenversatz ausgleichen bei Umbruch
                         xlData(OldRow + 1, OldCol + 18) = FormatNumber(tSumM2, 0)
@@ -117,8 +117,7 @@ Partial Public Class FReport
                         ' Resetting to the first data row makes the heading block below run for
                         ' the new sheet.
                         OldRow = row
-                        ' A change of group is only checked together with a change of year. A new
-                        ' group in the same year therefore stays on the current sheet.
+                        ' A new group always starts a new workbook, also within the same year.
                         If dr("typgruppe") <> OldGruppenBezeichnung Then
                             'Workbook wechseln und auf neuer Datei arbeiten
                             xlApp = CreateObject("Excel.Application")
@@ -210,9 +209,9 @@ Partial Public Class FReport
                 tSumMEZ = tSumMEZ + FormatNumber(dr("sme_w"), 0) + FormatNumber(dr("sme_e"), 0)
                 tSumM2 = tSumM2 + FormatNumber(dr("sm2"), 0)
                 tSumM2xHgt = tSumM2xHgt + FormatNumber(dr("sm2xhgt"), 0)
-                ' This adds up the degree days of each building without weighting by area. For
-                ' example, 3000 and 3200 give 6200.
-                tSumVerbrCorrHgt = tSumVerbrCorrHgt + FormatNumber(dr("sm2xhgt") / dr("sm2"), 0)
+                ' This keeps the area-weighted degree days of the buildings so far. For
+                ' example, 1000 m² at 3000 and 500 m² at 3200 give 3067.
+                tSumVerbrCorrHgt = tSumM2xHgt / tSumM2
 
                 OldRow = OldRow + 1
                 OldJahr = dr("jahr")
@@ -235,9 +234,9 @@ Partial Public Class FReport
             xlData(OldRow + 1, OldCol + 10) = FormatNumber(tSumMEE / tSumM2xHgt * 1000, 0)
             xlData(OldRow + 1, OldCol + 11) = FormatNumber(tSumMEZ / tSumM2xHgt * 1000, 0)
 
-            xlWorkSheet.Range("A1:AD1000").Value2 = xlData
+            xlWorkSheet.Range("A1:AG1000").Value2 = xlData
 
-            xlWorkSheet.Columns("A:AD").EntireColumn.AutoFit()
+            xlWorkSheet.Columns("A:AG").EntireColumn.AutoFit()
             ' The HGT and M2 sheets are added only to the workbook of the last group.
             xlWorkSheet = xlWorkBook.Worksheets.Add
             xlWorkSheet.Select()
