@@ -53,7 +53,7 @@ Partial Public Class FReport
 
       x(3, 19) = "m2"
       x(3, 20) = "HGT"
-      x(1, 21) = "m2xHGT"
+      x(3, 21) = "m2xHGT"
 
       x(1, 22) = "Kosten"
       x(2, 22) = "€"
@@ -155,7 +155,7 @@ Partial Public Class FReport
       xlzelle = xlblatt.Range("C3:R3")
       umrahmen(xlzelle, xlblatt, 2, False) 'dicker Rahmen
 
-      xlzelle = xlblatt.Range("T3:Y3")
+      xlzelle = xlblatt.Range("T3:AA3")
       umrahmen(xlzelle, xlblatt, 2, False) 'dicker Rahmen
 
 
