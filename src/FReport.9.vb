@@ -200,7 +200,7 @@ Partial Public Class FReport
                 End If
             End If
         Catch ex As Exception
-
+            MsgBox("Fehler beim Erstellen des Reports. " & ex.Message, MsgBoxStyle.Critical)
         End Try
     End Sub
 
