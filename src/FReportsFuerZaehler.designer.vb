@@ -55,6 +55,7 @@ Partial Class FReportsFuerZaehler
         Me.dgZaehler.AllowUserToAddRows = False
         Me.dgZaehler.AllowUserToDeleteRows = False
         DataGridViewCellStyle1.BackColor = System.Drawing.Color.Cornsilk
+        Me.dgZaehler.AlternatingRowsDefaultCellStyle = DataGridViewCellStyle1
         Me.dgZaehler.BackgroundColor = System.Drawing.Color.White
         Me.dgZaehler.BorderStyle = System.Windows.Forms.BorderStyle.None
         DataGridViewCellStyle2.Alignment = System.Windows.Forms.DataGridViewContentAlignment.MiddleLeft
@@ -64,6 +65,7 @@ Partial Class FReportsFuerZaehler
         DataGridViewCellStyle2.SelectionBackColor = System.Drawing.Color.FromArgb(CType(CType(252, Byte), Integer), CType(CType(185, Byte), Integer), CType(CType(151, Byte), Integer))
         DataGridViewCellStyle2.SelectionForeColor = System.Drawing.SystemColors.ControlText
         DataGridViewCellStyle2.WrapMode = System.Windows.Forms.DataGridViewTriState.[True]
+        Me.dgZaehler.ColumnHeadersDefaultCellStyle = DataGridViewCellStyle2
         Me.dgZaehler.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
         Me.TableLayoutPanel1.SetColumnSpan(Me.dgZaehler, 3)
         DataGridViewCellStyle3.Alignment = System.Windows.Forms.DataGridViewContentAlignment.MiddleLeft
@@ -73,6 +75,7 @@ Partial Class FReportsFuerZaehler
         DataGridViewCellStyle3.SelectionBackColor = System.Drawing.Color.Khaki
         DataGridViewCellStyle3.SelectionForeColor = System.Drawing.SystemColors.ControlText
         DataGridViewCellStyle3.WrapMode = System.Windows.Forms.DataGridViewTriState.[False]
+        Me.dgZaehler.DefaultCellStyle = DataGridViewCellStyle3
         Me.dgZaehler.Dock = System.Windows.Forms.DockStyle.Fill
         Me.dgZaehler.EnableHeadersVisualStyles = False
         Me.dgZaehler.Location = New System.Drawing.Point(0, 115)
