@@ -322,6 +322,7 @@ Public Class FVerbrauch
             ' Because the grouping also includes the tariff's comparison fields, one year splits
             ' into several rows when its records use tariffs with different factors.
             strsql += " GROUP BY T_EM_VERBRAUCH.EBB_ID, T_EM_VERBRAUCH.ZAEHLER_ID, T_EM_VERBRAUCH.JAHR, T_EM_ZAEHLER.gruppe, T_EM_TARIF.ME_VERGLEICH, T_EM_TARIF.FO_VERGLEICH,t_em_zaehler.zaehler_nr,t_em_zaehler.einheit,t_em_zaehler.kennnr"
+            strsql += " ORDER BY T_EM_VERBRAUCH.JAHR"
 
             Dim dt As DataTable = m_datasource.RunQuery(strsql)
 
@@ -407,7 +408,7 @@ Public Class FVerbrauch
                 If dgVerbrauch.Columns(e.ColumnIndex).Name = "colDelete" Then
                     ' Deleting needs write permission on top of the confirmation; without it the
                     ' click does nothing.
-                    If m_secPolicy.AllowWrite Then
+                    If m_secPolicy.AllowWrite AndAlso e.RowIndex = dgVerbrauch.Rows.Count - 2 Then
                         If MsgBox("Wollen Sie den Eintrag wirklich löschen?", MsgBoxStyle.Question Or MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
                             LoeschenVerbrauch(CInt(row.Cells("colVBID").Value))
                             dgVerbrauch.Rows.Remove(row)
@@ -435,6 +436,7 @@ Public Class FVerbrauch
                         CtrlModell.ShowDialog()
                         If CtrlModell.DialogResult = Windows.Forms.DialogResult.OK Then
                             LoadDG()
+                            LoadDaten()
                         End If
                     End If
                 ElseIf dgVerbrauch.Columns(e.ColumnIndex).Name = "colZeitVon" Or dgVerbrauch.Columns(e.ColumnIndex).Name = "colEdit" Then
@@ -666,6 +668,7 @@ Public Class FVerbrauch
         If DirectCast(sender, UserControlEx).DialogResult = Windows.Forms.DialogResult.OK Then
             If TypeOf (sender) Is FZaehlerEdit Then
                 LoadDG()
+                LoadDaten()
             ElseIf TypeOf (sender) Is FVerbrauchEdit Then
                 LoadDG()
                 LoadDaten()
