@@ -10,11 +10,17 @@ Imports TORTERIO.XMLStructure
 Partial Public Class FVerbrauchEdit
     Inherits UserControlEx
 
+    Private m_speichernErfolgreich As Boolean
+
+    <System.Runtime.InteropServices.DllImport("user32.dll")> Private Shared Function DestroyIcon(hIcon As IntPtr) As Boolean
+    End Function
+
 
     Private Sub cmdAbschliessen_Click(sender As Object, e As EventArgs) Handles cmdAbschliessen.Click
         Try
             BerechneGesamtsummen()
             speichern()
+            If Not m_speichernErfolgreich Then Exit Sub
             Me.Close()
         Catch ex As Exception
             LogHandler.ShowError(GetType(FVerbrauchEdit), " " & vbCrLf & ex.Message, ex)
@@ -26,13 +32,14 @@ Partial Public Class FVerbrauchEdit
 #Region "Speichern"
 
     Private Sub speichern()
+        m_speichernErfolgreich = False
         Try
             Dim bSaved As Boolean = True
             m_datasource.OpenConnection()
             Dim zeitVerbrBis As String = ""
             Dim sql As String = ""
             Dim zeitbis As Date
-            If tbZeitraumBis.ToString() <> String.Empty Then
+            If tbZeitraumBis.Text <> String.Empty Then
                 zeitVerbrBis = tbZeitraumBis.Text.ToString.Substring(6, 4) & tbZeitraumBis.Text.ToString.Substring(3, 2) & tbZeitraumBis.Text.ToString.Substring(0, 2) & "0000"
                 zeitbis = tbZeitraumBis.Text
             End If
@@ -133,6 +140,7 @@ Partial Public Class FVerbrauchEdit
 
                 sql0 &= " WHERE" & vbTab & "vb_id=" & m_VerbrauchsID & " and POSNR=" & r.Item("posnr") & " and artikel_id=" & r.Item("artikel_id")
                 updatestatement &= sql0 & ";"
+            Next
 
                 Dim sqlZeitraum As String
                 sqlZeitraum = DatumWandlungToString(CType(tbZeitraumVon.Text, Date))
@@ -154,7 +162,6 @@ Partial Public Class FVerbrauchEdit
                     bSaved = False
                 End If
 
-            Next
             Dim command As DbCommand
             command = m_datasource.Connection.CreateCommand()
             command.CommandText = updatestatement
@@ -168,11 +175,13 @@ Partial Public Class FVerbrauchEdit
             command.ExecuteNonQuery()
             command.Dispose()
 
-            m_datasource.CloseConnection()
             cmdSave.Enabled = False
+            m_speichernErfolgreich = True
 
         Catch ex As Exception
             MsgBox("Fehler beim Speichern. " & ex.Message, MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly)
+        Finally
+            m_datasource.CloseConnection()
         End Try
 
     End Sub
@@ -196,6 +205,7 @@ Partial Public Class FVerbrauchEdit
         DialogResult = DialogResult.OK
         If saveDataBeforeClose Then
             speichern()
+            If Not m_speichernErfolgreich Then Exit Sub
             Me.Close()
             Exit Sub
         End If
@@ -349,7 +359,8 @@ Partial Public Class FVerbrauchEdit
         Dim h_delta = f.Height - f.DisplayRectangle.Height
         f.Size = New Size(ctrlColor.Width + w_delta, ctrlColor.Height + h_delta)
         f.Text = "Farbauswahl"
-        f.Icon = Icon.FromHandle(My.Resources.PlugInIcon.GetHicon())
+        Dim hIcon As IntPtr = My.Resources.PlugInIcon.GetHicon()
+        f.Icon = Icon.FromHandle(hIcon)
         f.MinimumSize = New Size(ctrlColor.MinimumSize.Width + w_delta, ctrlColor.Height + h_delta)
 
         f.Controls.Add(ctrlColor)
@@ -360,6 +371,8 @@ Partial Public Class FVerbrauchEdit
 
         f.ShowDialog()
         f.Controls.Remove(ctrlColor)
+        f.Dispose()
+        DestroyIcon(hIcon)
     End Sub
 
     Private Sub ReloadDaten(sender As Object, e As FormClosedEventArgs)
@@ -370,6 +383,7 @@ Partial Public Class FVerbrauchEdit
     Private Sub cmdPrint_Click(sender As Object, e As EventArgs) Handles cmdPrint.Click
         Try
             speichern()
+            If Not m_speichernErfolgreich Then Exit Sub
 
             Dim m_selectedIs As String() = {"000000-000-000"}
 
@@ -427,10 +441,13 @@ Partial Public Class FVerbrauchEdit
         Try
             If m_secPolicy.GroupLevel <= 100 Then
                 Dim dlgTarifAdd As New FModellAddArtikel(m_datasource, m_tarifID, m_GrpID)
-                dlgTarifAdd.Icon = Icon.FromHandle(My.Resources.PlugInIcon.GetHicon())
+                Dim hIcon As IntPtr = My.Resources.PlugInIcon.GetHicon()
+                dlgTarifAdd.Icon = Icon.FromHandle(hIcon)
                 dlgTarifAdd.FormBorderStyle = FormBorderStyle.FixedDialog
                 dlgTarifAdd.StartPosition = FormStartPosition.CenterParent
                 dlgTarifAdd.ShowDialog()
+                dlgTarifAdd.Dispose()
+                DestroyIcon(hIcon)
             End If
 
         Catch ex As Exception
