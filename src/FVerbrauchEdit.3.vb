@@ -139,7 +139,7 @@ Partial Public Class FVerbrauchEdit
             Dim dt As DataTable = m_datasource.RunQuery(sqlSelect)
 
             Dim VartikelNr As Integer = 0
-            Dim ppMefaktorNr As Integer = 0
+            Dim ppMefaktorNr As Double = 0
 
             Dim LastArtikel_id As Integer = 0
             Dim LastPosnr As Integer = 0
