@@ -9,8 +9,8 @@ Partial Public Class FVerbrauchEdit
 #Region "Berechnungen"
     ''' <summary>
     ''' Totals the grid rows into the summary labels. If any row has art "LA", the stock-billing
-    ''' branch fills the labels instead. Exceptions are swallowed, so labels may be left partly
-    ''' updated.
+    ''' branch fills the labels instead. Errors are reported in a message box, so labels may be left
+    ''' partly updated.
     ''' </summary>
     Private Sub BerechneGesamtsummen()
         Try
@@ -192,6 +192,7 @@ Partial Public Class FVerbrauchEdit
 
 
         Catch ex As Exception
+            MsgBox("Fehler beim berechnen der Gesamtsummen. " & ex.Message, MsgBoxStyle.Exclamation)
         End Try
 
     End Sub
@@ -207,9 +208,10 @@ Partial Public Class FVerbrauchEdit
             Dim blZeitBis As Boolean = False
             Dim blArtikelOrig As Boolean = False
 
+            m_gesVmenge = 0
             For Each dtRow As DataRow In CType(dgVerbrauch.DataSource, DataTable).Rows
                 If dtRow("VMenge") = 1 Then
-                    m_gesVmenge = CDbl(dtRow("menge"))
+                    m_gesVmenge += CDbl(dtRow("menge"))
                 End If
                 ' The unit factor column shows only when rows differ in mefaktor.
                 If sMe <> String.Empty AndAlso sMe <> dtRow("mefaktor") Then
