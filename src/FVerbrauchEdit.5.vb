@@ -68,7 +68,7 @@ Partial Public Class FVerbrauchEdit
 
                 If IsDBNull(LzaehlerRow("datum_beginn")) = True Then
                     vorstartdatum = Date.Now.Day & "." & Date.Now.Month & "." & Date.Now.Year
-                    zeit_von = Date.Now
+                    zeit_von = DatumWandlungToString(Date.Today)
                 Else
 
                     ' Compared as text. Only a begin value sorting above "1900000000" is used;
@@ -78,7 +78,7 @@ Partial Public Class FVerbrauchEdit
                         zeit_von = LzaehlerRow("datum_beginn")
                     Else
                         vorstartdatum = Date.Now.Day & "." & Date.Now.Month & "." & Date.Now.Year
-                        zeit_von = Date.Now
+                        zeit_von = DatumWandlungToString(Date.Today)
                     End If
 
                 End If
@@ -145,12 +145,11 @@ Partial Public Class FVerbrauchEdit
             updateStatement = "UPDATE  T_EM_ZAEHLER SET DATUM_LVERBRAUCH='" & ZeitraumBis & "' WHERE zaehler_id=" & m_ZaehlerId
             m_datasource.ExcecuteNonQuery(updateStatement)
 
-            Dim VerbrauchSelect As String = "SELECT *   FROM T_EM_VERBRAUCH order by vb_id desc"
+            Dim VerbrauchSelect As String = "SELECT *   FROM T_EM_VERBRAUCH WHERE ebb_id=@ebbid AND zaehler_id=@zaehlerid AND UID=@uid AND zeit_von=@zeitvon AND zeit_bis=@zeitbis order by vb_id desc"
 
-            ' The row with the highest vb_id in the whole table is taken as the one just inserted.
-            ' This holds only while vb_id grows with each insert and nothing else inserts in
-            ' between.
-            Dim newverbrauch As DataRow = m_datasource.RunQuery(VerbrauchSelect).Rows(0)
+            ' The row with the highest vb_id for this meter, user and period is taken as the one
+            ' just inserted. This holds only while vb_id grows with each insert.
+            Dim newverbrauch As DataRow = m_datasource.RunQuery(VerbrauchSelect, {m_datasource.GetNewParameter("ebbid", m_EbbID), m_datasource.GetNewParameter("zaehlerid", m_ZaehlerId), m_datasource.GetNewParameter("uid", m_UID), m_datasource.GetNewParameter("zeitvon", zeit_von), m_datasource.GetNewParameter("zeitbis", ZeitraumBis)}).Rows(0)
 
             Dim tarifSelect As String = "SELECT * FROM T_EM_TARIF_ARTIKEL where tarif_id=" & LzaehlerRow("tarif_id")
             Dim ArtikelDTA As DataTable = m_datasource.RunQuery(tarifSelect)
@@ -183,8 +182,9 @@ Partial Public Class FVerbrauchEdit
 
                 Else
 
-                    ' TarifPreis is declared outside the article loop, so on this path it keeps
-                    ' the previous article's value (0 for the first article).
+                    ' TarifPreis is declared outside the article loop, so on this path it is
+                    ' reset to 0.
+                    TarifPreis = 0
                     Dim sqlstring As String = "SELECT menge  FROM T_EM_ZAEHLER_STAND WHERE artikel_id=" & ArtikelRow("Artikel_ID") & " and zaehler_id=" & m_ZaehlerId & "  and menge is not null "
                     Dim MDT As DataTable = m_datasource.RunQuery(sqlstring)
 
@@ -220,8 +220,8 @@ Partial Public Class FVerbrauchEdit
                 Dim vtarifpreis, z1tarifpreis, z2tarifpreis, z3tarifpreis, Tpreis As Double
                 Dim preisFaktor() As String
 
-                ' 999999999 means no price found yet. These are set once per article, so a price
-                ' found on an earlier row stays in effect for later rows of the same article.
+                ' 999999999 means no price found yet. The level prices are reset for each
+                ' matching price row; a reused slot keeps a higher level's price.
                 vtarifpreis = 999999999
                 z1tarifpreis = 999999999
                 z2tarifpreis = 999999999
@@ -327,6 +327,8 @@ Partial Public Class FVerbrauchEdit
 
                         '-------alten Preis laden
 
+                        z1tarifpreis = 999999999
+                        z3tarifpreis = 999999999
                         vtarifpreis = row("preis")
                         vonzeit = vxzv
                         bisZeit = vxzb
@@ -373,7 +375,7 @@ Partial Public Class FVerbrauchEdit
                             stelleartikelCue = pospos
                         End If
 
-                        If vtarifpreis < 999999999 Then
+                        If vtarifpreis < 999999999 AndAlso (pospos = 0 OrElse preisFaktor(stelleartikelCue) = 0) Then
 
                             preis(stelleartikelCue) = vtarifpreis
                             Fvon(stelleartikelCue) = vonzeit
@@ -382,7 +384,7 @@ Partial Public Class FVerbrauchEdit
 
                         End If
 
-                        If z1tarifpreis < 999999999 Then
+                        If z1tarifpreis < 999999999 AndAlso (pospos = 0 OrElse preisFaktor(stelleartikelCue) <= 1) Then
 
                             preis(stelleartikelCue) = z1tarifpreis
                             Fvon(stelleartikelCue) = vonzeit
@@ -442,7 +444,7 @@ Partial Public Class FVerbrauchEdit
                     ' are skipped but still advance grow.
                     If preisFaktor(i) = MaxFaktor Then
 
-                        Dim DialogWasser As Integer = 0
+                        Dim DialogWasser As Double = 0
 
                         If Vrow("kurzname") = "WAF" Or Vrow("kurzname") = "WAE" Then
 
@@ -496,7 +498,7 @@ Partial Public Class FVerbrauchEdit
                         End If
 
                         If Vrow("kurzname") = "WAF" Or Vrow("kurzname") = "WAE" Then
-                            insertstatement = insertstatement & DialogWasser
+                            insertstatement = insertstatement & DialogWasser.ToString.Replace(",", ".")
                         Else
                             insertstatement = insertstatement & "0"
                         End If
@@ -509,7 +511,7 @@ Partial Public Class FVerbrauchEdit
                         Dim Vmenge As Double = 0.0
 
                         If IsDBNull(ArtikelRow("vmenge")) = False Then
-                            Vmenge = Replace(ArtikelRow("vmenge"), ",", ".")
+                            Vmenge = Double.Parse(Replace(ArtikelRow("vmenge"), ",", "."), System.Globalization.CultureInfo.InvariantCulture)
                         End If
 
                         ' From the second slot on, ZD articles start at quantity 0. TatifMenge is
