@@ -43,7 +43,7 @@ Partial Public Class FVerbrauchEdit
 
                 For Each dr As DataRow In dt.Rows
 
-                    If dr("art") = "ZD" OrElse dr("art") = "ZM" OrElse dr("art") = "ME" OrElse dr("art") = "KO" OrElse dr("art") = "TA" OrElse dr("art") = "MO" OrElse dr("art") = "JA" Then
+                    If lis <> String.Empty AndAlso (dr("art") = "ZD" OrElse dr("art") = "ZM" OrElse dr("art") = "ME" OrElse dr("art") = "KO" OrElse dr("art") = "TA" OrElse dr("art") = "MO" OrElse dr("art") = "JA") Then
 
                         Dim strSQL As String = ""
                         strSQL &= "select  a.posnr,a.ARTIKEL_ID,sum(a.MENGE) as menge,sum(a.preis) as preis,sum(a.menge_e) as menge_e, sum(a.menge_a) as menge_a" & vbNewLine
@@ -52,11 +52,13 @@ Partial Public Class FVerbrauchEdit
                         strSQL &= "group by a.POSNR ,a.ARTIKEL_ID order by a.POSNR" & vbNewLine
                         Dim dtSummeArtikel As DataTable = m_datasource.RunQuery(strSQL)
 
-                        dr("menge") = dtSummeArtikel.Rows(0)("menge")
-                        dr("menge_e") = dtSummeArtikel.Rows(0)("menge_e")
-                        dr("menge_a") = dtSummeArtikel.Rows(0)("menge_a")
+                        If dtSummeArtikel.Rows.Count > 0 Then
+                            dr("menge") = dtSummeArtikel.Rows(0)("menge")
+                            dr("menge_e") = dtSummeArtikel.Rows(0)("menge_e")
+                            dr("menge_a") = dtSummeArtikel.Rows(0)("menge_a")
 
-                        dr("preis") = dtSummeArtikel.Rows(0)("preis") / 2
+                            dr("preis") = dtSummeArtikel.Rows(0)("preis") / 2
+                        End If
 
                     End If
 
@@ -183,7 +185,7 @@ Partial Public Class FVerbrauchEdit
                             End If
                         End If
 
-                        If _artvAr.ContainsKey(r("artikel_id")) Then
+                        If _artvAr.ContainsKey(r("artikel_id")) AndAlso Not _artArtv.ContainsKey(r("artikel_id")) Then
                             _artArtv.Add(r("artikel_id"), r("menge"))
                         End If
                         Dim _posnr As Integer = r("posnr")
