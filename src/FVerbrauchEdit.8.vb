@@ -88,7 +88,7 @@ Partial Public Class FVerbrauchEdit
             Dim vond As DateTime = CDate(tbZeitraumVon.Text)
             Dim bisd As DateTime = CDate(tbZeitraumBis.Text)
             ' Dates are parsed first, so an unreadable period aborts the whole recalculation,
-            ' including BerechneGesamtsummen, and the empty Catch hides it. One day is added so
+            ' including BerechneGesamtsummen, and the Catch reports it. One day is added so
             ' the end date counts as inclusive: 01.01. to 31.03. gives DateDiff up to 01.04. = 3
             ' months.
             m_MonDif = DateDiff(DateInterval.Month, vond, bisd.AddDays(1))
@@ -189,7 +189,7 @@ Partial Public Class FVerbrauchEdit
                     End If
                     Dim wertmen As Double = CType(row.Cells("colMenge").Value, Double)
 
-                    Dim artikelnr As Integer = CType(dt.Rows(e.RowIndex)("Artikel_ID"), Integer)
+                    Dim artikelnr As Integer = CType(CType(row.DataBoundItem, DataRowView)("Artikel_ID"), Integer)
                     Dim letzteposnr As Integer = 0
                     ' Only other rows of the edited article whose menge differs from the entered
                     ' value are rewritten. Each gets "total minus entered": a total of 10 with 3
@@ -216,7 +216,7 @@ Partial Public Class FVerbrauchEdit
 
                                 ElseIf dr("artikel_id") = artikelnr AndAlso dr("menge") <> row.Cells("colMenge").Value Then
 
-                                    If dictanzahlArtikelNachVartikel.Count = 0 OrElse Not dictanzahlArtikelNachVartikel.ContainsKey(dr("vartikel")) Then
+                                    If dictanzahlArtikelNachVartikel.Count = 0 OrElse IsDBNull(dr("vartikel")) OrElse Not dictanzahlArtikelNachVartikel.ContainsKey(dr("vartikel")) Then
                                         If dr("art") = "MO" Then
                                             ' Monthly articles take the remaining months: 3 months
                                             ' with 1 entered gives 2. m_JahrDif is not computed in
@@ -257,6 +257,7 @@ Partial Public Class FVerbrauchEdit
             ' Totals are recomputed after every cell change, not only after colMenge changes.
             BerechneGesamtsummen()
         Catch ex As Exception
+            LogHandler.ShowError(GetType(FVerbrauchEdit), "Fehler " & ex.Message, ex)
         End Try
     End Sub
 
