@@ -9,9 +9,8 @@ Partial Public Class FVerbrauchEdit
 #End Region
 
     ''' <summary>
-    ''' Applies the edit rules, colours and prorated values cell by cell. The empty Catch stops at
-    ''' the first exception, so cells already handled keep their changes and the rest stay as they
-    ''' were.
+    ''' Applies the edit rules, colours and prorated values cell by cell. An exception skips only
+    ''' the rest of the current cell; one before the loop leaves the grid as it was.
     ''' </summary>
     Private Sub FormatGrid()
         Try
@@ -34,6 +33,7 @@ Partial Public Class FVerbrauchEdit
             For Each itm As DataGridViewRow In dgVerbrauch.Rows
                 farbearrow = m_colorActive
                 For Each cell As DataGridViewCell In itm.Cells
+                    Try
                     ' beizeit is declared outside the loops, so it carries over between cells and
                     ' rows. Later columns of a row use whatever colTagdif or colMeFaktor last
                     ' wrote, and column order matters.
@@ -57,7 +57,7 @@ Partial Public Class FVerbrauchEdit
                             wiso = ""
                         End If
                         ' m_vmenge is taken only from the row with index 1.
-                        If z = 1 Then
+                        If z = 1 AndAlso Not IsDBNull(dr("Menge")) Then
                             m_vmenge = dr("Menge")
                         End If
                         If Not IsDBNull(dr("Menge_e")) Then
@@ -138,11 +138,11 @@ Partial Public Class FVerbrauchEdit
                                     dgVerbrauch("colPreis", z).Style.BackColor = farbearrow
                                     dgVerbrauch("colMenge", z).ReadOnly = True
                                     dgVerbrauch("colMenge", z).Style.BackColor = farbearrow
-                                    ' When m_mode > 0, every path leaves the end reading editable;
-                                    ' otherwise it is locked.
+                                    ' When m_mode > 0, the end reading is editable unless the row
+                                    ' belongs to the other season; otherwise it is locked.
                                     If m_mode > 0 Then
                                         If (m_Wiso = "W" Or m_Wiso = "S") AndAlso (wiso = "(W)" Or wiso = "(S)") Then
-                                            If wiso = "(W)" Or wiso = "(S)" Then
+                                            If wiso = "(" + m_Wiso + ")" Then
                                                 dgVerbrauch("colMengeE", z).ReadOnly = False
                                                 dgVerbrauch("colMengeE", z).Style.BackColor = m_colorActive
                                             Else
@@ -158,12 +158,12 @@ Partial Public Class FVerbrauchEdit
                                         dgVerbrauch("colMengeE", z).Style.BackColor = farbearrow
                                     End If
                                     ' Consumption is (end − start) × meter constant, e.g. (1200.5
-                                    ' − 1000) × 10 = 2005. If either reading is missing, the start
-                                    ' reading alone is multiplied. A constant of 0 gives 0.
-                                    If menge_alt > 0.0 AndAlso menge_neu > 0.0 Then 'Altstand und Endstand vorhanden
+                                    ' − 1000) × 10 = 2005. Without an end reading the consumption
+                                    ' is 0. A constant of 0 gives 0.
+                                    If menge_neu > 0.0 Then 'Endstand vorhanden
                                         dr("Menge") = (menge_neu - menge_alt) * m_zaehlkonstante 'Neuer Verbrauch
                                     Else
-                                        dr("menge") = menge_alt * m_zaehlkonstante
+                                        dr("menge") = 0
                                     End If
                                     ' The start reading may be entered only when it is still 0 and
                                     ' the group level of the summation policy is below 9999.
@@ -214,7 +214,7 @@ Partial Public Class FVerbrauchEdit
 
                                         Else
 
-                                            dgVerbrauch("colMenge", z).ReadOnly = False
+                                            dgVerbrauch("colMenge", z).ReadOnly = True
                                             dgVerbrauch("colMenge", z).Style.BackColor = farbearrow
 
                                         End If
@@ -422,6 +422,8 @@ Partial Public Class FVerbrauchEdit
                         End If
 
                     End If
+                    Catch ex As Exception
+                    End Try
 
                 Next 'zelle
 
@@ -526,9 +528,8 @@ Partial Public Class FVerbrauchEdit
                         row("mefaktor") = 0
                     End If
                 End If
-                ' A null zeitbis makes CDate throw. The Catch then stops the loop and leaves later
-                ' rows unchanged.
-                If CDate(row("zeitbis")) = m_zeitBisFuerEersetzen Then
+                ' Rows with a null zeitbis are not moved.
+                If Not IsDBNull(row("zeitbis")) AndAlso CDate(row("zeitbis")) = m_zeitBisFuerEersetzen Then
                     row("zeitbis") = tbZeitraumBis.Text
                     row("zeit_bis") = DatumWandlungToString(tbZeitraumBis.Text)
                 End If
@@ -545,9 +546,10 @@ Partial Public Class FVerbrauchEdit
             BerechneGesamtsummen()
             speichern()
             ' The button is disabled only after a successful save. If the save fails, the
-            ' exception is swallowed and the button stays enabled.
-            cmdSave.Enabled = False
+            ' error is shown and the button stays enabled.
+            If m_speichernErfolgreich Then cmdSave.Enabled = False
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation)
 
         End Try
     End Sub
