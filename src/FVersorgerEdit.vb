@@ -212,8 +212,9 @@ Public Class FVersorgerEdit
     End Sub
     Private Sub pb1_Click(sender As Object, e As EventArgs) Handles pb1.Click
         Try
+            Dim hIcon As IntPtr = My.Resources.PlugInIcon.GetHicon
             Dim f As New Form With {
-                .Icon = Icon.FromHandle(My.Resources.PlugInIcon.GetHicon),
+                .Icon = Icon.FromHandle(hIcon),
                 .StartPosition = FormStartPosition.CenterParent
             }
 
@@ -229,10 +230,13 @@ Public Class FVersorgerEdit
             If f.DialogResult = DialogResult.OK Then
                 FEnergieEdit.LoadLookupCombo("Branche", cbBranche, m_datasource, "short", "short")
             End If
+            f.Dispose()
+            DestroyIcon(hIcon)
         Catch ex As Exception
 
         End Try
     End Sub
+    Private Declare Function DestroyIcon Lib "user32.dll" (ByVal hIcon As IntPtr) As Boolean
     Private Sub cmdSave_Click(sender As Object, e As EventArgs) Handles cmdSave.Click
         Speichern()
     End Sub
@@ -241,6 +245,7 @@ Public Class FVersorgerEdit
         If cmdSave.Enabled = True Then
             If MsgBox("Änderungen wurden noch nicht gespeichert. Wollen Sie vor dem Schließen speichern? ", MsgBoxStyle.Question + MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
                 Speichern()
+                If cmdSave.Enabled = True Then Exit Sub
                 Me.DialogResult = Windows.Forms.DialogResult.OK
                 Me.Close()
                 Exit Sub
@@ -255,6 +260,7 @@ Public Class FVersorgerEdit
     End Sub
     Private Sub cmdAbschliessen_Click(sender As Object, e As EventArgs) Handles cmdAbschliessen.Click
         Speichern()
+        If cmdSave.Enabled = True Then Exit Sub
         Me.DialogResult = Windows.Forms.DialogResult.OK
         Me.Close()
     End Sub
@@ -335,16 +341,21 @@ Public Class FVersorgerEdit
                 If flag = True AndAlso m_datasource.OpenConnection() Then
                     Dim sqlAction As DbCommand = m_datasource.Connection.CreateCommand()
 
-                    sqlAction.CommandText = strSQLString
-                    sqlAction.ExecuteNonQuery()
-                    sqlAction.Dispose()
-                    m_datasource.CloseConnection()
+                    Try
+                        sqlAction.CommandText = strSQLString
+                        sqlAction.ExecuteNonQuery()
+                    Finally
+                        sqlAction.Dispose()
+                        m_datasource.CloseConnection()
+                    End Try
                 End If
             Next
             ' cmdSave.Enabled doubles as the unsaved-changes flag that cmdExit checks, so clearing
             ' it marks the data as saved.
-            cmdSave.Enabled = False
-            cmdAbschliessen.Enabled = False
+            If f_ErrorProvider = True Then
+                cmdSave.Enabled = False
+                cmdAbschliessen.Enabled = False
+            End If
         Catch ex As Exception
             MsgBox("Fehler beim speichern des Datensatzes", MsgBoxStyle.Exclamation)
             Me.DialogResult = Windows.Forms.DialogResult.No
@@ -451,6 +462,16 @@ Public Class FVersorgerEdit
 
         End Try
     End Sub
+    Private Sub UebernehmeAenderungen(ByVal dtAlt As DataTable)
+        If dtAlt Is Nothing Then Exit Sub
+        For Each drAlt As DataRow In dtAlt.Rows
+            If drAlt.RowState = DataRowState.Modified Then
+                For Each drNeu As DataRow In m_dt_artikel.Rows
+                    If drNeu.RowState <> DataRowState.Deleted AndAlso drNeu("av_id").Equals(drAlt("av_id")) Then drNeu("av_name") = drAlt("av_name")
+                Next
+            End If
+        Next
+    End Sub
     Private Sub cmdHinzufuegen_Click(sender As Object, e As EventArgs) Handles cmdHinzufuegen.Click
         Try
             ' Both a real article (not -1) and a non-empty supplier name are required before
@@ -466,7 +487,10 @@ Public Class FVersorgerEdit
                 End If
 
                 tbArtikelnameDesVersorgers.Text = ""
+                Dim dtAlt As DataTable = m_dt_artikel
                 LoadArtikel()
+                UebernehmeAenderungen(dtAlt)
+                LoadCBArtikel()
             Else
                 MsgBox("Artikelname des Versorgers muss ausgefüllt sein und ein Artikelname muss ausgewählt werden.", MsgBoxStyle.Exclamation)
             End If
@@ -504,9 +528,9 @@ Public Class FVersorgerEdit
         End Try
     End Sub
     Private Sub dgArtikel_CellValueChanged(sender As Object, e As DataGridViewCellEventArgs) Handles dgArtikel.CellValueChanged
-        ' Editing an article name in the grid enables only Speichern, whatever the write
-        ' permission.
-        cmdSave.Enabled = True
+        ' Editing an article name in the grid enables only Speichern, for users allowed to
+        ' write.
+        If m_secPolicy.AllowWrite Then cmdSave.Enabled = True
     End Sub
     Private Sub cbArtikelname_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cbArtikelname.SelectedIndexChanged
         Try
