@@ -67,23 +67,27 @@ Public Class FVertrag
         Try
             ' If the connection cannot be opened, nothing is saved and the dialog stays open.
             If m_datasource.OpenConnection() Then
-                Dim command As Common.DbCommand = m_datasource.Connection.CreateCommand
-                Dim sql As String = "update t_em_vertrag set vertrags_nr=@vertNr,vert_name=@vertName" & _
-                    ",vert_text=@vertText,versorger_id=@versorgerId" & _
-                    ", vert_beginn=@vertBeginn,vert_ende=@vertEnde,vert_datum=@vertDatum where vertrags_id =" & m_ID
-                command.CommandText = sql
-                command.Parameters.Add(m_datasource.GetNewParameter("vertNr", tbVNr.Text))
-                command.Parameters.Add(m_datasource.GetNewParameter("vertName", tbVBez.Text))
-                command.Parameters.Add(m_datasource.GetNewParameter("vertText", tbVText.Text))
-                command.Parameters.Add(m_datasource.GetNewParameter("versorgerId", cbVersorger.SelectedValue))
-                ' The dates go to the database as the dd-MM-yyyy text shown, or as empty text once
-                ' cleared with Delete or Backspace.
-                command.Parameters.Add(m_datasource.GetNewParameter("vertBeginn", tbVBeginn.Text))
-                command.Parameters.Add(m_datasource.GetNewParameter("vertEnde", tbVEnde.Text))
-                command.Parameters.Add(m_datasource.GetNewParameter("vertDatum", tbVAbschluss.Text))
-                command.ExecuteNonQuery()
-                command.Dispose()
-                m_datasource.CloseConnection()
+                Dim command As Common.DbCommand = Nothing
+                Try
+                    command = m_datasource.Connection.CreateCommand
+                    Dim sql As String = "update t_em_vertrag set vertrags_nr=@vertNr,vert_name=@vertName" & _
+                        ",vert_text=@vertText,versorger_id=@versorgerId" & _
+                        ", vert_beginn=@vertBeginn,vert_ende=@vertEnde,vert_datum=@vertDatum where vertrags_id =" & m_ID
+                    command.CommandText = sql
+                    command.Parameters.Add(m_datasource.GetNewParameter("vertNr", tbVNr.Text))
+                    command.Parameters.Add(m_datasource.GetNewParameter("vertName", tbVBez.Text))
+                    command.Parameters.Add(m_datasource.GetNewParameter("vertText", tbVText.Text))
+                    command.Parameters.Add(m_datasource.GetNewParameter("versorgerId", cbVersorger.SelectedValue))
+                    ' The dates go to the database as the dd-MM-yyyy text shown, or as empty text once
+                    ' cleared with Delete or Backspace.
+                    command.Parameters.Add(m_datasource.GetNewParameter("vertBeginn", tbVBeginn.Text))
+                    command.Parameters.Add(m_datasource.GetNewParameter("vertEnde", tbVEnde.Text))
+                    command.Parameters.Add(m_datasource.GetNewParameter("vertDatum", tbVAbschluss.Text))
+                    command.ExecuteNonQuery()
+                Finally
+                    If command IsNot Nothing Then command.Dispose()
+                    m_datasource.CloseConnection()
+                End Try
                 ' When the form is shown with ShowDialog, this closes it and reports OK to the
                 ' caller.
                 DialogResult = Windows.Forms.DialogResult.OK
