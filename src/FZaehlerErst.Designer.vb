@@ -138,6 +138,7 @@ Partial Class FZaehlerErst
         Me.dgErstzaehler.AllowUserToDeleteRows = False
         Me.dgErstzaehler.AllowUserToResizeRows = False
         DataGridViewCellStyle1.BackColor = System.Drawing.Color.Cornsilk
+        Me.dgErstzaehler.AlternatingRowsDefaultCellStyle = DataGridViewCellStyle1
         Me.dgErstzaehler.Anchor = CType((((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
             Or System.Windows.Forms.AnchorStyles.Left) _
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
@@ -150,6 +151,7 @@ Partial Class FZaehlerErst
         DataGridViewCellStyle2.SelectionBackColor = System.Drawing.Color.FromArgb(CType(CType(252, Byte), Integer), CType(CType(185, Byte), Integer), CType(CType(151, Byte), Integer))
         DataGridViewCellStyle2.SelectionForeColor = System.Drawing.SystemColors.ControlText
         DataGridViewCellStyle2.WrapMode = System.Windows.Forms.DataGridViewTriState.[True]
+        Me.dgErstzaehler.ColumnHeadersDefaultCellStyle = DataGridViewCellStyle2
         Me.dgErstzaehler.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
         Me.TableLayoutPanel1.SetColumnSpan(Me.dgErstzaehler, 4)
         DataGridViewCellStyle3.Alignment = System.Windows.Forms.DataGridViewContentAlignment.MiddleLeft
@@ -159,6 +161,7 @@ Partial Class FZaehlerErst
         DataGridViewCellStyle3.SelectionBackColor = System.Drawing.Color.Khaki
         DataGridViewCellStyle3.SelectionForeColor = System.Drawing.SystemColors.ControlText
         DataGridViewCellStyle3.WrapMode = System.Windows.Forms.DataGridViewTriState.[False]
+        Me.dgErstzaehler.DefaultCellStyle = DataGridViewCellStyle3
         Me.dgErstzaehler.EnableHeadersVisualStyles = False
         Me.dgErstzaehler.Location = New System.Drawing.Point(6, 45)
         Me.dgErstzaehler.Margin = New System.Windows.Forms.Padding(6, 0, 6, 0)
