@@ -49,13 +49,15 @@ Public Class FZaehlerErst
             lbUeberschrift.Text = "Zähler-Erststand-Zuweisen für " & tmpDt.Rows(0).Item("zaehler_name").ToString
 
         Catch ex As Exception
-
+            MsgBox("Fehler beim Laden der Daten", MsgBoxStyle.Critical)
         End Try
     End Sub
 
     Private Sub cmdSave_Click(sender As System.Object, e As System.EventArgs) Handles cmdSave.Click
         Try
             ' Only rows edited in the grid are written; unchanged rows are skipped.
+            dgErstzaehler.EndEdit()
+            dgErstzaehler.BindingContext(m_dt).EndCurrentEdit()
             For Each row As DataRow In m_dt.Rows
                 Select Case row.RowState
                     Case DataRowState.Modified
