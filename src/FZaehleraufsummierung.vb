@@ -154,10 +154,11 @@ Public Class FZaehleraufsummierung
             dtSp.AddNeueSpalte("colZaehler", "Zählername", "zaehler_name", 100, DataGridViewAutoSizeColumnMode.Fill)
             dtSp.AddNeueSpalte("colZaehler", "Zählernr.", "zaehler_nr", 80, DataGridViewAutoSizeColumnMode.None)
 
-            Dim f As New FAuswahl(m_ds, "Zählerauswahl", My.Resources.Resources.PlugInIcon, "Zählerauswahl", sql, dtSp, "zaehler_id")
-            f.StartPosition = FormStartPosition.CenterParent
-            f.ShowDialog()
-            cbZaehler.SelectedValue = f.AuswahlID
+            Using f As New FAuswahl(m_ds, "Zählerauswahl", My.Resources.Resources.PlugInIcon, "Zählerauswahl", sql, dtSp, "zaehler_id")
+                f.StartPosition = FormStartPosition.CenterParent
+                f.ShowDialog()
+                cbZaehler.SelectedValue = f.AuswahlID
+            End Using
         Catch ex As Exception
             LogHandler.ShowError(GetType(FZaehleraufsummierung), "Fehler " & ex.Message, ex)
         End Try
