@@ -64,6 +64,7 @@ Partial Class FZuweisungenTarifZaehler
         Me.dgDaten.AllowUserToAddRows = False
         Me.dgDaten.AllowUserToDeleteRows = False
         DataGridViewCellStyle4.BackColor = System.Drawing.Color.Cornsilk
+        Me.dgDaten.AlternatingRowsDefaultCellStyle = DataGridViewCellStyle4
         Me.dgDaten.Anchor = CType((((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
                     Or System.Windows.Forms.AnchorStyles.Left) _
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
@@ -76,6 +77,7 @@ Partial Class FZuweisungenTarifZaehler
         DataGridViewCellStyle5.SelectionBackColor = System.Drawing.Color.FromArgb(CType(CType(252, Byte), Integer), CType(CType(185, Byte), Integer), CType(CType(151, Byte), Integer))
         DataGridViewCellStyle5.SelectionForeColor = System.Drawing.SystemColors.ControlText
         DataGridViewCellStyle5.WrapMode = System.Windows.Forms.DataGridViewTriState.[True]
+        Me.dgDaten.ColumnHeadersDefaultCellStyle = DataGridViewCellStyle5
         Me.dgDaten.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
         DataGridViewCellStyle6.Alignment = System.Windows.Forms.DataGridViewContentAlignment.MiddleLeft
         DataGridViewCellStyle6.BackColor = System.Drawing.SystemColors.Window
@@ -84,6 +86,7 @@ Partial Class FZuweisungenTarifZaehler
         DataGridViewCellStyle6.SelectionBackColor = System.Drawing.Color.Khaki
         DataGridViewCellStyle6.SelectionForeColor = System.Drawing.SystemColors.ControlText
         DataGridViewCellStyle6.WrapMode = System.Windows.Forms.DataGridViewTriState.[False]
+        Me.dgDaten.DefaultCellStyle = DataGridViewCellStyle6
         Me.dgDaten.EnableHeadersVisualStyles = False
         Me.dgDaten.Location = New System.Drawing.Point(9, 37)
         Me.dgDaten.Margin = New System.Windows.Forms.Padding(0)
