@@ -253,7 +253,7 @@ Public Class Importfunktionen
 
                 Dim sPath As String = Path.Combine(PlugInManager.AppDataPath, "Templates\ImportEnergiemanagement.mdb")
                 If System.IO.File.Exists(sPath) Then
-                    Dim oleConnection As New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & sPath & ";")
+                    Using oleConnection As New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & sPath & ";")
                     oleConnection.Open()
                     ' Rows with an empty or null ort are excluded, because a comparison with null
                     ' is never true.
@@ -288,6 +288,7 @@ Public Class Importfunktionen
                     End While
 
                     oleConnection.Close()
+                    End Using
                     MsgBox("Import erfolgreich.")
                 Else
                     MsgBox("Importfile nicht vorhanden (Templates Ordner). ", MsgBoxStyle.Information)
@@ -315,7 +316,7 @@ Public Class Importfunktionen
 
                 Dim sPath As String = Path.Combine(PlugInManager.AppDataPath, "Templates\ImportEnergiemanagement.mdb")
                 If System.IO.File.Exists(sPath) Then
-                    Dim oleConnection As New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & sPath & ";")
+                    Using oleConnection As New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & sPath & ";")
                     oleConnection.Open()
                     Dim ole_sqlcmnd As New OleDbCommand("select * from HGT_Jahreswerte order by ort", oleConnection)
                     Dim ole_datareader As OleDbDataReader = ole_sqlcmnd.ExecuteReader
@@ -338,6 +339,7 @@ Public Class Importfunktionen
                     End While
 
                     oleConnection.Close()
+                    End Using
                 Else
                     MsgBox("Keine Vorlage vorhanden (Templates Ordner).", MsgBoxStyle.Information)
                 End If
@@ -356,7 +358,7 @@ Public Class Importfunktionen
     ''' <remarks></remarks>
     Public Sub cmdImportEnergietraeger_Click()
         Try
-            If MsgBox("Wollen Sie die Daten wirklich neu importieren?", MsgBoxStyle.OkOnly) _
+            If MsgBox("Wollen Sie die Daten wirklich neu importieren?", MsgBoxStyle.Question + MsgBoxStyle.YesNo) _
             = MsgBoxResult.Yes Then
 
                 Dim sSql As String = ""
@@ -375,7 +377,7 @@ Public Class Importfunktionen
 
                 ' The source file path is fixed. The Jet 4.0 OLE DB provider is only available to
                 ' 32-bit processes.
-                Dim oleConnection As New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=C:\DatenImport.mdb;")
+                Using oleConnection As New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=C:\DatenImport.mdb;")
                 oleConnection.Open()
                 ' Only carriers that already exist in t_em_energie get a legacy article.
                 ' ImportArtikel keeps it to one article per en_art.
@@ -572,6 +574,7 @@ Public Class Importfunktionen
                 End While
                 ImportBezugsgroessen()
                 oleConnection.Close()
+                End Using
             End If
         Catch ex As Exception
             MsgBox("Fehler beim import der altdaten. " & ex.Message, MsgBoxStyle.Critical)
@@ -735,7 +738,7 @@ Public Class Importfunktionen
             Dim iarlisthoe As New List(Of Double)
             Dim iIDHoe As Integer = 0
             Dim sMsg As String = ""
-            Dim oleConnection As New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=C:\datenimport.mdb;")
+            Using oleConnection As New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=C:\datenimport.mdb;")
             oleConnection.Open()
             Dim ole_sqlcmnd3 As New OleDbCommand("select ebb_id,fl_hz,jahr,hoehe from qryDBEN_94_01_mit_T_EM_Energie where len(en_art) > 0 group by ebb_id,jahr,fl_hz,hoehe order by ebb_id,jahr ", oleConnection)
             Dim ole_datareader3 As OleDbDataReader = ole_sqlcmnd3.ExecuteReader
@@ -745,12 +748,11 @@ Public Class Importfunktionen
                     iarlistfl.Clear()
                     iarlisthoe.Clear()
                 End If
-                ' Rows arrive sorted by ebb_id and jahr. A value already seen for this building
-                ' extends a record instead of starting a new one. Example: area 500 in 1995, 1996
-                ' and 1997 gives one record from '199501010000' to '199712310000'. The record
-                ' extended is always the last one inserted for that quantity (iIDfl), whichever
-                ' earlier value matched.
-                If iarlistfl.Contains(ole_datareader3("fl_hz")) = True Then
+                ' Rows arrive sorted by ebb_id and jahr. A value equal to the last one recorded for
+                ' this building extends that record instead of starting a new one. Example: area 500
+                ' in 1995, 1996 and 1997 gives one record from '199501010000' to '199712310000'. A
+                ' value that returns to an earlier one starts a new record.
+                If iarlistfl.Count > 0 AndAlso iarlistfl(iarlistfl.Count - 1) = CDbl(ole_datareader3("fl_hz")) Then
                     sMsg = "update t_em_zuw_bezgr_ebb set datumbis='" & ole_datareader3("jahr") & "12310000' where id = " & iIDfl
                     Dim ibeizugs As DataTable = m_datasource.RunQuery(sMsg)
                 Else
@@ -768,11 +770,11 @@ Public Class Importfunktionen
                     End If
                 End If
                 'Höhe
-                If iarlisthoe.Contains(ole_datareader3("hoehe")) = True Then
+                If iarlisthoe.Count > 0 AndAlso iarlisthoe(iarlisthoe.Count - 1) = CDbl(ole_datareader3("hoehe")) Then
                     sMsg = "update t_em_zuw_bezgr_ebb set datumbis='" & ole_datareader3("jahr") & "12310000' where id = " & iIDHoe
                     Dim ibeizugs As DataTable = m_datasource.RunQuery(sMsg)
                 Else
-                    sMsg = "select id from t_em_zuw_bezgr_ebb where datumvon='" & ole_datareader3("jahr") & "01010000' and ebb_id=" & ole_datareader3("ebb_id")
+                    sMsg = "select id from t_em_zuw_bezgr_ebb where bezgr_id=6 and datumvon='" & ole_datareader3("jahr") & "01010000' and ebb_id=" & ole_datareader3("ebb_id")
                     Dim ibeiInsert As DataTable = m_datasource.RunQuery(sMsg)
                     If ibeiInsert.Rows.Count = 0 Then
                         sMsg = "insert into t_em_zuw_bezgr_ebb (bezgr_id,ebb_id,menge,datumvon,datumbis) values(6," & ole_datareader3("ebb_id") & "," & ole_datareader3("hoehe").ToString.Replace(",", ".") & ",'" & ole_datareader3("jahr") & "01010000','" & ole_datareader3("jahr") & "12310000')"
@@ -790,6 +792,7 @@ Public Class Importfunktionen
             End While
 
             oleConnection.Close()
+            End Using
         Catch ex As Exception
             MsgBox("Fehler beim import der bezugsgrößen. " & ex.Message)
         End Try
