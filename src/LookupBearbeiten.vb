@@ -88,7 +88,8 @@ Public Class LookupBearbeiten
 
     Private Sub cmdSave_Click(sender As Object, e As EventArgs) Handles cmdSave.Click
         Try
-            Dim updatequery As String = "update t_em_lookup set short='@short', long='@long' where short='@s_alt'"
+            Dim updatequery As String = "update t_em_lookup set short='@short', long='@long' where short='@s_alt' and type='" & SqlText(m_EmType) & "'"
+            Dim reloadAfterSave As Boolean = False
             m_datasource.Connection.CreateCommand()
             For Each CurrentRow As DataRow In m_LookupDatatable.Rows
                 Select Case CurrentRow.RowState
@@ -108,14 +109,14 @@ Public Class LookupBearbeiten
                             Dim selquery As String = "select * from t_em_tarif_artikel where mefaktor ='" & SqlText(CurrentRow("short_alt", DataRowVersion.Original).ToString) & "'"
                             Dim tmptabl As DataTable = m_datasource.RunQuery(selquery)
                             If tmptabl.Rows.Count = 0 Then
-                                Dim deletequery As String = "delete from t_em_lookup where short='" & SqlText(CurrentRow("short_alt", DataRowVersion.Original).ToString) & "'"
+                                Dim deletequery As String = "delete from t_em_lookup where short='" & SqlText(CurrentRow("short_alt", DataRowVersion.Original).ToString) & "' and type='" & SqlText(m_EmType) & "'"
                                 m_datasource.ExcecuteNonQuery(deletequery)
                             Else
                                 MsgBox("Mengenfakor kann nicht gelöscht werden." & vbCrLf & "Es ist noch eine Zuweisung vorhanden", MsgBoxStyle.Information)
-                                load_lookup()
+                                reloadAfterSave = True
                             End If
                         Else
-                            Dim deletequery As String = "delete from t_em_lookup where short='" & SqlText(CurrentRow("short_alt", DataRowVersion.Original).ToString) & "'"
+                            Dim deletequery As String = "delete from t_em_lookup where short='" & SqlText(CurrentRow("short_alt", DataRowVersion.Original).ToString) & "' and type='" & SqlText(m_EmType) & "'"
                             m_datasource.ExcecuteNonQuery(deletequery)
                         End If
 
@@ -124,6 +125,9 @@ Public Class LookupBearbeiten
             ' This turns Modified rows into Unchanged and drops Deleted rows, so a second Save
             ' does not send the same statements again.
             m_LookupDatatable.AcceptChanges()
+            If reloadAfterSave Then
+                load_lookup()
+            End If
             cmdSave.Enabled = False
         Catch ex As Exception
             MsgBox("Fehler beim Speichern der Änderungen!", MsgBoxStyle.Critical, "Fehler ...")
