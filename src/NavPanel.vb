@@ -103,9 +103,11 @@ Public Class NavPanel
             If toolNav.Items.ContainsKey(btn.Name) Then
                 panControls.Controls.SetChildIndex(CType(btn.Tag, Control), 0)
                 Dim i = toolNav.Items.IndexOfKey(btn.Name)
-                ' Pops views until the clicked button is the last item, or until it is gone.
+                ' Pops views until the clicked button is the last item, until it is gone, or until a view stays open.
                 While Not i = toolNav.Items.Count - 1 And Not i = -1
+                    Dim nCount = m_Controls.Count
                     Back()
+                    If m_Controls.Count = nCount Then Exit While
                     i = toolNav.Items.IndexOfKey(btn.Name)
                 End While
             End If
@@ -118,7 +120,9 @@ Public Class NavPanel
 
     Private Sub tsbCloseAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbCloseAll.Click
         While m_Controls.Count > 0
+            Dim nCount = m_Controls.Count
             Back()
+            If m_Controls.Count = nCount Then Exit While
         End While
     End Sub
 
