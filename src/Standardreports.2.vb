@@ -87,10 +87,9 @@ Partial Public Class Standardreports
                 t = m_ds.RunQuery(sql)
 
                 Dim strArray As Array = objWorksheet.UsedRange.Value2
-                ' Value2 of A1:CZ3000 gives a 1-based array of 3000 rows by 104 columns. More than
-                ' 2998 data rows, or more than 30 years (13 fixed columns plus 3 per year), runs
-                ' past it and throws, which ends in the Catch.
-                strArray = objWorksheet.Range("A1:cZ3000").Value2
+                ' A 1-based array sized for the header, row 2 and one row per meter, with 13 fixed
+                ' columns plus 3 per year.
+                strArray = Array.CreateInstance(GetType(Object), New Integer() {t.Rows.Count + 2, Math.Max(13, 13 + 3 * (CInt(Endjahr) - CInt(Startjahr) + 1))}, New Integer() {1, 1})
                 strArray(1, 1) = "EBB-ID"
                 strArray(1, 2) = "EBB-Bezeichnung"
                 strArray(1, 3) = "Zählernr."
@@ -167,10 +166,10 @@ Partial Public Class Standardreports
 
                         ' jahr must convert to a year inside the range. Any other value throws
                         ' KeyNotFoundException. A later record of the same meter and year
-                        ' overwrites the earlier one rather than adding to it.
-                        strArray(RowExcel, jahrcache(CInt(rowz("jahr")))) = rowz("gmeh")
-                        strArray(RowExcel, jahrcache(CInt(rowz("jahr"))) + 1) = rowz("gmko")
-                        strArray(RowExcel, jahrcache(CInt(rowz("jahr"))) + 2) = rowz("gmkonetto")
+                        ' is added to the earlier one.
+                        strArray(RowExcel, jahrcache(CInt(rowz("jahr")))) = SummeWert(strArray(RowExcel, jahrcache(CInt(rowz("jahr")))), rowz("gmeh"))
+                        strArray(RowExcel, jahrcache(CInt(rowz("jahr"))) + 1) = SummeWert(strArray(RowExcel, jahrcache(CInt(rowz("jahr"))) + 1), rowz("gmko"))
+                        strArray(RowExcel, jahrcache(CInt(rowz("jahr"))) + 2) = SummeWert(strArray(RowExcel, jahrcache(CInt(rowz("jahr"))) + 2), rowz("gmkonetto"))
 
                         Dim cnt As String = rowz("jahr").ToString
                     Next
@@ -178,7 +177,7 @@ Partial Public Class Standardreports
                 Next
 
                 ' The whole array goes to Excel in one call instead of one COM call per cell.
-                objWorksheet.Range("A1:CZ3000").Value2 = strArray
+                objWorksheet.Range(objWorksheet.Cells(1, 1), objWorksheet.Cells(strArray.GetLength(0), strArray.GetLength(1))).Value2 = strArray
                 objWorksheet.Columns("A:CZ").EntireColumn.Autofit()
                 With objWorksheet.Range("A1:CZ1")
                     .Select()
@@ -195,6 +194,12 @@ Partial Public Class Standardreports
             LogHandler.ShowError(GetType(Standardreports), "Fehler im Bericht " & vbCrLf & ex.Message, ex)
         End Try
     End Sub
+
+    Private Shared Function SummeWert(alt As Object, neu As Object) As Object
+        If neu Is Nothing OrElse IsDBNull(neu) Then Return alt
+        If alt Is Nothing OrElse IsDBNull(alt) Then Return neu
+        Return CDec(alt) + CDec(neu)
+    End Function
 
 
 End Class
