@@ -147,10 +147,14 @@ Partial Public Class Standardreports
 
                 Dim x As Array
                 x = i.UsedRange.Value2
-                ' The array is sized as meter rows plus 10 plus every row of the link table,
-                ' because each sub-meter link visited adds one row. For example, 40 meters and 25
-                ' links give A1:O75.
-                x = i.Range("A1:O" & t_zaehler.Rows.Count + 10 + t_sub.Rows.Count).Value2
+                ' The array is sized as meter rows plus 10 plus every sub-meter link visited in the
+                ' walk below, counted recursively, because each visited link adds one row. For
+                ' example, 40 meters and 25 visited links give A1:O75.
+                Dim zeilen As Integer = t_zaehler.Rows.Count + 10
+                For Each rowz As DataRow In t_zaehler.Rows
+                    zeilen += ZaehleSubZaehlerMehrfach(ds, rowz("zaehler_id"))
+                Next rowz
+                x = i.Range("A1:O" & zeilen).Value2
                 x(1, 1) = "Zählername / Zählernummer (RSE)"
                 Dim j As Integer = 2
                 Dim nx As Integer = 1
@@ -170,7 +174,7 @@ Partial Public Class Standardreports
                     ' meter starts on a fresh row.
                     rowidx += 1
                 Next row
-                i.Range("A1:O" & t_zaehler.Rows.Count + 10 + t_sub.Rows.Count).Value2 = x
+                i.Range("A1:O" & zeilen).Value2 = x
                 i.Columns("A:O").EntireColumn.Autofit()
                 Dim y As Object = i.Range("A1:Z1")
                 y.Select()
@@ -187,7 +191,7 @@ Partial Public Class Standardreports
 
     ''' <summary>
     ''' rowidx is ByRef and shared through the whole recursion, so nested rows stack one below
-    ''' another. On any error the method just exits, and rows already written stay in x.
+    ''' another. Any error is passed on to the caller.
     ''' </summary>
     Private Shared Function RekursionSubZaehlerMehrfach(ds As TORTERIODataSource, x As Array, Zaehler_id As Integer, Ebene As Integer, ByRef rowidx As Integer)
         Try
@@ -206,7 +210,16 @@ Partial Public Class Standardreports
             End If
             Return x
         Catch ex As Exception
-            Exit Function
+            Throw
         End Try
+    End Function
+
+    Private Shared Function ZaehleSubZaehlerMehrfach(ds As TORTERIODataSource, Zaehler_id As Integer) As Integer
+        Dim anzahl As Integer = 0
+        Dim t_local As DataTable = ds.RunQuery("select zaehlerid from T_EM_ZAEHLER_SUBZAEHLER_MEHRFACH where zaehlerrefid=" & Zaehler_id)
+        For Each rowsub As DataRow In t_local.Rows
+            anzahl += 1 + ZaehleSubZaehlerMehrfach(ds, rowsub("zaehlerid"))
+        Next rowsub
+        Return anzahl
     End Function
 End Class
