@@ -109,7 +109,7 @@ Partial Public Class Standardreports
                     icol += 1
                     vArray.SetValue(dr_.Item("stunde") & ":" & dr_.Item("minutes"), iStartRow, icol)
                     icol += 1
-                    vArray.SetValue(WeekdayName(Weekday(d, FirstDayOfWeek.Monday), False, FirstDayOfWeek.System), iStartRow, icol)
+                    vArray.SetValue(WeekdayName(Weekday(d, FirstDayOfWeek.Monday), False, FirstDayOfWeek.Monday), iStartRow, icol)
                     icol += 1
                     iStartRow += 1
                     icol = col
@@ -124,7 +124,7 @@ Partial Public Class Standardreports
                     Dim d As Date = New Date(CInt(dr_.Item("jahr")), CInt(dr_.Item("monat")), CInt(dr_.Item("tag")))
                     vArray.SetValue(d, iStartRow, icol)
                     icol += 1
-                    vArray.SetValue(WeekdayName(Weekday(d, FirstDayOfWeek.Monday), False, FirstDayOfWeek.System), iStartRow, icol)
+                    vArray.SetValue(WeekdayName(Weekday(d, FirstDayOfWeek.Monday), False, FirstDayOfWeek.Monday), iStartRow, icol)
                     icol += 1
                     iStartRow += 1
                     icol = iStartCol2
