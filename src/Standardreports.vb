@@ -46,13 +46,13 @@ Partial Public Class Standardreports
             sql = sql & "'(' +ar.wiso+ ')' as 'Wi/So'," & vbNewLine
             sql = sql & "(vd.menge * vd.PREIS * vd.MEFAKTOR) as 'Menge*Preis*FaktorMenge'," & vbNewLine
             sql = sql & "ar.mengeneinheit as 'Mengeneinheit'," & vbNewLine
-            sql = sql & "ar.mengeneinheit as 'Mengeneinheit Tarif'," & vbNewLine
+            sql = sql & "t.mengeneinheit as 'Mengeneinheit Tarif'," & vbNewLine
             sql = sql & "v.anmerkung as Anmerkung, ebb.LIEGID as LIEGID, ebb.ObjID as 'OBJID'" & vbNewLine
             sql = sql & "from t_em_verbrauch_detail vd" & vbNewLine
             sql = sql & "left join t_em_artikel ar on vd.artikel_id = ar.artikel_id" & vbNewLine
 
             sql = sql & "left join t_em_artikel_text art on vd.artikel_id = art.artikel_id and vd.versorger_id = art.versorger_id" & vbNewLine
-            sql = sql & "left join t_em_tarif_artikel ta on vd.artikel_id = ta.artikel_id and ta.tarif_id =222 and vd.posnr= ta.posnr" & vbNewLine
+            sql = sql & "left join t_em_tarif_artikel ta on vd.artikel_id = ta.artikel_id and ta.tarif_id = vd.tarif_id and vd.posnr= ta.posnr" & vbNewLine
 
             sql = sql & "left join t_em_tarif t on vd.tarif_id = t.tarif_id	" & vbNewLine
             sql = sql & "left join t_em_zaehler z on vd.zaehler_id = z.zaehler_id" & vbNewLine
