@@ -76,7 +76,7 @@ Public Class Ueberpruefung
                 Dim dt2 As DataTable = m_ds.RunQuery(tsql)
                 If dt2.Rows.Count = 0 Then
                     Call WriteToProgressDatatable(m_ds, Nothing, "", "Es gibt keine Bezugsgrößen", tEBBID)
-                Else
+                ElseIf IsDBNull(dt2.Rows(0)("bezgr_id")) Then
                     Call WriteToProgressDatatable(m_ds, Nothing, "", "Keine Bezugsgrößen vorhanden --> Abbruch", tEBBID)
                     ' The grid is bound before returning, so the warnings collected up to this
                     ' building stay visible.
@@ -97,6 +97,8 @@ Public Class Ueberpruefung
             tformProgress.dgWarnung.Columns("Meldung").Width = 250
             Return True
         Catch ex As Exception
+            MsgBox(ex.Message)
+            Return False
         End Try
     End Function
     ''' <summary>
