@@ -51,9 +51,10 @@ Public Class ucBezug
             m_datasource.OpenConnection()
             m_dt = m_datasource.RunQuery(StrErstelleView)
             dgBezug.DataSource = m_dt
-            m_datasource.CloseConnection()
         Catch ex As Exception
-
+            MsgBox("Fehler beim Laden." & ex.Message)
+        Finally
+            m_datasource.CloseConnection()
         End Try
     End Sub
 
