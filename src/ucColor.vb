@@ -47,7 +47,10 @@ Public Class ucColor
                 LoadDefaultFarben()
             End If
         Catch ex As Exception
-
+            MsgBox("Fehler beim Laden der Farben. " & ex.Message, MsgBoxStyle.Critical)
+            ' The defaults are shown instead, but Save stays off until a colour is chosen.
+            LoadDefaultFarben()
+            cmdSave.Enabled = False
         End Try
     End Sub
 
