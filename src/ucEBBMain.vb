@@ -104,6 +104,7 @@ Public Class ucEBBMain
         Try
             m_EbbNodes.Clear()
             m_EbbTypNodes.Clear()
+            m_ExpandedNodes.Clear()
             trvPool.Nodes.Clear()
             Dim table As DataTable = New DataTable
             table.Columns.Add("ID")
@@ -388,8 +389,30 @@ Public Class ucEBBMain
         End If
     End Sub
 
+    Private Sub trvPool_AfterCollapse(sender As Object, e As TreeViewEventArgs) Handles trvPool.AfterCollapse
+        If trvPool.Tag Is Nothing Then
+            m_ExpandedNodes.Remove(e.Node)
+        End If
+    End Sub
+
+
+    ''' <summary>
+    ''' True while SelectOnly moves the selection, so AfterSelect opens no view for it.
+    ''' </summary>
+    Dim m_SelectOnly As Boolean
+
+    ''' <summary>
+    ''' Selects the node without opening its view: context menu, drag hover and search hits.
+    ''' </summary>
+    Private Sub SelectOnly(ByVal node As TreeNode)
+        m_SelectOnly = True
+        trvPool.SelectedNode = node
+        m_SelectOnly = False
+    End Sub
 
     Private Sub trvPool_AfterSelect(sender As Object, e As TreeViewEventArgs) Handles trvPool.AfterSelect
+        ' A click opens its view in NodeMouseClick.
+        If e.Action = TreeViewAction.ByMouse OrElse m_SelectOnly Then Exit Sub
         If TypeOf e.Node Is EbbTypNode Then
             Dim main As ucEbbPool = New ucEbbPool(m_datasource, (CType(e.Node, EbbTypNode)).ID, m_PluginManager, Me)
             main.Text = e.Node.Text
@@ -411,7 +434,7 @@ Public Class ucEBBMain
                 If m_secPolicy.AllowWrite Then
                     cms.Show(trvPool, e.X, e.Y + 5)
                     Dim node As EbbTypNode = CType(e.Node, EbbTypNode)
-                    trvPool.SelectedNode = e.Node
+                    SelectOnly(e.Node)
                     cmsAdd.Enabled = True
                     cmsDel.Enabled = False
                 End If
@@ -419,7 +442,7 @@ Public Class ucEBBMain
                 If m_secPolicy.AllowWrite Then
                     cms.Show(trvPool, e.X, e.Y + 5)
                     Dim node As EbbNode = CType(e.Node, EbbNode)
-                    trvPool.SelectedNode = e.Node
+                    SelectOnly(e.Node)
                     cmsAdd.Enabled = False
                     cmsDel.Enabled = True
                 End If
@@ -439,17 +462,22 @@ Public Class ucEBBMain
 
     End Sub
 
+    Private Declare Function DestroyIcon Lib "user32.dll" (ByVal hIcon As IntPtr) As Boolean
+
     Private Sub cmsAdd_Click(sender As Object, e As EventArgs) Handles cmsAdd.Click
         Try
             Dim n As EbbTypNode = CType(trvPool.SelectedNode, EbbTypNode)
             Dim f As FAddEbbPool = New FAddEbbPool(m_datasource, n.ID, StatusEbbPool.neu)
-            f.Icon = Icon.FromHandle(My.Resources.PlugInIcon.GetHicon)
+            Dim hIcon As IntPtr = My.Resources.PlugInIcon.GetHicon
+            f.Icon = Icon.FromHandle(hIcon)
             f.StartPosition = FormStartPosition.CenterParent
-            f.ShowDialog()
-            If f.DialogResult = DialogResult.Yes Then
+            Dim result As DialogResult = f.ShowDialog()
+            f.Dispose()
+            DestroyIcon(hIcon)
+            If result = DialogResult.Yes Then
                 ' Takes the last returned row for this type as the newly added building. If there
                 ' is none, the whole tree is rebuilt and the node is reselected.
-                Dim str As String = "select * from t_em_ebb where abteilung=" & n.ID
+                Dim str As String = "select *,bezeichnung as name from t_em_ebb where typ_id=" & n.ID & " order by ebb_id"
                 Dim table As DataTable = m_datasource.RunQuery(str)
                 If table.Rows.Count > 0 Then
                     Dim dr As DataRow = table.Rows(table.Rows.Count - 1)
@@ -528,16 +556,17 @@ Public Class ucEBBMain
             Dim selectedNode As TreeView = CType(sender, TreeView)
             Dim p As Point = CType(sender, TreeView).PointToClient(New Point(e.X, e.Y))
             Dim targetNode As EbbTypNode
-            If selectedNode.GetNodeAt(p).GetType.Name = "EbbTypNode" Then
+            If TypeOf selectedNode.GetNodeAt(p) Is EbbTypNode Then
 
                 targetNode = CType(selectedNode.GetNodeAt(p), EbbTypNode)
 
                 ' Prevent dropping a Node on itself or any child Node.
                 If selectedNode IsNot targetNode Then
 
-                    selectedNode.SelectedNode = targetNode
+                    SelectOnly(targetNode)
 
-                    Dim movingNode As EbbNode = CType(e.Data.GetData("GarlaRen.EbbNode"), TreeNode)
+                    Dim movingNode As TreeNode = CType(e.Data.GetData("GarlaRen.EbbNode"), TreeNode)
+                    If movingNode Is Nothing Then movingNode = CType(e.Data.GetData("GarlaRen.EbbTypNode"), TreeNode)
                     While targetNode IsNot Nothing
 
                         If targetNode Is movingNode Then
@@ -688,6 +717,7 @@ Public Class ucEBBMain
         Dim cNode As String = If(trvPool.SelectedNode Is Nothing, "", trvPool.SelectedNode.Text)
         LoadKnoten()
         LoadTree()
+        If cNode = "" Then Return
         Dim nodes As TreeNode() = trvPool.Nodes.Find(cNode, True)
         If nodes.Length = 0 Then Return
         Dim treenode As TreeNode = nodes(0)
@@ -774,7 +804,7 @@ Public Class ucEBBMain
 
                     If Not Node.IsExpanded Then Node.Expand()
                     If Weiter = True Then
-                        trvPool.SelectedNode = Node
+                        SelectOnly(Node)
                         Node.EnsureVisible()
                     End If
                 End If
