@@ -165,6 +165,7 @@ Partial Class ucEbb
         DataGridViewCellStyle4.SelectionBackColor = System.Drawing.Color.FromArgb(CType(CType(252, Byte), Integer), CType(CType(185, Byte), Integer), CType(CType(151, Byte), Integer))
         DataGridViewCellStyle4.SelectionForeColor = System.Drawing.SystemColors.ControlText
         DataGridViewCellStyle4.WrapMode = System.Windows.Forms.DataGridViewTriState.[True]
+        Me.dgEbb.ColumnHeadersDefaultCellStyle = DataGridViewCellStyle4
         Me.dgEbb.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
         Me.dgEbb.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.colDelete, Me.colID, Me.colGruppe, Me.colbez, Me.colKommentar, Me.colFill, Me.colCnt})
         Me.TableLayoutPanel1.SetColumnSpan(Me.dgEbb, 5)
@@ -175,6 +176,7 @@ Partial Class ucEbb
         DataGridViewCellStyle3.SelectionBackColor = System.Drawing.Color.Khaki
         DataGridViewCellStyle3.SelectionForeColor = System.Drawing.SystemColors.ControlText
         DataGridViewCellStyle3.WrapMode = System.Windows.Forms.DataGridViewTriState.[False]
+        Me.dgEbb.DefaultCellStyle = DataGridViewCellStyle3
         Me.dgEbb.EnableHeadersVisualStyles = False
         Me.dgEbb.Location = New System.Drawing.Point(0, 88)
         Me.dgEbb.Margin = New System.Windows.Forms.Padding(0)
