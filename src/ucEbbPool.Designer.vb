@@ -46,6 +46,7 @@ Partial Class ucEbbPool
         Me.dgEbbPool.AllowUserToDeleteRows = False
         Me.dgEbbPool.AllowUserToResizeRows = False
         DataGridViewCellStyle4.BackColor = System.Drawing.Color.Cornsilk
+        Me.dgEbbPool.AlternatingRowsDefaultCellStyle = DataGridViewCellStyle4
         Me.dgEbbPool.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
             Or System.Windows.Forms.AnchorStyles.Left) _
             Or System.Windows.Forms.AnchorStyles.Right, System.Windows.Forms.AnchorStyles)
@@ -58,6 +59,7 @@ Partial Class ucEbbPool
         DataGridViewCellStyle5.SelectionBackColor = System.Drawing.Color.FromArgb(CType(CType(252, Byte), Integer), CType(CType(185, Byte), Integer), CType(CType(151, Byte), Integer))
         DataGridViewCellStyle5.SelectionForeColor = System.Drawing.SystemColors.ControlText
         DataGridViewCellStyle5.WrapMode = System.Windows.Forms.DataGridViewTriState.[True]
+        Me.dgEbbPool.ColumnHeadersDefaultCellStyle = DataGridViewCellStyle5
         Me.dgEbbPool.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
         DataGridViewCellStyle6.Alignment = System.Windows.Forms.DataGridViewContentAlignment.MiddleLeft
         DataGridViewCellStyle6.BackColor = System.Drawing.SystemColors.Window
@@ -66,6 +68,7 @@ Partial Class ucEbbPool
         DataGridViewCellStyle6.SelectionBackColor = System.Drawing.Color.Khaki
         DataGridViewCellStyle6.SelectionForeColor = System.Drawing.SystemColors.ControlText
         DataGridViewCellStyle6.WrapMode = System.Windows.Forms.DataGridViewTriState.[False]
+        Me.dgEbbPool.DefaultCellStyle = DataGridViewCellStyle6
         Me.dgEbbPool.EnableHeadersVisualStyles = False
         Me.dgEbbPool.Location = New System.Drawing.Point(3, 49)
         Me.dgEbbPool.Margin = New System.Windows.Forms.Padding(0)
