@@ -10,6 +10,20 @@ Partial Public Class ucStammdaten
 #Region "Member"
 #End Region
 
+    Private Declare Function DestroyIcon Lib "user32.dll" (ByVal hIcon As IntPtr) As Boolean
+
+    ''' <summary>
+    ''' Returns a copy of the plug-in icon that owns its own handle.
+    ''' </summary>
+    Private Shared Function GetPlugInIcon() As System.Drawing.Icon
+        Dim hIcon As IntPtr = My.Resources.PlugInIcon.GetHicon
+        Try
+            Return CType(System.Drawing.Icon.FromHandle(hIcon).Clone(), System.Drawing.Icon)
+        Finally
+            DestroyIcon(hIcon)
+        End Try
+    End Function
+
     Private Sub dgStamm_CellContentClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgStamm.CellContentClick
         Try
             ' Read on every click. When the property is not set, the default path is used.
@@ -100,7 +114,7 @@ Partial Public Class ucStammdaten
                     If Me.cmdSave.Enabled = False Then
                         If Me.m_mode = ModeEnum.Energietraeger Then
                             Dim frmEnergieEdit As New FEnergieEdit(Me.m_datasource, id)
-                            frmEnergieEdit.Icon = System.Drawing.Icon.FromHandle(My.Resources.PlugInIcon.GetHicon)
+                            frmEnergieEdit.Icon = GetPlugInIcon()
                             frmEnergieEdit.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
                             frmEnergieEdit.StartPosition = FormStartPosition.CenterParent
                             frmEnergieEdit.ShowDialog()
@@ -109,87 +123,97 @@ Partial Public Class ucStammdaten
                             If frmEnergieEdit.DialogResult = 1 Then
                                 LoadDG()
                             End If
+                            frmEnergieEdit.Dispose()
                         ElseIf Me.m_mode = ModeEnum.Versorger Then
                             Dim frmVersorgerEdit As New FVersorgerEdit(Me.m_datasource, id, True)
-                            frmVersorgerEdit.Icon = System.Drawing.Icon.FromHandle(My.Resources.PlugInIcon.GetHicon)
+                            frmVersorgerEdit.Icon = GetPlugInIcon()
                             frmVersorgerEdit.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
                             frmVersorgerEdit.StartPosition = FormStartPosition.CenterParent
                             frmVersorgerEdit.ShowDialog()
                             If frmVersorgerEdit.DialogResult = 1 Then
                                 LoadDG()
                             End If
+                            frmVersorgerEdit.Dispose()
                         ElseIf Me.m_mode = ModeEnum.Vertraege Then
                             Dim fVertragEdit As New FVertrag(Me.m_datasource, id)
-                            fVertragEdit.Icon = System.Drawing.Icon.FromHandle(My.Resources.PlugInIcon.GetHicon)
+                            fVertragEdit.Icon = GetPlugInIcon()
                             fVertragEdit.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
                             fVertragEdit.StartPosition = FormStartPosition.CenterParent
                             fVertragEdit.ShowDialog()
                             If fVertragEdit.DialogResult = 1 Then
                                 LoadDG()
                             End If
+                            fVertragEdit.Dispose()
                         ElseIf Me.m_mode = ModeEnum.TarifArikel Then
                             Dim fTarifArtEdit As New FArtikelEdit(Me.m_datasource, id, Me.m_grpid)
-                            fTarifArtEdit.Icon = System.Drawing.Icon.FromHandle(My.Resources.PlugInIcon.GetHicon)
+                            fTarifArtEdit.Icon = GetPlugInIcon()
                             fTarifArtEdit.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
                             fTarifArtEdit.StartPosition = FormStartPosition.CenterParent
                             fTarifArtEdit.ShowDialog()
                             If fTarifArtEdit.DialogResult = 1 Then
                                 LoadDG()
                             End If
+                            fTarifArtEdit.Dispose()
                         ElseIf Me.m_mode = ModeEnum.TarifeModelle Then
                             Dim fTarifArtEdit As New FModellEdit(Me.m_datasource, id, Me.m_grpid)
-                            fTarifArtEdit.Icon = System.Drawing.Icon.FromHandle(My.Resources.PlugInIcon.GetHicon)
+                            fTarifArtEdit.Icon = GetPlugInIcon()
                             fTarifArtEdit.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
                             fTarifArtEdit.StartPosition = FormStartPosition.CenterParent
                             fTarifArtEdit.ShowDialog()
                             If fTarifArtEdit.DialogResult = 1 Then
                                 LoadDG()
                             End If
+                            fTarifArtEdit.Dispose()
                         ElseIf Me.m_mode = ModeEnum.ArtikelPreise Then
                             ' This dialog keeps its own border style, unlike the other edit
                             ' dialogs.
                             Dim frmArtikelPreisEdit As New FArtikelPreisEdit(Me.m_datasource, id, Me.m_grpid, StatusEnum.edit, 0)
-                            frmArtikelPreisEdit.Icon = System.Drawing.Icon.FromHandle(My.Resources.PlugInIcon.GetHicon)
+                            frmArtikelPreisEdit.Icon = GetPlugInIcon()
                             frmArtikelPreisEdit.StartPosition = FormStartPosition.CenterParent
                             frmArtikelPreisEdit.ShowDialog()
                             If frmArtikelPreisEdit.DialogResult = 1 Then
                                 LoadDG()
                             End If
+                            frmArtikelPreisEdit.Dispose()
                         ElseIf Me.m_mode = ModeEnum.EnergietraegerGruppen Then
                             Dim fTypZuw As New FGrpZuw(Me.m_datasource, id, EnergietraegerEnum.Gruppen)
-                            fTypZuw.Icon = System.Drawing.Icon.FromHandle(My.Resources.PlugInIcon.GetHicon)
+                            fTypZuw.Icon = GetPlugInIcon()
                             fTypZuw.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
                             fTypZuw.StartPosition = FormStartPosition.CenterParent
                             fTypZuw.ShowDialog()
                             If fTypZuw.DialogResult = 1 Then
                                 LoadDG()
                             End If
+                            fTypZuw.Dispose()
                         ElseIf Me.m_mode = ModeEnum.EnergietraegerEinheiten Then
                             Dim fEinheitZuw As New FGrpZuw(Me.m_datasource, id, EnergietraegerEnum.Einheiten)
-                            fEinheitZuw.Icon = System.Drawing.Icon.FromHandle(My.Resources.PlugInIcon.GetHicon)
+                            fEinheitZuw.Icon = GetPlugInIcon()
                             fEinheitZuw.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
                             fEinheitZuw.StartPosition = FormStartPosition.CenterParent
                             fEinheitZuw.ShowDialog()
                             If fEinheitZuw.DialogResult = 1 Then
                                 LoadDG()
                             End If
+                            fEinheitZuw.Dispose()
                         ElseIf Me.m_mode = ModeEnum.Heizgradtage Then
                             Dim fHgt As New FHgtMonat(Me.m_datasource, id, CStr(value.Cells("colAdresse").Value), CInt(value.Cells("colJahr").Value))
-                            fHgt.Icon = System.Drawing.Icon.FromHandle(My.Resources.PlugInIcon.GetHicon)
+                            fHgt.Icon = GetPlugInIcon()
                             fHgt.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
                             fHgt.StartPosition = FormStartPosition.CenterParent
                             fHgt.ShowDialog()
                             ' Heating degree days are reloaded whatever the dialog returned.
                             LoadDG()
+                            fHgt.Dispose()
                         ElseIf Me.m_mode = ModeEnum.EnergietraegerEmissionZuweisung Then
                             Dim fEmi As New FEmissionVersorger(m_datasource, CInt(value.Cells("colID").Value), CInt(cbAdresse.SelectedItem), CInt(cbGruppe.SelectedValue))
-                            fEmi.Icon = System.Drawing.Icon.FromHandle(My.Resources.PlugInIcon.GetHicon)
+                            fEmi.Icon = GetPlugInIcon()
                             fEmi.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
                             fEmi.StartPosition = FormStartPosition.CenterParent
                             fEmi.ShowDialog()
                             If fEmi.DialogResult = 1 Then
                                 LoadDG()
                             End If
+                            fEmi.Dispose()
                         End If
                     Else
                         MsgBox("Änderungen wurde noch nicht gespeichert!", MsgBoxStyle.Information)
@@ -199,19 +223,20 @@ Partial Public Class ucStammdaten
                     ' is opened here with False, while the edit column passes True.
                     If Me.m_mode = ModeEnum.Versorger Then
                         Dim frmVersorgerEdit As New FVersorgerEdit(Me.m_datasource, id, False)
-                        frmVersorgerEdit.Icon = System.Drawing.Icon.FromHandle(My.Resources.PlugInIcon.GetHicon)
+                        frmVersorgerEdit.Icon = GetPlugInIcon()
                         frmVersorgerEdit.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
                         frmVersorgerEdit.StartPosition = FormStartPosition.CenterParent
                         frmVersorgerEdit.ShowDialog()
                         If frmVersorgerEdit.DialogResult = 1 Then
                             LoadDG()
                         End If
+                        frmVersorgerEdit.Dispose()
                     ElseIf Me.m_mode = ModeEnum.TarifeModelle Then
                         Dim fModellaArtikel As New FModellAddArtikel(Me.m_datasource, id, Me.m_grpid)
                         ' This form is modeless, so there is no DialogResult to check; the grid is
                         ' refreshed through its CloseForm event instead.
                         AddHandler fModellaArtikel.CloseForm, AddressOf LoadDG
-                        fModellaArtikel.Icon = System.Drawing.Icon.FromHandle(My.Resources.PlugInIcon.GetHicon)
+                        fModellaArtikel.Icon = GetPlugInIcon()
                         fModellaArtikel.StartPosition = FormStartPosition.CenterParent
                         fModellaArtikel.Show()
 
@@ -220,13 +245,14 @@ Partial Public Class ucStammdaten
                     'Energietraeger 
                     If Me.m_mode = ModeEnum.Energietraeger Then
                         Dim frmEnergieEdit As New FEnergieEdit(Me.m_datasource, id)
-                        frmEnergieEdit.Icon = System.Drawing.Icon.FromHandle(My.Resources.PlugInIcon.GetHicon)
+                        frmEnergieEdit.Icon = GetPlugInIcon()
                         frmEnergieEdit.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
                         frmEnergieEdit.StartPosition = FormStartPosition.CenterParent
                         frmEnergieEdit.ShowDialog()
                         If frmEnergieEdit.DialogResult = 1 Then
                             LoadDG()
                         End If
+                        frmEnergieEdit.Dispose()
                     End If
 
                 ElseIf dgStamm.Columns(e.ColumnIndex).Name = "colDokEnergietraeger" Then
@@ -486,7 +512,7 @@ Partial Public Class ucStammdaten
         If m_lastKeytime.HasValue Then
             ' Runs the filter once per pause in typing. The stamp is cleared before filtering, so
             ' later ticks do nothing until the next key press sets it again.
-            If (Now - m_lastKeytime.Value).Milliseconds >= 100 Then
+            If (Now - m_lastKeytime.Value).TotalMilliseconds >= 100 Then
                 m_lastKeytime = Nothing
                 If Me.TextboxEintrag(Me.txtFilter.Text, "Suchfeld") = True Then
                     FillList(txtFilter.Text)
