@@ -62,6 +62,7 @@ Partial Public Class ucStammdaten
                     Else
                         ' Reached when no column produced a term, such as non-numeric text with no
                         ' string columns.
+                        DataGridViewServiceProvider.Fill(Me.dgStamm, New DataView(Me.m_dt.Clone(), "", "", DataViewRowState.CurrentRows))
                         Me.lbFilter.Text = "keine Daten gefunden!"
                     End If
                 End If
@@ -99,8 +100,9 @@ Partial Public Class ucStammdaten
     End Sub
 
     Private Sub cmdPreisModellkopieren_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdPreisModellkopieren.Click
-        Dim fpk As New FPreismodellKopieren(Me.m_datasource, Me.m_grpid) With {.StartPosition = FormStartPosition.CenterParent}
-        fpk.ShowDialog()
+        Using fpk As New FPreismodellKopieren(Me.m_datasource, Me.m_grpid) With {.StartPosition = FormStartPosition.CenterParent}
+            fpk.ShowDialog()
+        End Using
         ' Reloads the grid after the dialog closes, whatever the user chose.
         LoadDG()
     End Sub
