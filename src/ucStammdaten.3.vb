@@ -26,6 +26,7 @@ Partial Public Class ucStammdaten
             cbGruppe.DataSource = dtSessionlisteFM
 
         Catch ex As Exception
+            LogHandler.ShowError(GetType(ucStammdaten), "Fehler beim Befüllen der Gruppencombo " & ex.Message, ex)
         End Try
     End Sub
 
@@ -52,6 +53,7 @@ Partial Public Class ucStammdaten
             cbGruppe.DataSource = dtSessionlisteFM
 
         Catch ex As Exception
+            LogHandler.ShowError(GetType(ucStammdaten), "Fehler beim Befüllen der Tarifgruppencombo " & ex.Message, ex)
         End Try
     End Sub
 
@@ -170,6 +172,7 @@ Partial Public Class ucStammdaten
                 LoadDG()
             End If
         Catch ex As Exception
+            LogHandler.ShowError(GetType(ucStammdaten), "Fehler " & ex.Message, ex)
         End Try
     End Sub
 
@@ -182,6 +185,7 @@ Partial Public Class ucStammdaten
 
             End If
         Catch ex As Exception
+            LogHandler.ShowError(GetType(ucStammdaten), "Fehler " & ex.Message, ex)
         End Try
     End Sub
 
@@ -439,7 +443,7 @@ Partial Public Class ucStammdaten
         Try
             ' Each call rebuilds the grid from nothing. The three hidden columns colID, colCnt
             ' (bound to "cnt") and colCntTyp (bound to "cnttyp") are added first in every mode, so
-            ' the mode-specific columns always start at index 3. An exception is swallowed, so a
+            ' the mode-specific columns always start at index 3. An exception is reported, and a
             ' failure partway leaves the grid with only the columns added so far.
             dgStamm.Columns.Clear()
 
@@ -510,6 +514,7 @@ Partial Public Class ucStammdaten
             ' rebuild.
             DataGridViewServiceProvider.Register(dgStamm)
         Catch ex As Exception
+            LogHandler.ShowError(GetType(ucStammdaten), "Fehler beim Aufbau der Tabelle " & ex.Message, ex)
 
         End Try
     End Sub
