@@ -275,15 +275,21 @@ Partial Public Class ucStammdaten
                     End If
                 ElseIf m_mode = ModeEnum.ArtikelPreise Then
 
-                    Dim naPreis As New FArtikelPreisEdit(m_datasource, 0, m_grpid, StatusEnum.neu, 0)
-                    naPreis.Icon = System.Drawing.Icon.FromHandle(My.Resources.PlugInIcon.GetHicon)
-                    naPreis.StartPosition = FormStartPosition.CenterParent
+                    Dim hIcon As IntPtr = My.Resources.PlugInIcon.GetHicon
+                    Try
+                        Using naPreis As New FArtikelPreisEdit(m_datasource, 0, m_grpid, StatusEnum.neu, 0)
+                            naPreis.Icon = System.Drawing.Icon.FromHandle(hIcon)
+                            naPreis.StartPosition = FormStartPosition.CenterParent
 
-                    naPreis.ShowDialog()
-                    If naPreis.DialogResult = DialogResult.OK Then
-                        Call LoadDG()
-                        LoadCombosArtikelPreise()
-                    End If
+                            naPreis.ShowDialog()
+                            If naPreis.DialogResult = DialogResult.OK Then
+                                Call LoadDG()
+                                LoadCombosArtikelPreise()
+                            End If
+                        End Using
+                    Finally
+                        DestroyIcon(hIcon)
+                    End Try
 
                 ElseIf m_mode = ModeEnum.BearbeiterZaehler Then
                     bOK = InsertBearbeiter()
@@ -315,7 +321,7 @@ Partial Public Class ucStammdaten
                 tbAdd.Focus()
             End If
         Catch ex As Exception
-
+            MsgBox(ex.Message, vbCritical)
         End Try
     End Sub
 
