@@ -234,6 +234,7 @@ Partial Public Class ucStammdaten
             End If
         Catch ex As Exception
             MsgBox("Fehler beim Speichern der Daten('EBB')!", MsgBoxStyle.Critical)
+            Throw
         Finally
             If Not m_datasource.Connection Is Nothing Then m_datasource.CloseConnection()
         End Try
@@ -303,6 +304,7 @@ Partial Public Class ucStammdaten
             End If
         Catch ex As Exception
             MsgBox("Fehler beim Speichern der Daten('Bezug')!", MsgBoxStyle.Critical)
+            Throw
         Finally
             If Not m_datasource.Connection Is Nothing Then m_datasource.CloseConnection()
         End Try
@@ -372,6 +374,7 @@ Partial Public Class ucStammdaten
             End If
         Catch ex As Exception
             MsgBox("Fehler beim Speichern der Daten('Energie')!", MsgBoxStyle.Critical)
+            Throw
         Finally
             If Not m_datasource.Connection Is Nothing Then m_datasource.CloseConnection()
         End Try
@@ -449,6 +452,7 @@ Partial Public Class ucStammdaten
 
         Catch ex As Exception
             MsgBox("Fehler beim Speichern der Daten('Energie')!", MsgBoxStyle.Critical)
+            Throw
         Finally
             If Not m_datasource.Connection Is Nothing Then m_datasource.CloseConnection()
         End Try
@@ -516,6 +520,7 @@ Partial Public Class ucStammdaten
             End If
         Catch ex As Exception
             MsgBox("Fehler beim Speichern der Daten('Energieeinheiten')!", MsgBoxStyle.Critical)
+            Throw
         Finally
             If Not m_datasource.Connection Is Nothing Then m_datasource.CloseConnection()
         End Try
@@ -582,6 +587,7 @@ Partial Public Class ucStammdaten
             End If
         Catch ex As Exception
             MsgBox("Fehler beim Speichern der Daten('Energieeinheiten')!", MsgBoxStyle.Critical)
+            Throw
         Finally
             If Not m_datasource.Connection Is Nothing Then m_datasource.CloseConnection()
         End Try
