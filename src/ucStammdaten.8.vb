@@ -89,6 +89,7 @@ Partial Public Class ucStammdaten
             End If
         Catch ex As Exception
             MsgBox("Fehler beim Speichern der Daten('Versorger')!", MsgBoxStyle.Critical)
+            Throw
         Finally
             If Not m_datasource.Connection Is Nothing Then
                 m_datasource.CloseConnection()
@@ -214,6 +215,7 @@ Partial Public Class ucStammdaten
             End If
         Catch ex As Exception
             MsgBox("Fehler beim Speichern der Daten('Heizgradtag')!", MsgBoxStyle.Critical)
+            Throw
         Finally
             If Not m_datasource.Connection Is Nothing Then
                 m_datasource.CloseConnection()
@@ -291,6 +293,7 @@ Partial Public Class ucStammdaten
             End If
         Catch ex As Exception
             MsgBox("Fehler beim Speichern der Daten('Verträge')!", MsgBoxStyle.Critical)
+            Throw
         Finally
             If Not m_datasource.Connection Is Nothing Then
                 m_datasource.CloseConnection()
@@ -377,6 +380,7 @@ Partial Public Class ucStammdaten
             End If
         Catch ex As Exception
             MsgBox("Fehler beim Speichern der Daten('Tarif/Artikel')!", MsgBoxStyle.Critical)
+            Throw
         Finally
             If Not m_datasource.Connection Is Nothing Then
                 m_datasource.CloseConnection()
@@ -453,6 +457,7 @@ Partial Public Class ucStammdaten
             End If
         Catch ex As Exception
             MsgBox("Fehler beim Speichern der Daten('Tarif/Artikel')!", MsgBoxStyle.Critical)
+            Throw
         Finally
             If Not m_datasource.Connection Is Nothing Then
                 m_datasource.CloseConnection()
@@ -522,6 +527,10 @@ Partial Public Class ucStammdaten
             End If
         Catch ex As Exception
             MsgBox("Fehler beim löschen der Zuweisung" & ex.Message, MsgBoxStyle.OkCancel + MsgBoxStyle.Critical)
+        Finally
+            If Not m_datasource.Connection Is Nothing Then
+                m_datasource.CloseConnection()
+            End If
         End Try
     End Sub
     Private Sub DeleteEnergieEinheitenZuweisung(EID As Integer, EntID As Integer)
@@ -540,6 +549,10 @@ Partial Public Class ucStammdaten
             End If
         Catch ex As Exception
             MsgBox("Fehler beim löschen der Zuweisung" & ex.Message, MsgBoxStyle.OkCancel + MsgBoxStyle.Critical)
+        Finally
+            If Not m_datasource.Connection Is Nothing Then
+                m_datasource.CloseConnection()
+            End If
         End Try
     End Sub
     Private Sub DeleteEnergieEmissionZuweisung(EMID As Integer, EntID As Integer)
@@ -558,6 +571,10 @@ Partial Public Class ucStammdaten
             End If
         Catch ex As Exception
             MsgBox("Fehler beim löschen der Zuweisung" & ex.Message, MsgBoxStyle.OkCancel + MsgBoxStyle.Critical)
+        Finally
+            If Not m_datasource.Connection Is Nothing Then
+                m_datasource.CloseConnection()
+            End If
         End Try
     End Sub
 #End Region
@@ -602,6 +619,7 @@ Partial Public Class ucStammdaten
             End If
         Catch ex As Exception
             MsgBox("Fehler beim Speichern der Daten('Bearbeiter')! " & ex.Message, MsgBoxStyle.Critical)
+            Throw
         Finally
             If Not m_datasource.Connection Is Nothing Then
                 m_datasource.CloseConnection()
@@ -622,6 +640,10 @@ Partial Public Class ucStammdaten
             End If
         Catch ex As Exception
             MsgBox("Fehler beim löschen der Zuweisung(Bearbeiter)" & ex.Message, MsgBoxStyle.OkCancel + MsgBoxStyle.Critical)
+        Finally
+            If Not m_datasource.Connection Is Nothing Then
+                m_datasource.CloseConnection()
+            End If
         End Try
     End Sub
 
