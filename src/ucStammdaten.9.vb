@@ -16,11 +16,11 @@ Partial Public Class ucStammdaten
                 cmd = m_datasource.Connection.CreateCommand
                 cmdString = "update t_em_ebb_rkv set ebb_id=@ebb_id, lieg_id =@lieg_id,obj_id =@obj_id where id =@id"
                 cmd.CommandText = cmdString
-                ' Convert.ToString turns DBNull into an empty string, so a null id is written as
-                ' "" and not as NULL.
-                AddParameter(cmd, "@ebb_id", Convert.ToString(dr("ebb_id")))
-                AddParameter(cmd, "@lieg_id", Convert.ToString(dr("lieg_id")))
-                AddParameter(cmd, "@obj_id", Convert.ToString(dr("obj_id")))
+                ' A null id is passed as DBNull and written as NULL. Other ids are passed as
+                ' strings.
+                AddParameter(cmd, "@ebb_id", If(IsDBNull(dr("ebb_id")), DBNull.Value, CObj(Convert.ToString(dr("ebb_id")))))
+                AddParameter(cmd, "@lieg_id", If(IsDBNull(dr("lieg_id")), DBNull.Value, CObj(Convert.ToString(dr("lieg_id")))))
+                AddParameter(cmd, "@obj_id", If(IsDBNull(dr("obj_id")), DBNull.Value, CObj(Convert.ToString(dr("obj_id")))))
                 ' The key is passed unconverted, unlike the three ids above.
                 AddParameter(cmd, "@id", dr("id"))
                 cmd.ExecuteNonQuery()
@@ -32,6 +32,7 @@ Partial Public Class ucStammdaten
             End If
         Catch ex As Exception
             MsgBox("Fehler beim Speichern der Daten('Liegenschaft zu EBB')! " & ex.Message, MsgBoxStyle.Critical)
+            Throw
         Finally
             ' This also runs after an exception, so the connection is not left open when the
             ' update fails.
@@ -60,6 +61,8 @@ Partial Public Class ucStammdaten
             End If
         Catch ex As Exception
             MsgBox("Fehler beim löschen der Zuweisung(Liegenschaft zu EBB)" & ex.Message, MsgBoxStyle.Critical Or MsgBoxStyle.OkCancel)
+        Finally
+            If Not (m_datasource.Connection Is Nothing) Then m_datasource.CloseConnection()
 
         End Try
 
@@ -88,6 +91,7 @@ Partial Public Class ucStammdaten
             End If
         Catch ex As Exception
             MsgBox("Fehler beim Speichern der Daten('Liegenschaft zu EBB')! " & ex.Message, MsgBoxStyle.Critical)
+            Throw
         Finally
             If Not (m_datasource.Connection Is Nothing) Then m_datasource.CloseConnection()
 
