@@ -233,6 +233,25 @@ Public Class ConsumptionTests
     End Sub
 
     <Fact>
+    Public Sub V2_MeterWithoutBeginDate()
+        ' Without a begin date and an earlier record, the first period starts today.
+        Dim z = NewTarifMeter(NewPricedTarif())
+        Execute("update t_em_zaehler set datum_beginn = null where zaehler_id = @p0", z)
+        Dim v = OpenVerbrauch(z)
+        Try
+            Using d As New Dialogs(DialogResult.OK)
+                AddPeriod(v)
+                Assert.Empty(d.Messages)
+            End Using
+            Dim vb = LastRecord(z)
+            Assert.Equal(Today.ToString("yyyyMMdd") & "0000", Verbrauch(vb)("zeit_von"))
+            Assert.Equal(0.2, CDbl(Detail(vb, 10)("preis")))
+        Finally
+            CloseAll(v)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub V3_EnterReadingAndSave()
         Dim z = NewTarifMeter(NewPricedTarif())
         Dim anderer = Insert("t_em_versorger", "versorger_id", "name", Unique("Versorger"))
