@@ -122,6 +122,25 @@ Public Class EnergietraegerReportTests
     End Sub
 
     <Fact>
+    Public Sub J17_OrdinaryCarriersOfABuildingAddUp()
+        ' Two ordinary carriers of one building: 1000 kWh / 100 € and 500 kWh / 50 € in 2020.
+        Dim p = TraegerPool.Create()
+        Dim zweiter = p.NewEnergie(Unique("ET"))
+        p.AddZaehler(p.Ebb, zweiter, 500)
+        Dim report = OpenReport({p.Ebb})
+        Try
+            TraegerPool.Run(report, 2020, 2020, "cmdEnergietraegerDetailGruppe", Sub(f) TraegerPool.Tick(f, "dgEnergietraeger", "colID", p.Energie, zweiter))
+            For Each blatt In {1, 2}
+                Dim ws = TraegerPool.Sheet(blatt)
+                Assert.Equal(150.0, CDbl(TraegerPool.Cell(ws, 3, 7)))
+                Assert.Null(TraegerPool.Cell(ws, 4, 1))
+            Next
+        Finally
+            TraegerPool.Close(report)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub J18_VerbrauchMonatMitLeistung()
         Dim p = TraegerPool.Create()
         p.AddLeistung()
