@@ -19,6 +19,21 @@ Public Class FReportTests
     End Sub
 
     <Fact>
+    Public Sub J5_EveryYearOfACarrierIsShown()
+        Dim carrier = Unique("Träger")
+        Dim ent = Insert("t_em_energie", "ent_id", "name", carrier, "kurzbez", "TR", "einheit", "kWh", "en_art", "W")
+        Dim ebb = NewEbb()
+        Dim z = NewMeter(ebb, ent)
+        For Each jahr In {2020, 2021}
+            Insert("t_em_emission", "id", "em_id", 5, "ent_id", ent, "jahr", jahr, "faktor", 0.2)
+            Consumption(z, ebb, jahr, 25000, 5000)
+        Next
+        Dim sheet = Run({ebb}, "cmdEmission", "Export erfolgreich.")
+        Dim row = FindCell(sheet, carrier).Row
+        Assert.Equal({5.0, 5.0}, {"2020", "2021"}.Select(Function(j) CDbl(Cell(sheet, row, FindCell(sheet, j).Col))))
+    End Sub
+
+    <Fact>
     Public Sub J10_SchnelleUebersicht()
         Dim ebb = NewEbb()
         Dim z = NewMeter(ebb, 10)
@@ -252,6 +267,49 @@ Public Class FReportTests
         Dim sheet = Run({ebb}, "cmdReportEBB", "Erfolgreich", 2021, 2021)
         Assert.Equal(35000.0, CDbl(Cell(sheet, 2, FindCell(sheet, "Korrekturmenge Jahr").Col)), 2)
         Assert.Equal(3500.0 / 1900.0, CDbl(Cell(sheet, 2, FindCell(sheet, "Korrekturfaktor").Col)), 4)
+    End Sub
+
+    <Fact>
+    Public Sub J23_MetersOfOneCarrierAreCorrectedOneByOne()
+        Dim ebb = NewEbb()
+        Execute("update t_em_ebb set adrhg = 'Linz-Stadt-60 (bis 2017 Linz)', liegid = '0' where ebb_id = @p0", ebb)
+        Dim tarif = NewTarif(10)
+        ' Meter a covers 2021 in two halves, meter b only January to June (scaled to 365 days).
+        For Each z In {(NewMeter(ebb, 10), {"0101", "0630", "0701", "1231"}, 1000.0), (NewMeter(ebb, 10), {"0101", "0331", "0401", "0630"}, 300.0)}
+            Execute("update t_em_zaehler set wetterabhaengig = false where zaehler_id = @p0", z.Item1)
+            For i = 0 To 2 Step 2
+                Insert("t_em_verbrauch", "vb_id", "zaehler_id", z.Item1, "ebb_id", ebb, "versorger_id", 2, "tarif_id", tarif, "jahr", 2021,
+                       "zeit_von", "2021" & z.Item2(i), "zeit_bis", "2021" & z.Item2(i + 1), "gmeh", z.Item3, "gmko", 0.0, "gmkonetto", 0.0)
+            Next
+        Next
+        Dim sheet = Run({ebb}, "cmdReportEBB", "Erfolgreich", 2021, 2021)
+        Dim col = FindCell(sheet, "Korrekturmenge Jahr").Col
+        Assert.Equal(2000.0 + 600.0 * 365 / 181, Enumerable.Range(2, 4).Sum(Function(r) CDbl(Cell(sheet, r, col))), 1)
+    End Sub
+
+    <Fact>
+    Public Sub J23_DegreeDaysOverSeveralYearsCountEachYearOnce()
+        Dim ort = Unique("Ort")
+        Execute("insert into t_em_hgt_orte (adrhg, bezirk, monatswerte) values (@p0, @p0, 'JA')", ort)
+        For jahr = 2020 To 2023
+            Insert("t_em_hgt", "id", "adrhg", ort, "jahr", jahr, "hgt", 3500.0, "jan", 600.0, "feb", 500.0, "mar", 400.0, "apr", 250.0, "mai", 100.0,
+                   "jun", 50.0, "jul", 0.0, "aug", 0.0, "sep", 100.0, "okt", 300.0, "nov", 500.0, "dez", 700.0)
+        Next
+        Dim ebb = NewEbb()
+        Execute("update t_em_ebb set adrhg = @p0, liegid = '0' where ebb_id = @p1", ort, ebb)
+        Dim tarif = NewTarif(1)
+        ' 1.1.2020–31.1.2021: all of 2020 and January 2021. 1.2.2020–15.1.2023: February to December 2020,
+        ' the whole years 2021 and 2022, and 15/31 of January 2023.
+        For Each p In {(2021, "20200101", "20210131"), (2023, "20200201", "20230115")}
+            Dim z = NewMeter(ebb, 1, gruppe:=1)
+            Execute("update t_em_zaehler set wetterabhaengig = true where zaehler_id = @p0", z)
+            Insert("t_em_verbrauch", "vb_id", "zaehler_id", z, "ebb_id", ebb, "versorger_id", 2, "tarif_id", tarif, "jahr", p.Item1,
+                   "zeit_von", p.Item2, "zeit_bis", p.Item3, "gmeh", 19000.0, "gmko", 1900.0, "gmkonetto", 1500.0)
+        Next
+        Dim sheet = Run({ebb}, "cmdReportEBB", "Erfolgreich", 2021, 2023)
+        Dim col = FindCell(sheet, "Korrekturfaktor").Col
+        Assert.Equal(3500.0 / (3500.0 + 600.0), CDbl(Cell(sheet, FindCell(sheet, "2021", 8).Row, col)), 4)
+        Assert.Equal(3500.0 / (2900.0 + 3500.0 + 3500.0 + 600.0 * 15 / 31), CDbl(Cell(sheet, FindCell(sheet, "2023", 8).Row, col)), 4)
     End Sub
 
 End Class
