@@ -28,7 +28,7 @@ Public Class MasterDataDialogTests
             ClickCell(Grid(view), "colEdit", RowOf(Grid(view), "colID", gid))
         End Using
         Assert.Equal({"Eintrag schon vorhanden. ", "Beide Eingabefelder müssen ausgefüllt sein. ", "Wollen Sie den Eintrag wirklich löschen?"}, messages)
-        Assert.Equal("A|Alpha neu,Beta,", Query("select kbez || '|' || lbez from t_em_energie_gruppe_def where id = " & gid).Rows(0)(0))
+        Assert.Equal("A|Alpha neu", Query("select kbez || '|' || lbez from t_em_energie_gruppe_def where id = " & gid).Rows(0)(0))
         Assert.Equal("A", Grid(view).Rows(RowOf(Grid(view), "colID", gid)).Cells("colKurzBez").Value)
         CloseMain(main)
     End Sub
@@ -56,11 +56,33 @@ Public Class MasterDataDialogTests
     End Sub
 
     <Fact>
+    Public Sub D02_EinheitenBehaltenIhreLangbezeichnung()
+        Dim eid = TestData.Insert("t_em_energie_einheiten_def", "id", "name", Unique("Einheit"), "beschr", "D02", "einheit", "kWh", "lbez", "Kilowattstunden")
+        Dim main As EMMain = Nothing
+        Dim view = OpenNode(31, main)
+        Using Answer(DialogResult.OK, Sub(f)
+                                          Field(Of TextBox)(f, "tbadd").Text = "MWh"
+                                          Field(Of TextBox)(f, "tbLangtext").Text = "Megawattstunden"
+                                          Field(Of Button)(f, "cmdAdd").PerformClick()
+                                          Dim g = Field(Of DataGridView)(f, "dgGruppe")
+                                          Assert.Equal({"kWh|Kilowattstunden", "MWh|Megawattstunden"}, g.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells("colAbk").Value & "|" & r.Cells("colLang").Value))
+                                          Field(Of Button)(f, "cmdExit").PerformClick()
+                                      End Sub)
+            ClickCell(Grid(view), "colEdit", RowOf(Grid(view), "colID", eid))
+        End Using
+        Assert.Equal("kWh,MWh|Kilowattstunden,Megawattstunden", Scalar("select einheit || '|' || lbez from t_em_energie_einheiten_def where id = " & eid))
+        CloseMain(main)
+    End Sub
+
+    <Fact>
     Public Sub D03_EmissionsfaktorJeVersorger()
         Dim em = TestData.Insert("t_em_emission_def", "id", "name", Unique("Emission"), "beschr", "D03", "einheit", "kg/kWh")
         Dim versorger = TestData.Insert("t_em_versorger", "versorger_id", "name", Unique("Versorger"))
         Dim zaehler = TestData.NewZaehler(TestData.NewEbb(), 2)
         TestData.Execute("update t_em_zaehler set versorger_id = @p0, energietraeger = 6 where zaehler_id = @p1", versorger, zaehler)
+        ' A factor of another emission for the same supplier, carrier and year is not this emission's.
+        Dim em2 = TestData.Insert("t_em_emission_def", "id", "name", Unique("Emission"), "beschr", "D03", "einheit", "kg/kWh")
+        TestData.Insert("t_em_emission_versorger", "id", "ent_id", 6, "versorger_id", versorger, "em_id", em2, "jahr", 2011, "faktor", 0.9)
         Dim main As EMMain = Nothing
         Dim view = OpenNode(34, main)
         Field(Of ComboBox)(view, "cbGruppe").SelectedValue = em
@@ -75,6 +97,7 @@ Public Class MasterDataDialogTests
         For Each wert In {"0,3", "0,35", "abc", ""}
             Using Answer(DialogResult.OK, Sub(f)
                                               Assert.EndsWith("Jahr 2011, Emission " & CStr(Scalar("select name from t_em_emission_def where id = " & em)), Field(Of Label)(f, "lbueberschrift").Text)
+                                              Assert.Equal(1, Field(Of DataGridView)(f, "dgEnergietraeger").Rows.Cast(Of DataGridViewRow).Count(Function(r) CInt(r.Cells("colVersorgerID").Value) = versorger))
                                               messages.AddRange(Inner(Sub() setFaktor(f, wert, "cmdSave")))
                                               Field(Of Button)(f, "cmdExit").PerformClick()
                                           End Sub)
