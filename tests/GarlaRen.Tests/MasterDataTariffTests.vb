@@ -114,6 +114,7 @@ Public Class MasterDataTariffTests
         Dim preis = Query("select * from t_em_tarif_preise where artikel_id = " & artikel).Rows.Cast(Of DataRow).Single()
         Assert.Equal({"201901010000", "201912310000", "10", CStr(tarif), "0"}, {preis("zeit_von"), preis("zeit_bis"), preis("gruppe"), preis("tarif_id"), preis("versorger_id")}.Select(Function(v) CStr(v)))
         Assert.Equal(0.25, CDbl(preis("preis")))
+        Assert.Equal(1.0, CDbl(preis("preisfaktor")))
 
         Field(Of ComboBox)(view, "cbAdresse").Text = kurz
         Assert.Equal(1, g.Rows.Count)
@@ -405,6 +406,26 @@ Public Class MasterDataTariffTests
                       "Änderungen wurden noch nicht gespeichert. Wollen Sie vor dem Schließen speichern? "}, messages)
         Assert.Equal(0L, Scalar("select count(*) from t_em_lookup where short = '" & kurz & "'"))
         CloseMain(main)
+    End Sub
+
+    <Fact>
+    Public Sub D01_LookupAendernUndLoeschenLaesstAndereListeStehen()
+        Dim kurz = "L" & Guid.NewGuid().ToString("N").Substring(0, 6)
+        TestData.Insert("t_em_lookup", "id", "type", "ME_VERGLEICH", "short", kurz, "long", "Vergleich")
+        TestData.Insert("t_em_lookup", "id", "type", "Mengeneh", "short", kurz, "long", "Menge")
+        Watch()
+        Dim lookup As New LookupBearbeiten(Ds, "Mengeneh")
+        Dim f = Show(lookup)
+        Dim grid = Field(Of DataGridView)(lookup, "dgLookup")
+        EditCell(grid, RowOf(grid, "colWiShort", kurz), "colWiLong", "Menge neu")
+        Field(Of Button)(lookup, "cmdSave").PerformClick()
+        Using d As New Dialogs(DialogResult.Yes)
+            ClickCell(grid, "colDelLookup", RowOf(grid, "colWiShort", kurz))
+        End Using
+        Field(Of Button)(lookup, "cmdSave").PerformClick()
+        f.Close()
+        Assert.Empty(ThreadErrors)
+        Assert.Equal({"ME_VERGLEICH|Vergleich"}, Query("select type || '|' || long from t_em_lookup where short = '" & kurz & "'").Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))))
     End Sub
 
     <Fact>
