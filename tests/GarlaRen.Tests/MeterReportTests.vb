@@ -185,10 +185,17 @@ Public Class MeterReportTests
         End Try
     End Sub
 
-    <Fact>
-    Public Sub R6_CostComparison()
+    <Theory>
+    <InlineData(False)>
+    <InlineData(True)>
+    Public Sub R6_CostComparison(successorLeadsBack As Boolean)
         Dim ebb As Integer
         Dim z = NewReportMeter(ebb)
+        If successorLeadsBack Then
+            Dim nachfolger = NewZaehler(ebb)
+            Execute("update t_em_zaehler set nachfolgezaehler = @p0 where zaehler_id = @p1", nachfolger, z)
+            Execute("update t_em_zaehler set nachfolgezaehler = @p0 where zaehler_id = @p1", z, nachfolger)
+        End If
         Dim v = OpenVerbrauch(z)
         Try
             Field(Of NumericUpDown)(v, "tbVonJahr").Value = 2021
