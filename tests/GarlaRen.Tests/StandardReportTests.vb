@@ -35,6 +35,18 @@ Public Class StandardReportTests
     End Sub
 
     <Fact>
+    Public Sub J2_PeriodsOfOneYearAddUp()
+        Dim ebb = NewEbb()
+        Dim z = NewMeter(ebb, 10)
+        Consumption(z, ebb, 2020, 1000, 240)
+        Consumption(z, ebb, 2020, 500, 120)
+        Dim sheet = Run({ebb}, "cmdReportZaehlerJahreNachRechts", "Bericht erfolgreich.", 2020, 2020)
+        Assert.Equal(1500.0, CDbl(Cell(sheet, 3, 14)))
+        Assert.Equal(360.0, CDbl(Cell(sheet, 3, 15)))
+        Assert.Equal(300.0, CDbl(Cell(sheet, 3, 16)), 6)
+    End Sub
+
+    <Fact>
     Public Sub J4_ZaehlpunkteLieferant()
         Dim ebb = NewEbb()
         Dim z = NewMeter(ebb, 10)
