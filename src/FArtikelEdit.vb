@@ -302,7 +302,7 @@ Public Class FArtikelEdit
     Public Shared Sub LoadLookup(ByVal tlookup As LookupBearbeiten)
         Try
             Dim tfoqn As New Form
-            tfoqn.Icon = System.Drawing.Icon.FromHandle(My.Resources.PlugInIcon.GetHicon)
+            tfoqn.Icon = ucStammdaten.GetPlugInIcon()
             tfoqn.StartPosition = FormStartPosition.CenterParent
             tfoqn.Height = tlookup.Height + 25
             tfoqn.Width = tlookup.Width

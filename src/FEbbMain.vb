@@ -11,7 +11,7 @@ Public Class FEbbMain
         Dim uc As New ucEBBMain(ds, PluginManager)
         uc.Dock = DockStyle.Fill
         Me.Controls.Add(uc)
-        Me.Icon = System.Drawing.Icon.FromHandle(My.Resources.PlugInIcon.GetHicon)
+        Me.Icon = ucStammdaten.GetPlugInIcon()
     End Sub
 
 End Class

@@ -589,7 +589,7 @@ Public Class FModellAddArtikel
         tableSpalten.AddNeueSpalte("colArtikel", "Artikel", "artikelname", 120, DataGridViewAutoSizeColumnMode.Fill)
         tableSpalten.AddNeueSpalte("colArt", "Art", "art", 30, DataGridViewAutoSizeColumnMode.None)
 
-        Dim fAuswahl As New FAuswahl(Me.m_datasource, "Artikelauswahl", System.Drawing.Icon.FromHandle(My.Resources.PlugInIcon.GetHicon), "Artikelauswahl", SQL, tableSpalten, "artikel_id")
+        Dim fAuswahl As New FAuswahl(Me.m_datasource, "Artikelauswahl", ucStammdaten.GetPlugInIcon(), "Artikelauswahl", SQL, tableSpalten, "artikel_id")
 
         ' Bereich eingefügt zum Filtern der Artikel
 
@@ -662,7 +662,7 @@ Public Class FModellAddArtikel
                 Dim dvRow As DataRowView = CType(Me.dgPreise.Rows(e.RowIndex).DataBoundItem, DataRowView)
                 If Me.dgPreise.Columns(e.ColumnIndex).Name = "colEdit" Then
                     Dim fArtikelPreis As New FArtikelPreisEdit(Me.m_datasource, CInt(dvRow("preis_id")), m_grpid, StatusEnum.edit, 0)
-                    fArtikelPreis.Icon = System.Drawing.Icon.FromHandle(My.Resources.PlugInIcon.GetHicon)
+                    fArtikelPreis.Icon = ucStammdaten.GetPlugInIcon()
                     fArtikelPreis.StartPosition = FormStartPosition.CenterParent
                     If fArtikelPreis.ShowDialog() = Windows.Forms.DialogResult.OK Then
                         LoadPreiseZuArtikel(CInt(dvRow("Artikel_id")))
@@ -708,7 +708,7 @@ Public Class FModellAddArtikel
                     ' relies on that row having the highest id.
                     Dim id As Integer = FMCommon.GetMaxAutoIDFromTable(Me.m_datasource, "T_EM_ARTIKEL", "Artikel_ID")
                     Dim fArtikel As New FArtikelEdit(Me.m_datasource, id, Me.m_grpid)
-                    fArtikel.Icon = System.Drawing.Icon.FromHandle(My.Resources.PlugInIcon.GetHicon)
+                    fArtikel.Icon = ucStammdaten.GetPlugInIcon()
                     fArtikel.FormBorderStyle = Windows.Forms.FormBorderStyle.FixedDialog
                     fArtikel.StartPosition = FormStartPosition.CenterParent
                     fArtikel.ShowDialog()
@@ -728,7 +728,7 @@ Public Class FModellAddArtikel
     Private Sub cmdAddPreis_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdAddPreis.Click
         Try
             Dim fArtikelPreis As New FArtikelPreisEdit(Me.m_datasource, "0", m_grpid, StatusEnum.neu, Me.m_TarifID)
-            fArtikelPreis.Icon = System.Drawing.Icon.FromHandle(My.Resources.PlugInIcon.GetHicon)
+            fArtikelPreis.Icon = ucStammdaten.GetPlugInIcon()
             fArtikelPreis.StartPosition = FormStartPosition.CenterParent
             fArtikelPreis.ShowDialog()
             If fArtikelPreis.DialogResult = Windows.Forms.DialogResult.OK Then
@@ -772,7 +772,7 @@ Public Class FModellAddArtikel
     Private Sub cmdZuweisung_Click(sender As Object, e As EventArgs) Handles cmdZuweisung.Click
         Try
             Dim f As New FZuweisungenTarifZaehler(Me.m_datasource, Me.m_TarifID)
-            f.Icon = System.Drawing.Icon.FromHandle(My.Resources.PlugInIcon.GetHicon)
+            f.Icon = ucStammdaten.GetPlugInIcon()
             f.Show()
         Catch ex As Exception
             LogHandler.ShowError(GetType(FModellAddArtikel), "Fehler beim Öffnen des Fensters " + vbNewLine + ex.Message, ex)

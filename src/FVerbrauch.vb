@@ -423,7 +423,7 @@ Public Class FVerbrauch
                 ElseIf dgVerbrauch.Columns(e.ColumnIndex).Name = "colKennNr" Then
                     ' Funktion für das Bearbeiten vom Zaehler
                     Dim CtrlZaehler As New FZaehlerEdit(Me.m_datasource, m_ZaehlerID, m_GrpID, m_EbbID, m_EbbName)
-                    CtrlZaehler.Icon = Drawing.Icon.FromHandle(My.Resources.Resources.PlugInIcon.GetHicon())
+                    CtrlZaehler.Icon = ucStammdaten.GetPlugInIcon()
                     ShowSubControl(CtrlZaehler)
                 ElseIf dgVerbrauch.Columns(e.ColumnIndex).Name = "colTarif" Then
                     ' The tariff editor opens only for GroupLevel 100 or less, matching the link
@@ -431,7 +431,7 @@ Public Class FVerbrauch
                     If Me.m_secPolicy.GroupLevel <= 100 Then
                         ' Funktion für das Bearbeiten vom Tarif
                         Dim CtrlModell As New FModellEdit(Me.m_datasource, CInt(row.Cells("colTarifID").Value), m_GrpID) With _
-                        {.FormBorderStyle = Windows.Forms.FormBorderStyle.FixedDialog, .Icon = Drawing.Icon.FromHandle(My.Resources.Resources.PlugInIcon.GetHicon), .StartPosition = FormStartPosition.CenterParent, .ShowIcon = True}
+                        {.FormBorderStyle = Windows.Forms.FormBorderStyle.FixedDialog, .Icon = ucStammdaten.GetPlugInIcon(), .StartPosition = FormStartPosition.CenterParent, .ShowIcon = True}
 
                         CtrlModell.ShowDialog()
                         If CtrlModell.DialogResult = Windows.Forms.DialogResult.OK Then
@@ -461,7 +461,7 @@ Public Class FVerbrauch
                         isLetzterDatensatz = False
                     End If
                     Dim EditVB As New FVerbrauchEdit(Me.m_datasource, CInt(row.Cells("colVBID").Value), m_EbbID, m_ZaehlerID, isLetzterVerbrauch, False, istersterdatensatz, m_GrpID, isLetzterDatensatz)
-                    EditVB.Icon = Drawing.Icon.FromHandle(My.Resources.Resources.PlugInIcon.GetHicon())
+                    EditVB.Icon = ucStammdaten.GetPlugInIcon()
                     ShowSubControl(EditVB)
                 End If
             End If
@@ -630,7 +630,7 @@ Public Class FVerbrauch
             istersterdatensatz = True
         End If
         Dim EditVB As New FVerbrauchEdit(Me.m_datasource, 0, m_EbbID, m_ZaehlerID, 1, True, istersterdatensatz, m_GrpID, True)
-        EditVB.Icon = Drawing.Icon.FromHandle(My.Resources.Resources.PlugInIcon.GetHicon())
+        EditVB.Icon = ucStammdaten.GetPlugInIcon()
         ShowSubControl(EditVB)
         ' ShowSubControl only docks the edit control and returns. The reload after the control
         ' closes with OK happens in SubControlClosed.

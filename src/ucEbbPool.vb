@@ -202,7 +202,7 @@ FROM T_EM_EBB left join T_EM_EBBTYP  on T_EM_EBB.TYP_ID=T_EM_EBBTYP.TYP_ID left 
                     End If
                 ElseIf dgEbbPool.Columns(e.ColumnIndex).Name = "colEdit" Then
                     Dim f As New FAddEbbPool(m_datasource, id, StatusEbbPool.edit)
-                    f.Icon = System.Drawing.Icon.FromHandle(My.Resources.PlugInIcon.GetHicon)
+                    f.Icon = ucStammdaten.GetPlugInIcon()
                     f.FormBorderStyle = Windows.Forms.FormBorderStyle.FixedDialog
                     f.StartPosition = FormStartPosition.CenterParent
                     f.ShowDialog()
@@ -210,7 +210,7 @@ FROM T_EM_EBB left join T_EM_EBBTYP  on T_EM_EBB.TYP_ID=T_EM_EBBTYP.TYP_ID left 
                     LoadDG()
                 ElseIf dgEbbPool.Columns(e.ColumnIndex).Name = "colCnt" Then
                     Dim f2 As New FBezugsgroessen(m_datasource, id)
-                    f2.Icon = System.Drawing.Icon.FromHandle(My.Resources.PlugInIcon.GetHicon)
+                    f2.Icon = ucStammdaten.GetPlugInIcon()
                     f2.FormBorderStyle = Windows.Forms.FormBorderStyle.FixedDialog
                     f2.StartPosition = FormStartPosition.CenterParent
                     f2.ShowDialog()

@@ -15,7 +15,7 @@ Partial Public Class ucStammdaten
     ''' <summary>
     ''' Returns a copy of the plug-in icon that owns its own handle.
     ''' </summary>
-    Private Shared Function GetPlugInIcon() As System.Drawing.Icon
+    Friend Shared Function GetPlugInIcon() As System.Drawing.Icon
         Dim hIcon As IntPtr = My.Resources.PlugInIcon.GetHicon
         Try
             Return CType(System.Drawing.Icon.FromHandle(hIcon).Clone(), System.Drawing.Icon)

@@ -261,9 +261,9 @@ Public Class ucZaehler
                 Dim drv As DataRowView = dgvr.DataBoundItem
                 Dim id As Integer = dgvr.Cells("colZaehlerid").Value
                 If dgZaehler.Columns(e.ColumnIndex).Name = "colDelete" Then
-                    If m_secPolicy.AllowWrite Then
-                        ' Deletion requires write permission and confirmation. The grid row is
-                        ' removed locally instead of reloading the list.
+                    If m_secPolicy.AllowWrite AndAlso dgvr.Cells("colCnt").Value = 0 Then
+                        ' Deletion requires write permission, no consumption rows and confirmation. The
+                        ' grid row is removed locally instead of reloading the list.
                         If MsgBox("Wollen Sie den Eintrag wirklich löschen?", MsgBoxStyle.YesNo + MsgBoxStyle.Question) = MsgBoxResult.Yes Then
                             Dim str As String = "delete from t_em_zaehler where zaehler_id =" & dgvr.Cells("colZaehlerID").Value
                             m_datasource.ExcecuteNonQuery(str)
@@ -273,7 +273,7 @@ Public Class ucZaehler
                     End If
                 ElseIf dgZaehler.Columns(e.ColumnIndex).Name = "colEdit" Or dgZaehler.Columns(e.ColumnIndex).Name = "colImgGr" Then
                     Dim fe As New FZaehlerEdit(m_datasource, id, dgvr.Cells("colTgruId").Value, m_ebbId, m_EbbName)
-                    fe.Icon = System.Drawing.Icon.FromHandle(My.Resources.PlugInIcon.GetHicon())
+                    fe.Icon = ucStammdaten.GetPlugInIcon()
                     ' ShowSubControl returns immediately, so this LoadDG runs while the editor is
                     ' still open. SubControlClosed reloads again when the editor closes.
                     ShowSubControl(fe)
@@ -281,12 +281,12 @@ Public Class ucZaehler
                 ElseIf dgZaehler.Columns(e.ColumnIndex).Name = "lnkSpalte" Then
                     If dgZaehler("lnkSpalteWert", e.RowIndex).Value > 0 Then
                         Dim f31 As New FZaehlerErst(m_datasource, dgZaehler("colZaehlerID", e.RowIndex).Value)
-                        f31.Icon = System.Drawing.Icon.FromHandle(My.Resources.PlugInIcon.GetHicon())
+                        f31.Icon = ucStammdaten.GetPlugInIcon()
                         ShowSubControl(f31)
                     End If
                 ElseIf dgZaehler.Columns(e.ColumnIndex).Name = "colDatum" Then
                     Dim fVerbrauch As New FVerbrauch(m_datasource, dgZaehler("colZaehlerID", e.RowIndex).Value, m_ebbId, dgvr.Cells("colTgruId").Value, m_EbbName, m_PluginManager)
-                    fVerbrauch.Icon = System.Drawing.Icon.FromHandle(My.Resources.PlugInIcon.GetHicon())
+                    fVerbrauch.Icon = ucStammdaten.GetPlugInIcon()
                     ShowSubControl(fVerbrauch)
                     ' ShowSubControl does not wait. The reload after the consumption view closes
                     ' happens in SubControlClosed.
@@ -413,7 +413,7 @@ Public Class ucZaehler
         Try
             If dgZaehler.Columns(e.ColumnIndex).Name = "colDelete" Then
                 ' Meters that already have consumption rows show a blank image instead of the
-                ' delete icon. Only the display changes.
+                ' delete icon, and CellContentClick does not delete them.
                 If e.RowIndex >= 0 AndAlso dgZaehler("colCnt", e.RowIndex).Value <> 0 Then
                     e.Value = My.Resources.Resources.blank
                 End If
@@ -486,12 +486,12 @@ Public Class ucZaehler
             Dim Sqlstatement As String
             ' Quotes in the name are doubled. versorger_id 2 and konstante 1 are fixed for every
             ' new meter. With no group selected, SelectedValue concatenates as an empty string,
-            ' the statement is malformed and the insert fails without a message.
+            ' the statement is malformed and the insert fails with an error message.
             Sqlstatement = "insert into t_em_zaehler (Zaehler_name,gruppe,ebb_id,versorger_id,konstante) values('" & TextBox1.Text.Replace("'", "''") & "'," & cbGruppe.SelectedValue & "," & m_ebbId & ",2,1)"
             m_datasource.ExcecuteNonQuery(Sqlstatement)
             LoadDG()
         Catch ex As Exception
-
+            MsgBox("Fehler beim Anlegen des Zählers " & ex.Message, MsgBoxStyle.Critical)
         End Try
     End Sub
 
@@ -811,11 +811,12 @@ Public Class ucZaehler
     Private Sub FormatGrid()
         Dim kzk As Double
         Dim kz As Double
-        ' An exception anywhere ends the whole pass, and cells not yet reached stay empty.
+        ' An exception in one cell leaves that cell empty, and the pass continues.
         Try
             Dim dt As DataTable = dgReport.DataSource
             For Each dgv As DataGridViewRow In dgReport.Rows
                 For Each cell As DataGridViewCell In dgv.Cells
+                    Try
                     Dim zeile As Integer = dgv.Index
                     Dim spalte As Integer = cell.ColumnIndex
                     If zeile >= 0 AndAlso spalte >= 0 Then
@@ -960,6 +961,8 @@ Public Class ucZaehler
 
                                     ' Figures are computed only for energy types E, W and Gesamt,
                                     ' and only when area and HGT are above zero.
+                                    kzk = 0
+                                    kz = 0
                                     If dgReport.Rows(zeile).Cells("colEnArt").Value = "E" Or dgReport.Rows(zeile).Cells("colEnArt").Value = "W" Or dgReport.Rows(zeile).Cells("colEnArt").Value = "Gesamt" Then
                                         If dgReport.Rows(zeile).Cells("colm2").Value > 0 Then
                                             If Not IsDBNull(drbez("hgt")) AndAlso drbez("hgt") > 0 Then
@@ -1001,6 +1004,9 @@ Public Class ucZaehler
 
                         End If
                     End If
+                    Catch exZelle As Exception
+                        ' A cell whose figures cannot be computed stays empty.
+                    End Try
                 Next
             Next
 
@@ -1036,7 +1042,7 @@ Public Class ucZaehler
         Try
             Dim f As New FReportsFuerZaehler(m_datasource, m_ebbId)
             f.StartPosition = FormStartPosition.CenterParent
-            f.Icon = System.Drawing.Icon.FromHandle(My.Resources.PlugInIcon.GetHicon())
+            f.Icon = ucStammdaten.GetPlugInIcon()
             f.ShowDialog()
         Catch ex As Exception
             LogHandler.ShowError(GetType(ucZaehler), "Fehler beim Öffnen des Fensters " & vbNewLine & ex.Message, ex)
@@ -1248,7 +1254,7 @@ Public Class ucZaehler
 
     Private Sub cmdMassnahmen_Click(sender As Object, e As EventArgs) Handles cmdMassnahmen.Click
         Dim f As New FEnergieMassnahmen(m_datasource, m_ebbId, m_secPolicy)
-        f.Icon = System.Drawing.Icon.FromHandle(My.Resources.PlugInIcon.GetHicon())
+        f.Icon = ucStammdaten.GetPlugInIcon()
         f.ShowDialog()
     End Sub
 End Class
