@@ -96,17 +96,21 @@ Public Class MeterTests
         Close(meters)
     End Sub
 
-    <Fact>
-    Public Sub Z4_DeleteMeter()
+    ' A meter with consumption rows shows no delete icon, and a click on its cell deletes nothing.
+    <Theory>
+    <InlineData(False)>
+    <InlineData(True)>
+    Public Sub Z4_DeleteMeter(hasConsumption As Boolean)
         Dim ebb = NewEbbOnProperty(NewEbbTyp())
         Dim z = NewZaehler(ebb)
+        If hasConsumption Then NewRecord(z, "202101010000", "202112310000", 1000, 200)
         Dim meters = OpenMeterList(ebb)
         Using d As New Dialogs(DialogResult.Yes)
             ClickCell(Grid(meters), "colDelete", RowOf(Grid(meters), "colZaehlerID", z))
-            Assert.Equal({"Wollen Sie den Eintrag wirklich löschen?"}, d.Messages)
+            Assert.Equal(If(hasConsumption, New String() {}, {"Wollen Sie den Eintrag wirklich löschen?"}), d.Messages)
         End Using
-        Assert.Equal(0, CInt(Scalar("select count(*) from t_em_zaehler where zaehler_id = " & z)))
-        Assert.Empty(Ids(meters))
+        Assert.Equal(If(hasConsumption, 1, 0), CInt(Scalar("select count(*) from t_em_zaehler where zaehler_id = " & z)))
+        Assert.Equal(If(hasConsumption, {z}, New Integer() {}), Ids(meters))
         Close(meters)
     End Sub
 
