@@ -55,6 +55,26 @@ Public Class MeterReportTests
         End Try
     End Sub
 
+    ' A water row that follows the electricity rows gets no key figures of its own, and none of theirs.
+    <Fact>
+    Public Sub R1_WaterRowsTakeNoKeyFiguresFromTheRowBefore()
+        Dim ebb As Integer
+        NewReportMeter(ebb)
+        Dim wasser = NewTarifMeter(NewPricedTarif(), ebb)
+        Execute("update t_em_zaehler set energietraeger = 20 where zaehler_id = @p0", wasser)
+        NewRecord(wasser, "202101010000", "202112310000", 500, 100)
+        Dim list = OpenMeterList(ebb)
+        Try
+            Field(Of TextBox)(list, "tbStartjahr").Text = "2021"
+            Field(Of Button)(list, "cmdReportEJ").PerformClick()
+            Dim row = ReportRows(list).Single(Function(r) CStr(r.Cells("colEnArt").Value) = "WA")
+            Assert.Equal("0,00", row.Cells("colKZ").Value)
+            Assert.Equal("0,00", row.Cells("colKZK").Value)
+        Finally
+            CloseAll(list)
+        End Try
+    End Sub
+
     <Fact>
     Public Sub R2_KeyFiguresOnlyForCountingMeters()
         Dim ebb As Integer
