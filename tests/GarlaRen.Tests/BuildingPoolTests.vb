@@ -4,7 +4,7 @@ Imports GarlaRen
 Public Class BuildingPoolTests
 
     <Fact>
-    Public Sub P1_BrowseTypesAndBuildings()
+    Public Sub BrowseTypesAndBuildings()
         Dim typ = NewEbbTyp()
         Dim subTyp = NewEbbTyp(CStr(Scalar("select typbezeichnung from t_em_ebbtyp where typ_id = " & typ)))
         Dim ebb = NewEbbOnProperty(subTyp)
@@ -28,7 +28,7 @@ Public Class BuildingPoolTests
     End Sub
 
     <Fact>
-    Public Sub P1_PoolInItsOwnWindow()
+    Public Sub PoolInItsOwnWindow()
         Dim ebb = NewEbbOnProperty(NewEbbTyp())
         Dim main = Plugin.Open()
         Find(Of Button)(main, "cmdPool").PerformClick()
@@ -41,7 +41,7 @@ Public Class BuildingPoolTests
     End Sub
 
     <Fact>
-    Public Sub P1_AboveLevel100OnlyBuildingsOnReadableProperties()
+    Public Sub AboveLevel100OnlyBuildingsOnReadableProperties()
         Dim typ = NewEbbTyp()
         Dim readable = NewEbbOnProperty(typ)
         Dim without = NewEbb(typ)
@@ -71,7 +71,7 @@ Public Class BuildingPoolTests
     End Sub
 
     <Fact>
-    Public Sub P2_SearchMarksTheBuilding()
+    Public Sub SearchMarksTheBuilding()
         Dim typ = NewEbbTyp()
         Dim ebb = NewEbbOnProperty(typ)
         Dim name = CStr(Scalar("select bezeichnung from t_em_ebb where ebb_id = " & ebb))
@@ -89,7 +89,7 @@ Public Class BuildingPoolTests
     End Sub
 
     <Fact>
-    Public Sub P3_AddBuildingWithPersonAndHeatingDays()
+    Public Sub AddBuildingWithPersonAndHeatingDays()
         Dim typ = NewEbbTyp()
         Dim liegid = NewLiegenschaft()
         Dim pnr = "7" & liegid
@@ -140,7 +140,7 @@ Public Class BuildingPoolTests
     End Sub
 
     <Fact>
-    Public Sub P4_EditBuildingAndSeeItInTheList()
+    Public Sub EditBuildingAndSeeItInTheList()
         Dim typ = NewEbbTyp()
         Dim ebb = NewEbb(typ)
         Execute("update t_em_ebb set liegid = @p0, objid = '001' where ebb_id = @p1", NewLiegenschaft(), ebb)
@@ -161,7 +161,7 @@ Public Class BuildingPoolTests
     End Sub
 
     <Fact>
-    Public Sub P5_DeleteBuildingInTheTree()
+    Public Sub DeleteBuildingInTheTree()
         Dim typ = NewEbbTyp()
         Dim ebb = NewEbbOnProperty(typ)
         Dim pool = OpenPool()
@@ -177,7 +177,7 @@ Public Class BuildingPoolTests
     End Sub
 
     <Fact>
-    Public Sub P5_DeleteBuildingInTheList()
+    Public Sub DeleteBuildingInTheList()
         Dim typ = NewEbbTyp()
         Dim ebb = NewEbbOnProperty(typ)
         Dim pool = OpenPool()
@@ -192,7 +192,7 @@ Public Class BuildingPoolTests
     End Sub
 
     <Fact>
-    Public Sub P6_MoveBuildingAndTypeByDragAndDrop()
+    Public Sub MoveBuildingAndTypeByDragAndDrop()
         Dim source = NewEbbTyp()
         Dim target = NewEbbTyp()
         Dim ebb = NewEbbOnProperty(source)
@@ -222,7 +222,7 @@ Public Class BuildingPoolTests
     End Sub
 
     <Fact>
-    Public Sub P7_TypeListAndJumpToTheTree()
+    Public Sub TypeListAndJumpToTheTree()
         Dim typ = NewEbbTyp()
         Dim ebb = NewEbbOnProperty(typ)
         NewZaehler(ebb)
@@ -244,7 +244,7 @@ Public Class BuildingPoolTests
     End Sub
 
     <Fact>
-    Public Sub P8_HideAndUnhideBuilding()
+    Public Sub HideAndUnhideBuilding()
         Dim typ = NewEbbTyp()
         Dim ebb = NewEbbOnProperty(typ)
         Dim pool = OpenPool()
@@ -261,7 +261,7 @@ Public Class BuildingPoolTests
     End Sub
 
     <Fact>
-    Public Sub P9_BuildingDocuments()
+    Public Sub BuildingDocuments()
         Dim typ = NewEbbTyp()
         Dim liegid = NewLiegenschaft()
         Dim ebb = NewEbbOnProperty(typ, liegid)
@@ -282,7 +282,7 @@ Public Class BuildingPoolTests
     End Sub
 
     <Fact>
-    Public Sub P10_AddReferenceQuantities()
+    Public Sub AddReferenceQuantities()
         Dim typ = NewEbbTyp()
         Dim ebb = NewEbbOnProperty(typ)
         Dim pool = OpenPool()
@@ -313,7 +313,7 @@ Public Class BuildingPoolTests
     End Sub
 
     <Fact>
-    Public Sub P11_QrLabelsOfTheMeters()
+    Public Sub QrLabelsOfTheMeters()
         Dim typ = NewEbbTyp()
         Dim ebb = NewEbbOnProperty(typ)
         Dim z1 = NewZaehler(ebb)

@@ -140,7 +140,7 @@ End Module
 Public Class ConsumptionTests
 
     <Fact>
-    Public Sub V1_ViewConsumptionAndYears()
+    Public Sub ViewConsumptionAndYears()
         Dim z = NewTarifMeter(NewPricedTarif())
         NewRecord(z, "202101010000", "202112310000", 1000, 240)
         NewRecord(z, "202201010000", "202212310000", 1200, 300)
@@ -161,7 +161,7 @@ Public Class ConsumptionTests
     End Sub
 
     <Fact>
-    Public Sub V1_MaBearbeiterSeesConsumption()
+    Public Sub MaBearbeiterSeesConsumption()
         ' Group level 120 comes straight into the pool and enters consumption.
         Dim z = NewTarifMeter(NewPricedTarif())
         NewRecord(z, "202101010000", "202112310000", 1000, 240)
@@ -175,7 +175,7 @@ Public Class ConsumptionTests
     End Sub
 
     <Fact>
-    Public Sub V2_CreateFirstPeriodWithTariffPrices()
+    Public Sub CreateFirstPeriodWithTariffPrices()
         Dim tarif = NewPricedTarif()
         Dim z = NewTarifMeter(tarif)
         Dim v = OpenVerbrauch(z)
@@ -197,7 +197,7 @@ Public Class ConsumptionTests
     End Sub
 
     <Fact>
-    Public Sub V2_ManualEndDate()
+    Public Sub ManualEndDate()
         Dim z = NewTarifMeter(NewPricedTarif())
         Execute("update t_em_zaehler set manuelleendeeingabe = true where zaehler_id = @p0", z)
         Dim v = OpenVerbrauch(z)
@@ -217,7 +217,7 @@ Public Class ConsumptionTests
     End Sub
 
     <Fact>
-    Public Sub V2_MeterWithoutPeriod()
+    Public Sub MeterWithoutPeriod()
         Dim z = NewTarifMeter(NewPricedTarif())
         Execute("update t_em_zaehler set zaehler_periode = 0 where zaehler_id = @p0", z)
         Dim v = OpenVerbrauch(z)
@@ -233,7 +233,7 @@ Public Class ConsumptionTests
     End Sub
 
     <Fact>
-    Public Sub V2_MeterWithoutBeginDate()
+    Public Sub MeterWithoutBeginDate()
         ' Without a begin date and an earlier record, the first period starts today.
         Dim z = NewTarifMeter(NewPricedTarif())
         Execute("update t_em_zaehler set datum_beginn = null where zaehler_id = @p0", z)
@@ -252,7 +252,7 @@ Public Class ConsumptionTests
     End Sub
 
     <Fact>
-    Public Sub V3_EnterReadingAndSave()
+    Public Sub EnterReadingAndSave()
         Dim z = NewTarifMeter(NewPricedTarif())
         Dim anderer = Insert("t_em_versorger", "versorger_id", "name", Unique("Versorger"))
         Dim v = OpenVerbrauch(z)
@@ -284,7 +284,7 @@ Public Class ConsumptionTests
     End Sub
 
     <Fact>
-    Public Sub V4_ChangeEndDateAndRecalculate()
+    Public Sub ChangeEndDateAndRecalculate()
         Dim z = NewTarifMeter(NewPricedTarif())
         Dim v = OpenVerbrauch(z)
         Try
@@ -306,7 +306,7 @@ Public Class ConsumptionTests
     End Sub
 
     <Fact>
-    Public Sub V3_ConnectedLoadKeepsItsFields()
+    Public Sub ConnectedLoadKeepsItsFields()
         Const setting = "RKVView.Energiemanagement.ShowAnschlussleistungVerbrauchseingabe"
         TORTERIO.PropertyService.Values(setting) = True
         Dim z = NewTarifMeter(NewPricedTarif())
@@ -332,7 +332,7 @@ Public Class ConsumptionTests
     End Sub
 
     <Fact>
-    Public Sub V5_RecalculateCleansReversedLines()
+    Public Sub RecalculateCleansReversedLines()
         Dim tarif = NewPricedTarif()
         Dim z = NewTarifMeter(tarif)
         Dim v = OpenVerbrauch(z)
@@ -355,7 +355,7 @@ Public Class ConsumptionTests
     End Sub
 
     <Fact>
-    Public Sub V5_SumArticles()
+    Public Sub SumArticles()
         Dim tarif = NewPricedTarif()
         Dim summe = NewArtikel("SU", "Summe Arbeit", "kWh", "ME")
         AddArtikel(tarif, summe, 30, 0, 0.01)
@@ -381,7 +381,7 @@ Public Class ConsumptionTests
     End Sub
 
     <Fact>
-    Public Sub V6_DeleteLatestRecord()
+    Public Sub DeleteLatestRecord()
         Dim z = NewTarifMeter(NewPricedTarif())
         Dim first = NewRecord(z, "202101010000", "202112310000", 1000, 240)
         Dim second = NewRecord(z, "202201010000", "202212310000", 1200, 300)
@@ -402,7 +402,7 @@ Public Class ConsumptionTests
     End Sub
 
     <Fact>
-    Public Sub V7_CopyRecordToAnotherMeter()
+    Public Sub CopyRecordToAnotherMeter()
         Dim tarif = NewPricedTarif()
         Dim z = NewTarifMeter(tarif)
         Dim ziel = NewTarifMeter(tarif)
@@ -433,7 +433,7 @@ Public Class ConsumptionTests
     End Sub
 
     <Fact>
-    Public Sub V8_GenerateMonthlyWaterRecords()
+    Public Sub GenerateMonthlyWaterRecords()
         Dim ebb = NewEbb()
         Dim z = NewZaehler(ebb, 20)
         Execute("update t_em_zaehler set jahreswert_geschaetzt = 1200 where zaehler_id = @p0", z)
@@ -461,7 +461,7 @@ Public Class ConsumptionTests
     End Sub
 
     <Fact>
-    Public Sub V8_ExistingMonthsAreNotGeneratedAgain()
+    Public Sub ExistingMonthsAreNotGeneratedAgain()
         Dim ebb = NewEbb()
         Dim z = NewZaehler(ebb, 20)
         Execute("update t_em_zaehler set jahreswert_geschaetzt = 1200 where zaehler_id = @p0", z)
@@ -484,7 +484,7 @@ Public Class ConsumptionTests
     End Sub
 
     <Fact>
-    Public Sub V10_DocumentsPerYear()
+    Public Sub DocumentsPerYear()
         Dim z = NewTarifMeter(NewPricedTarif())
         NewRecord(z, "202101010000", "202112310000", 1000, 240)
         Dim ebb = CInt(Scalar("select ebb_id from t_em_zaehler where zaehler_id = " & z))
@@ -501,7 +501,7 @@ Public Class ConsumptionTests
     End Sub
 
     <Fact>
-    Public Sub V11_EditTariffFromConsumption()
+    Public Sub EditTariffFromConsumption()
         Dim tarif = NewPricedTarif()
         Dim z = NewTarifMeter(tarif)
         Dim v = OpenVerbrauch(z)
@@ -532,7 +532,7 @@ Public Class ConsumptionTests
     End Sub
 
     <Fact>
-    Public Sub V12_PrintConsumptionEntry()
+    Public Sub PrintConsumptionEntry()
         Dim z = NewTarifMeter(NewPricedTarif())
         Dim v = OpenVerbrauch(z)
         Try
@@ -562,7 +562,7 @@ Public Class ConsumptionTests
     End Sub
 
     <Fact>
-    Public Sub V13_ColourSettings()
+    Public Sub ColourSettings()
         Dim z = NewTarifMeter(NewPricedTarif())
         Dim v = OpenVerbrauch(z)
         Try

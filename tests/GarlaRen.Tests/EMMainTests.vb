@@ -3,7 +3,7 @@ Imports GarlaRen
 Public Class EMMainTests
 
     <Fact>
-    Public Sub E01_WriterSeesTheMasterDataTree()
+    Public Sub WriterSeesTheMasterDataTree()
         Dim main = Plugin.Open()
         Dim tree = Find(Of TreeView)(main, "trv1")
         Assert.Equal("Energiemanagement", tree.Nodes(0).Text)
@@ -12,7 +12,7 @@ Public Class EMMainTests
     End Sub
 
     <Fact>
-    Public Sub E01_ReaderGetsTheBuildingPool()
+    Public Sub ReaderGetsTheBuildingPool()
         Dim main = Plugin.Open(allowWrite:=False)
         Dim split = Find(Of SplitContainer)(main, "splMain")
         Assert.True(split.Panel1Collapsed)
@@ -21,7 +21,7 @@ Public Class EMMainTests
     End Sub
 
     <Fact>
-    Public Sub E01_WriterAboveLevel100GetsThePoolWithoutTheSwitchBack()
+    Public Sub WriterAboveLevel100GetsThePoolWithoutTheSwitchBack()
         Dim main = Plugin.Open(groupLevel:=120)
         Assert.IsType(Of ucEBBMain)(Field(Of SplitContainer)(main, "splMain").Panel2.Controls(0))
         Assert.Empty(Field(Of TreeView)(main, "trv1").Nodes)
@@ -30,7 +30,7 @@ Public Class EMMainTests
     End Sub
 
     <Fact>
-    Public Sub E02_TreeNodeShowsItsViewAndUnsavedEditsKeepIt()
+    Public Sub TreeNodeShowsItsViewAndUnsavedEditsKeepIt()
         Dim main As EMMain = Nothing
         Dim bezug = OpenNode(3, main)
         Dim g = Grid(bezug)
@@ -54,7 +54,7 @@ Public Class EMMainTests
     End Sub
 
     <Fact>
-    Public Sub E02_EbbNodeShowsGroupsAboveTypes()
+    Public Sub EbbNodeShowsGroupsAboveTypes()
         Dim main As EMMain = Nothing
         OpenNode(2, main)
         Dim halves = Views(main)
@@ -69,7 +69,7 @@ Public Class EMMainTests
     End Sub
 
     <Fact>
-    Public Sub E03_PoolInTheWindowAndBackToTheTree()
+    Public Sub PoolInTheWindowAndBackToTheTree()
         Dim main = Plugin.Open()
         Dim split = Field(Of SplitContainer)(main, "splMain")
         Dim button = Field(Of Button)(main, "cmdPoolUC")
@@ -86,7 +86,7 @@ Public Class EMMainTests
     End Sub
 
     <Fact>
-    Public Sub E03_E04_PoolButtonsRefuseWhileEditsAreUnsaved()
+    Public Sub E04_PoolButtonsRefuseWhileEditsAreUnsaved()
         Dim main As EMMain = Nothing
         Dim bezug = OpenNode(3, main)
         EditCell(Grid(bezug), 0, "colBezeichnung", "geändert")
@@ -102,7 +102,7 @@ Public Class EMMainTests
     End Sub
 
     <Fact>
-    Public Sub E04_PoolInANewWindow()
+    Public Sub PoolInANewWindow()
         Dim main = Plugin.Open()
         Field(Of Button)(main, "cmdPool").PerformClick()
         Dim window = OpenForm(Of FEbbMain)()
@@ -113,7 +113,7 @@ Public Class EMMainTests
     End Sub
 
     <Fact>
-    Public Sub E05_PreiseNachziehenRepricesTheChosenYear()
+    Public Sub PreiseNachziehenRepricesTheChosenYear()
         Dim jahr = Today.Year + 9
         Dim ebb = TestData.NewEbb()
         Dim tarif = TestData.Insert("t_em_tarif", "tarif_id", "gruppe", 10, "bezeichnung", Unique("Tarif"), "tarifabkuerz", "E05", "fo_vergleich", 1.0)
@@ -140,7 +140,7 @@ Public Class EMMainTests
     End Sub
 
     <Fact>
-    Public Sub E05_CancelledYearChangesNothing()
+    Public Sub CancelledYearChangesNothing()
         Dim main = Plugin.Open()
         Using d As New Dialogs(DialogResult.Cancel, Sub(f) f.Close())
             Field(Of Button)(main, "btnPreisCalc").PerformClick()
@@ -151,7 +151,7 @@ Public Class EMMainTests
     End Sub
 
     <Fact>
-    Public Sub E06_LastdatenImportWithAnAdeDataSource()
+    Public Sub LastdatenImportWithAnAdeDataSource()
         Setup()
         Dim project = TORTERIO.XMLStructure.XMLProject.ActiveProject
         Dim ade = project.GetDataSource("ADE")
@@ -176,7 +176,7 @@ Public Class EMMainTests
     End Sub
 
     <Fact>
-    Public Sub E06_WithoutAdeTheImportIsDisabled()
+    Public Sub WithoutAdeTheImportIsDisabled()
         Setup()
         Dim project = TORTERIO.XMLStructure.XMLProject.ActiveProject
         Dim ade = project.GetDataSource("ADE")
@@ -191,7 +191,7 @@ Public Class EMMainTests
     End Sub
 
     <Fact>
-    Public Sub E07_HelpAsksTheHostForTheEnergyTopic()
+    Public Sub HelpAsksTheHostForTheEnergyTopic()
         Dim main = Plugin.Open()
         Dim header = All(Of TORTERIO.PlugInLib.ucHeader)(main).Single()
         Using d As New Dialogs()

@@ -3,11 +3,11 @@ Imports GarlaRen
 Imports OfficeOpenXml
 Imports Excel = Microsoft.Office.Interop.Excel
 
-' The reports of the tab "Reports Energieträger" (J13–J21), run from the pool's report window.
+' The reports of the tab "Reports Energieträger", run from the pool's report window.
 Public Class EnergietraegerReportTests
 
     <Fact>
-    Public Sub J13_ReportEbb()
+    Public Sub ReportEbb()
         Dim p = TraegerPool.Create()
         Dim report = OpenReport({p.Ebb})
         Try
@@ -27,7 +27,7 @@ Public Class EnergietraegerReportTests
 
     ''' <summary>A unit chosen: a seeded carrier's amount is divided by its heating value (Heizöl: 10 kWh/l) and multiplied by the unit's factor.</summary>
     <Fact>
-    Public Sub J13_SeededCarrierInTheChosenUnit()
+    Public Sub SeededCarrierInTheChosenUnit()
         Dim p = TraegerPool.Create()
         Dim eid = Insert("t_em_energie_einheiten_def", "id", "name", Unique("Einheit"), "beschr", "J13", "einheit", "MJ")
         Insert("t_em_energie_einheiten", "id", "eid", eid, "ent_id", 2, "einheit", "MJ", "faktor", 3.6)
@@ -45,7 +45,7 @@ Public Class EnergietraegerReportTests
     End Sub
 
     <Fact>
-    Public Sub J14_Knotenreport()
+    Public Sub Knotenreport()
         Dim p = TraegerPool.Create()
         Dim report = OpenReport(New Integer() {}, {p.Typ})
         Try
@@ -61,7 +61,7 @@ Public Class EnergietraegerReportTests
     End Sub
 
     <Fact>
-    Public Sub J15_ReportGebaeudepool()
+    Public Sub ReportGebaeudepool()
         Dim p = TraegerPool.Create()
         ' Heated floor area 200 m² and storey height 3 m: the reference volume is 200 × 3 × 1.15.
         Insert("t_em_zuw_bezgr_ebb", "id", "bezgr_id", 1, "ebb_id", p.Ebb, "menge", 200.0, "datumvon", "201901010000", "datumbis", "")
@@ -81,7 +81,7 @@ Public Class EnergietraegerReportTests
     End Sub
 
     <Fact>
-    Public Sub J16_EnergietraegerDetail()
+    Public Sub EnergietraegerDetail()
         Dim p = TraegerPool.Create()
         p.AddLeistung()
         Dim report = OpenReport({p.Ebb})
@@ -101,7 +101,7 @@ Public Class EnergietraegerReportTests
     End Sub
 
     <Fact>
-    Public Sub J17_EnergietraegerDetailGruppiert()
+    Public Sub EnergietraegerDetailGruppiert()
         ' A photovoltaic plant makes 1000 kWh in 2020, 300 kWh of it are delivered to the grid.
         Dim p = TraegerPool.Create(Unique("Photovoltaikanlage"))
         Dim lieferung = p.NewEnergie(Unique("Lieferung"))
@@ -122,7 +122,7 @@ Public Class EnergietraegerReportTests
     End Sub
 
     <Fact>
-    Public Sub J17_OrdinaryCarriersOfABuildingAddUp()
+    Public Sub OrdinaryCarriersOfABuildingAddUp()
         ' Two ordinary carriers of one building: 1000 kWh / 100 € and 500 kWh / 50 € in 2020.
         Dim p = TraegerPool.Create()
         Dim zweiter = p.NewEnergie(Unique("ET"))
@@ -141,7 +141,7 @@ Public Class EnergietraegerReportTests
     End Sub
 
     <Fact>
-    Public Sub J18_VerbrauchMonatMitLeistung()
+    Public Sub VerbrauchMonatMitLeistung()
         Dim p = TraegerPool.Create()
         p.AddLeistung()
         Dim report = OpenReport({p.Ebb})
@@ -161,7 +161,7 @@ Public Class EnergietraegerReportTests
     End Sub
 
     <Fact>
-    Public Sub J19_ArtikelsummeDetail()
+    Public Sub ArtikelsummeDetail()
         Dim p = TraegerPool.Create()
         Dim artikel = p.AddLeistung()
         Dim report = OpenReport({p.Ebb})
@@ -179,7 +179,7 @@ Public Class EnergietraegerReportTests
     End Sub
 
     <Fact>
-    Public Sub J20_StatistikAustria()
+    Public Sub StatistikAustria()
         Dim p = TraegerPool.Create()
         p.AddGruppe()
         Insert("t_em_zuw_bezgr_ebb", "id", "bezgr_id", 1, "ebb_id", p.Ebb, "menge", 200.0, "datumvon", "201901010000", "datumbis", "")
@@ -200,7 +200,7 @@ Public Class EnergietraegerReportTests
     End Sub
 
     <Fact>
-    Public Sub J21_StatistikAustriaEpplus()
+    Public Sub StatistikAustriaEpplus()
         Dim p = TraegerPool.Create()
         p.AddGruppe()
         Dim ordner = Path.Combine(Path.GetTempPath(), Unique("StatAustria").Replace(" ", ""))
@@ -290,7 +290,7 @@ Public Class EnergietraegerReportTests
 
     ''' <summary>A ticked sub-type reports its whole group: the group's row holds the buildings of the group and its sub-types.</summary>
     <Fact>
-    Public Sub J14_SubtypeCountsUnderItsGroup()
+    Public Sub SubtypeCountsUnderItsGroup()
         Dim p = TraegerPool.Create()
         Dim untertyp = Insert("t_em_ebbtyp", "typ_id", "typbezeichnung", Unique("Untertyp"), "typgruppe", p.TypName, "typkommentar", "")
         p.AddEbb(untertyp, 500)
@@ -343,7 +343,7 @@ Public Class TraegerPool
         p.Ebb = p.AddEbb(p.Typ, 1000)
         p.EbbName = Convert.ToString(Scalar("select bezeichnung from t_em_ebb where ebb_id = " & p.Ebb))
         p.Zaehler = CInt(Scalar("select zaehler_id from t_em_zaehler where ebb_id = " & p.Ebb))
-        ' J13–J15 read every metered carrier's unit from the tariff of one of its meters and stop where there is none:
+        ' "Report EBB", "Knotenreport" and "Report Gebäudepool" read every metered carrier's unit from the tariff of one of its meters and stop where there is none:
         ' carriers whose meters (other tests' rows) have no tariff get a meter with the pool's tariff in a building of its own.
         Execute("insert into t_em_zaehler (ebb_id, energietraeger, tarif_id, versorger_id, zaehl_ja, zaehl_me_ja) " &
                 "select @p0, e.ent_id, @p1, 2, 'J', 'J' from t_em_energie e where exists (select 1 from t_em_zaehler z where z.energietraeger = e.ent_id) " &

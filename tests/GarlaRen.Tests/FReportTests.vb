@@ -1,11 +1,11 @@
 Imports GarlaRen
 Imports Excel = Microsoft.Office.Interop.Excel
 
-' The report window's own reports (J5, J10, J23, J26–J31), run from the pool's report window.
+' The report window's own reports, run from the pool's report window.
 Public Class FReportTests
 
     <Fact>
-    Public Sub J5_Emission()
+    Public Sub Emission()
         Dim carrier = Unique("Träger")
         Dim ent = Insert("t_em_energie", "ent_id", "name", carrier, "kurzbez", "TR", "einheit", "kWh", "en_art", "W")
         Insert("t_em_emission", "id", "em_id", 5, "ent_id", ent, "jahr", 2020, "faktor", 0.2)
@@ -19,7 +19,7 @@ Public Class FReportTests
     End Sub
 
     <Fact>
-    Public Sub J5_EveryYearOfACarrierIsShown()
+    Public Sub EveryYearOfACarrierIsShown()
         Dim carrier = Unique("Träger")
         Dim ent = Insert("t_em_energie", "ent_id", "name", carrier, "kurzbez", "TR", "einheit", "kWh", "en_art", "W")
         Dim ebb = NewEbb()
@@ -34,7 +34,7 @@ Public Class FReportTests
     End Sub
 
     <Fact>
-    Public Sub J10_SchnelleUebersicht()
+    Public Sub SchnelleUebersicht()
         Dim ebb = NewEbb()
         Dim z = NewMeter(ebb, 10)
         Consumption(z, ebb, 2020, 700, 140)
@@ -49,7 +49,7 @@ Public Class FReportTests
     End Sub
 
     <Fact>
-    Public Sub J27_Zaehlerabfrage()
+    Public Sub Zaehlerabfrage()
         Dim gruppe = Unique("Gruppe"), typ = Unique("Typ")
         Dim ebb = NewEbb(NewTyp(typ, gruppe))
         Dim nr = CStr(Scalar("select zaehler_nr from t_em_zaehler where zaehler_id = " & NewZaehler(ebb)))
@@ -60,7 +60,7 @@ Public Class FReportTests
     End Sub
 
     <Fact>
-    Public Sub J28_EbbAbfrage()
+    Public Sub EbbAbfrage()
         Dim name = Unique("EBB"), typ = Unique("Typ")
         Dim ebb = NewEbb(NewTyp(typ, "Verwaltung"), name)
         Dim shown As String = Nothing
@@ -70,7 +70,7 @@ Public Class FReportTests
     End Sub
 
     <Fact>
-    Public Sub J29_DoppelteBezugsgroessen()
+    Public Sub DoppelteBezugsgroessen()
         Dim ebb = NewEbb()
         Insert("t_em_zuw_bezgr_ebb", "id", "bezgr_id", 1, "ebb_id", ebb, "menge", 800.0, "datumvon", "201901010000")
         Insert("t_em_zuw_bezgr_ebb", "id", "bezgr_id", 1, "ebb_id", ebb, "menge", 850.0, "datumvon", "201901010000")
@@ -81,7 +81,7 @@ Public Class FReportTests
     End Sub
 
     <Fact>
-    Public Sub J26_Ueberpruefungsreport()
+    Public Sub Ueberpruefungsreport()
         Dim ebb = NewEbb()
         Dim z = NewMeter(ebb, 10)
         Execute("update t_em_zaehler set datum_ende = '', datum_lverbrauch = '20201231' where zaehler_id = @p0", z)
@@ -96,7 +96,7 @@ Public Class FReportTests
     End Sub
 
     <Fact>
-    Public Sub J23_ReportEbb()
+    Public Sub ReportEbb()
         Dim ebb = NewEbb()
         Dim lieg = CStr(900000 + ebb Mod 100000)
         Execute("insert into t_liegenschaft (liegid, wirtschaftskoerper, strasse, hausnr, plz, ort) values (@p0, 'Amtshaus', 'Hauptplatz', '1', '4020', 'Linz')", lieg)
@@ -126,7 +126,7 @@ Public Class FReportTests
     End Sub
 
     <Fact>
-    Public Sub J30_JahresvergleichExterneDatenfreigabe()
+    Public Sub JahresvergleichExterneDatenfreigabe()
         Dim ebb = NewEbb()
         Dim z = NewMeter(ebb, 1, gruppe:=1)
         Execute("update t_em_zaehler set datum_beginn = '20150301' where zaehler_id = @p0", z)
@@ -144,7 +144,7 @@ Public Class FReportTests
     End Sub
 
     <Fact>
-    Public Sub J31_JahresvergleichDataQuality()
+    Public Sub JahresvergleichDataQuality()
         Dim lieg = CStr(800000 + NewEbb() Mod 100000)
         Dim ebb = NewEbb()
         Execute("update t_em_ebb set liegid = @p0 where ebb_id = @p1", lieg, ebb)
@@ -161,7 +161,7 @@ Public Class FReportTests
     ' The rules the report window's own reports rest on.
 
     <Fact>
-    Public Sub J23_ChecksTheYearsAndTheSelection()
+    Public Sub ChecksTheYearsAndTheSelection()
         Dim ebbs = {NewEbb(), NewEbb()}
         Dim gruppe = Unique("Gruppe")
         Dim typ = NewTyp(gruppe, gruppe)
@@ -180,7 +180,7 @@ Public Class FReportTests
     End Sub
 
     <Fact>
-    Public Sub J23_TickedTypeWithOneBuildingComesBeforeTickedBuildings()
+    Public Sub TickedTypeWithOneBuildingComesBeforeTickedBuildings()
         Dim typ = NewTyp(Unique("Typ"), "Verwaltung")
         Dim ebb = NewEbb(typ)
         Execute("update t_em_ebb set adrhg = 'Linz-Stadt-60 (bis 2017 Linz)', liegid = '0' where ebb_id = @p0", ebb)
@@ -191,7 +191,7 @@ Public Class FReportTests
     End Sub
 
     <Fact>
-    Public Sub J26_ChecksTheYearsAndTakesTheTickedTypes()
+    Public Sub ChecksTheYearsAndTakesTheTickedTypes()
         Dim typ = NewTyp(Unique("Typ"), "Verwaltung")
         Dim ebb = NewEbb(typ)
         Dim z = NewMeter(ebb, 10)
@@ -204,7 +204,7 @@ Public Class FReportTests
     End Sub
 
     <Fact>
-    Public Sub J27_J28_UnknownNumbersAreSaid()
+    Public Sub J28_UnknownNumbersAreSaid()
         Dim shown As New List(Of String)
         Run({}, "cmdZaehler", Nothing, prepare:=Sub(r) Field(Of TextBox)(r, "tbZaehler").Text = Unique("kein"),
             read:=Sub(r) shown.Add(Field(Of Label)(r, "lbZaehler").Text))
@@ -216,12 +216,12 @@ Public Class FReportTests
     End Sub
 
     <Fact>
-    Public Sub J30_NeedsTickedBuildings()
+    Public Sub NeedsTickedBuildings()
         Assert.Null(Run({}, "cmdJahresvergleich", "Bitte EBBs selektieren.", 2020))
     End Sub
 
     <Fact>
-    Public Sub J5_GroupSumsTheCarriersOfEachShortName()
+    Public Sub GroupSumsTheCarriersOfEachShortName()
         Dim gid = Insert("t_em_energie_gruppe_def", "id", "name", Unique("Gruppe"), "kbez", "WÄ,EL", "lbez", "Wärme,Elektrisch")
         Dim ebb = NewEbb()
         For Each item In {("WÄ", 20000.0), ("WÄ", 10000.0), ("EL", 5000.0)}
@@ -253,7 +253,7 @@ Public Class FReportTests
     End Sub
 
     <Fact>
-    Public Sub J23_WeatherDependentHalfYearIsCorrectedByDegreeDays()
+    Public Sub WeatherDependentHalfYearIsCorrectedByDegreeDays()
         Dim ort = Unique("Ort")
         Execute("insert into t_em_hgt_orte (adrhg, bezirk, monatswerte) values (@p0, @p0, 'JA')", ort)
         Insert("t_em_hgt", "id", "adrhg", ort, "jahr", 2021, "hgt", 3500.0, "jan", 600.0, "feb", 500.0, "mar", 400.0, "apr", 250.0, "mai", 100.0,
@@ -270,7 +270,7 @@ Public Class FReportTests
     End Sub
 
     <Fact>
-    Public Sub J23_MetersOfOneCarrierAreCorrectedOneByOne()
+    Public Sub MetersOfOneCarrierAreCorrectedOneByOne()
         Dim ebb = NewEbb()
         Execute("update t_em_ebb set adrhg = 'Linz-Stadt-60 (bis 2017 Linz)', liegid = '0' where ebb_id = @p0", ebb)
         Dim tarif = NewTarif(10)
@@ -288,7 +288,7 @@ Public Class FReportTests
     End Sub
 
     <Fact>
-    Public Sub J23_DegreeDaysOverSeveralYearsCountEachYearOnce()
+    Public Sub DegreeDaysOverSeveralYearsCountEachYearOnce()
         Dim ort = Unique("Ort")
         Execute("insert into t_em_hgt_orte (adrhg, bezirk, monatswerte) values (@p0, @p0, 'JA')", ort)
         For jahr = 2020 To 2023

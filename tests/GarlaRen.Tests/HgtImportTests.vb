@@ -1,4 +1,4 @@
-' The heating-degree-day imports (I1, I2) from the report window's tab "Zusatzliche Funktionen". They read
+' The heating-degree-day imports from the report window's tab "Zusatzliche Funktionen". They read
 ' ImportEnergiemanagement.mdb through the Jet OLE DB provider, a Windows DLL; here they run up to the
 ' template file, which is not shipped.
 Public Class HgtImportTests
@@ -16,12 +16,12 @@ Public Class HgtImportTests
     End Sub
 
     <Fact>
-    Public Sub I1_MonthlyValuesNeedTheTemplateDatabase()
+    Public Sub MonthlyValuesNeedTheTemplateDatabase()
         Import("cmdImportHgtMonat", "Wollen Sie die Daten wirklich neu importieren?", "Importfile nicht vorhanden (Templates Ordner). ")
     End Sub
 
     <Fact>
-    Public Sub I2_YearlyValuesNeedTheTemplateDatabase()
+    Public Sub YearlyValuesNeedTheTemplateDatabase()
         ' The report window reports success whatever the import did (left as it is).
         Import("cmdImportHGTJahreswerte", "Wollen Sie die Daten wirklich neu Importieren?", "Keine Vorlage vorhanden (Templates Ordner).", "Import erfolgreich.")
     End Sub

@@ -6,7 +6,7 @@ Imports GarlaRen
 Public Class MasterDataDialogTests
 
     <Fact>
-    Public Sub D02_KurzzeichenEinerGruppePflegen()
+    Public Sub KurzzeichenEinerGruppePflegen()
         Dim gid = TestData.Insert("t_em_energie_gruppe_def", "id", "name", Unique("Obergruppe"), "beschr", "D02", "kbez", "A")
         Dim main As EMMain = Nothing
         Dim view = OpenNode(29, main)
@@ -34,7 +34,7 @@ Public Class MasterDataDialogTests
     End Sub
 
     <Fact>
-    Public Sub D02_EinheitenListeUndBelegteEinheit()
+    Public Sub EinheitenListeUndBelegteEinheit()
         Dim eid = TestData.Insert("t_em_energie_einheiten_def", "id", "name", Unique("Einheit"), "beschr", "D02", "einheit", "kWh")
         TestData.Insert("t_em_energie_einheiten", "id", "eid", eid, "ent_id", 1, "einheit", "kWh", "faktor", 1.0)
         Dim main As EMMain = Nothing
@@ -56,7 +56,7 @@ Public Class MasterDataDialogTests
     End Sub
 
     <Fact>
-    Public Sub D02_EinheitenBehaltenIhreLangbezeichnung()
+    Public Sub EinheitenBehaltenIhreLangbezeichnung()
         Dim eid = TestData.Insert("t_em_energie_einheiten_def", "id", "name", Unique("Einheit"), "beschr", "D02", "einheit", "kWh", "lbez", "Kilowattstunden")
         Dim main As EMMain = Nothing
         Dim view = OpenNode(31, main)
@@ -75,7 +75,7 @@ Public Class MasterDataDialogTests
     End Sub
 
     <Fact>
-    Public Sub D03_EmissionsfaktorJeVersorger()
+    Public Sub EmissionsfaktorJeVersorger()
         Dim em = TestData.Insert("t_em_emission_def", "id", "name", Unique("Emission"), "beschr", "D03", "einheit", "kg/kWh")
         Dim versorger = TestData.Insert("t_em_versorger", "versorger_id", "name", Unique("Versorger"))
         Dim zaehler = TestData.NewZaehler(TestData.NewEbb(), 2)
@@ -112,7 +112,7 @@ Public Class MasterDataDialogTests
     End Sub
 
     <Fact>
-    Public Sub D04_D05_MonatswerteUndOrtKopieren()
+    Public Sub D05_MonatswerteUndOrtKopieren()
         Dim adresse = Unique("HGT")
         For jahr = 2014 To 2016
             TestData.Insert("t_em_hgt", "id", "adrhg", adresse, "ort", adresse, "jahr", jahr, "hgt", 3000 + jahr, "bundesland", "OÖ",
@@ -158,7 +158,7 @@ Public Class MasterDataDialogTests
     End Sub
 
     <Fact>
-    Public Sub D06_HgtOrtNachBundeslandUndBezirk()
+    Public Sub HgtOrtNachBundeslandUndBezirk()
         Watch()
         Dim land = Unique("Land")
         Dim orte = {Unique("Ort"), Unique("Ort"), Unique("Ort")}
@@ -194,7 +194,7 @@ Public Class MasterDataDialogTests
     End Sub
 
     <Fact>
-    Public Sub D07_BezugsgroessenBearbeitenUndLoeschen()
+    Public Sub BezugsgroessenBearbeitenUndLoeschen()
         Watch()
         Dim liegid = NewLiegenschaft()
         Dim ebb = NewEbbOnProperty(NewEbbTyp(), liegid)
@@ -232,7 +232,7 @@ Public Class MasterDataDialogTests
     End Sub
 
     <Fact>
-    Public Sub D18_JahrAuswahlUmsHeutigeJahr()
+    Public Sub JahrAuswahlUmsHeutigeJahr()
         Watch()
         Dim main = Plugin.Open()
         Dim jahre As List(Of String) = Nothing
@@ -248,7 +248,7 @@ Public Class MasterDataDialogTests
     End Sub
 
     <Fact>
-    Public Sub D19_MassnahmenBearbeitenSpeichernLoeschen()
+    Public Sub MassnahmenBearbeitenSpeichernLoeschen()
         Watch()
         Dim ebb = NewEbbOnProperty(NewEbbTyp())
         Dim zaehler = TestData.NewZaehler(ebb)
@@ -289,7 +289,7 @@ Public Class MasterDataDialogTests
     End Sub
 
     <Fact>
-    Public Sub D21_FarbenDerVerbrauchseingabe()
+    Public Sub FarbenDerVerbrauchseingabe()
         Watch()
         Dim ebb = NewEbbOnProperty(NewEbbTyp())
         Dim zaehler = TestData.NewZaehler(ebb)
@@ -327,7 +327,7 @@ Public Class MasterDataDialogTests
     End Sub
 
     <Fact>
-    Public Sub D19_LeserSiehtMassnahmenOhneAendern()
+    Public Sub LeserSiehtMassnahmenOhneAendern()
         Watch()
         Dim ebb = NewEbbOnProperty(NewEbbTyp())
         Dim massnahme = TestData.Insert("t_em_massnahmen_liegenschaft", "autoid", "ebbid", ebb, "massnahme", "Dämmung")
@@ -351,7 +351,7 @@ Public Class MasterDataDialogTests
     End Sub
 
     <Fact>
-    Public Sub D08_VersorgerdetailsUndArtikelnamen()
+    Public Sub VersorgerdetailsUndArtikelnamen()
         Dim versorger = TestData.Insert("t_em_versorger", "versorger_id", "name", Unique("Versorger"), "name2", "Netz GmbH")
         Dim name = CStr(Scalar("select name from t_em_versorger where versorger_id = " & versorger))
         Dim artikel = TestData.Insert("t_em_artikel", "artikel_id", "gruppe", 10, "kurzname", Unique("A"), "name", "Arbeit")

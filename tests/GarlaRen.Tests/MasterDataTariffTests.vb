@@ -16,7 +16,7 @@ Public Class MasterDataTariffTests
     End Sub
 
     <Fact>
-    Public Sub S13_TarifArtikelAddEditDelete()
+    Public Sub TarifArtikelAddEditDelete()
         Dim main As EMMain = Nothing
         Dim view = OpenNode(12, main)
         Dim g = Grid(view)
@@ -52,7 +52,7 @@ Public Class MasterDataTariffTests
     End Sub
 
     <Fact>
-    Public Sub S14_TarifModelleAddEditAssignDelete()
+    Public Sub TarifModelleAddEditAssignDelete()
         Dim main As EMMain = Nothing
         Dim view = OpenNode(19, main)
         Dim g = Grid(view)
@@ -93,7 +93,7 @@ Public Class MasterDataTariffTests
     End Sub
 
     <Fact>
-    Public Sub S15_ArtikelPreiseAddFilterEditDelete()
+    Public Sub ArtikelPreiseAddFilterEditDelete()
         Dim artikel = NewArtikel()
         Dim tarif = NewTarif()
         Dim kurz = CStr(Scalar("select kurzname from t_em_artikel where artikel_id = " & artikel))
@@ -141,7 +141,7 @@ Public Class MasterDataTariffTests
     End Sub
 
     <Fact>
-    Public Sub D09_ArtikelBearbeitenUndDuplizieren()
+    Public Sub ArtikelBearbeitenUndDuplizieren()
         Dim artikel = NewArtikel()
         Dim name = CStr(Scalar("select name from t_em_artikel where artikel_id = " & artikel))
         Dim main As EMMain = Nothing
@@ -184,7 +184,7 @@ Public Class MasterDataTariffTests
     End Sub
 
     <Fact>
-    Public Sub D10_PreisVonBisPruefungUndDuplikat()
+    Public Sub PreisVonBisPruefungUndDuplikat()
         Dim artikel = NewArtikel()
         Dim main As EMMain = Nothing
         Dim view = OpenNode(26, main)
@@ -210,7 +210,7 @@ Public Class MasterDataTariffTests
     End Sub
 
     <Fact>
-    Public Sub D11_TarifmodellFaktorRueckfrageUndDuplikat()
+    Public Sub TarifmodellFaktorRueckfrageUndDuplikat()
         Dim tarif = NewTarif()
         Dim artikel = NewArtikel()
         TestData.Insert("t_em_tarif_artikel", "tarif_id", "tarif_id", tarif, "artikel_id", artikel, "posnr", 10, "mefaktor", 0.5, "vmenge", 1, "vartikel", 0)
@@ -254,7 +254,7 @@ Public Class MasterDataTariffTests
     End Sub
 
     <Fact>
-    Public Sub D12_ModellArtikelZusammenstellen()
+    Public Sub ModellArtikelZusammenstellen()
         Dim tarif = NewTarif()
         Dim a1 = NewArtikel(), a2 = NewArtikel()
         Dim name1 = CStr(Scalar("select kurzname || ' - ' || name from t_em_artikel where artikel_id = " & a1))
@@ -301,7 +301,7 @@ Public Class MasterDataTariffTests
     End Sub
 
     <Fact>
-    Public Sub D13_D14_AufsummierungUndZaehlerzuweisung()
+    Public Sub D14_AufsummierungUndZaehlerzuweisung()
         Dim tarif = NewTarif()
         Dim a1 = NewArtikel(), a2 = NewArtikel()
         TestData.Insert("t_em_tarif_artikel", "tarif_id", "tarif_id", tarif, "artikel_id", a1, "posnr", 10, "mefaktor", 1.0, "vmenge", 1, "vartikel", 0)
@@ -339,7 +339,7 @@ Public Class MasterDataTariffTests
     End Sub
 
     <Fact>
-    Public Sub D15_PreismodellInsFolgejahr()
+    Public Sub PreismodellInsFolgejahr()
         Dim messages As List(Of String) = Nothing
         Dim tarif = NewTarif()
         Dim a1 = NewArtikel(), a2 = NewArtikel()
@@ -371,7 +371,7 @@ Public Class MasterDataTariffTests
     End Sub
 
     <Fact>
-    Public Sub D01_LookupListeBearbeiten()
+    Public Sub LookupListeBearbeiten()
         Dim artikel = NewArtikel()
         Dim kurz = "L" & Guid.NewGuid().ToString("N").Substring(0, 6)
         Dim main As EMMain = Nothing
@@ -409,7 +409,7 @@ Public Class MasterDataTariffTests
     End Sub
 
     <Fact>
-    Public Sub D01_LookupAendernUndLoeschenLaesstAndereListeStehen()
+    Public Sub LookupAendernUndLoeschenLaesstAndereListeStehen()
         Dim kurz = "L" & Guid.NewGuid().ToString("N").Substring(0, 6)
         TestData.Insert("t_em_lookup", "id", "type", "ME_VERGLEICH", "short", kurz, "long", "Vergleich")
         TestData.Insert("t_em_lookup", "id", "type", "Mengeneh", "short", kurz, "long", "Menge")
@@ -429,7 +429,7 @@ Public Class MasterDataTariffTests
     End Sub
 
     <Fact>
-    Public Sub S15_PreisfilterGueltigkeitLieferantUndAllgemeinePreise()
+    Public Sub PreisfilterGueltigkeitLieferantUndAllgemeinePreise()
         Dim artikel = NewArtikel()
         Dim tarif = NewTarif()
         Dim versorger = TestData.Insert("t_em_versorger", "versorger_id", "name", Unique("Versorger"))
@@ -458,7 +458,7 @@ Public Class MasterDataTariffTests
     End Sub
 
     <Fact>
-    Public Sub D12_PreiseZumArtikelImModell()
+    Public Sub PreiseZumArtikelImModell()
         Dim tarif = NewTarif(), fremd = NewTarif()
         Dim artikel = NewArtikel()
         TestData.Insert("t_em_tarif_artikel", "tarif_id", "tarif_id", tarif, "artikel_id", artikel, "posnr", 10, "mefaktor", 1.0, "vmenge", 1, "vartikel", 0)

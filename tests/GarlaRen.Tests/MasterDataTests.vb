@@ -5,7 +5,7 @@ Imports GarlaRen
 Public Class MasterDataTests
 
     <Fact>
-    Public Sub S00_SearchFilterAndDiscard()
+    Public Sub SearchFilterAndDiscard()
         Dim main As EMMain = Nothing
         Dim view = OpenNode(3, main)
         Dim g = Grid(view)
@@ -38,7 +38,7 @@ Public Class MasterDataTests
     End Sub
 
     <Fact>
-    Public Sub S01_EbbTypeGroupAddRenameDelete()
+    Public Sub EbbTypeGroupAddRenameDelete()
         Dim main As EMMain = Nothing
         OpenNode(2, main)
         Dim top = Views(main).Single(Function(v) Field(Of StammdatenLaden)(v, "m_StammdatenLaden") = StammdatenLaden.ebbtypen)
@@ -74,7 +74,7 @@ Public Class MasterDataTests
     End Sub
 
     <Fact>
-    Public Sub S02_EbbTypeAddInGroupEditDelete()
+    Public Sub EbbTypeAddInGroupEditDelete()
         Dim main As EMMain = Nothing
         OpenNode(2, main)
         Dim bottom = Views(main).Single(Function(v) Field(Of StammdatenLaden)(v, "m_StammdatenLaden") = StammdatenLaden.ebb)
@@ -113,7 +113,7 @@ Public Class MasterDataTests
     End Sub
 
     <Fact>
-    Public Sub S03_BezugsgroessenAddEditDocumentsDelete()
+    Public Sub BezugsgroessenAddEditDocumentsDelete()
         Dim main As EMMain = Nothing
         Dim view = OpenNode(3, main)
         Dim g = Grid(view)
@@ -144,7 +144,7 @@ Public Class MasterDataTests
     End Sub
 
     <Fact>
-    Public Sub S04_EnergietraegerAddEditDelete()
+    Public Sub EnergietraegerAddEditDelete()
         Dim main As EMMain = Nothing
         Dim view = OpenNode(4, main)
         Dim g = Grid(view)
@@ -183,7 +183,7 @@ Public Class MasterDataTests
     End Sub
 
     <Fact>
-    Public Sub S05_HeizgradtageAddEditMonthsDelete()
+    Public Sub HeizgradtageAddEditMonthsDelete()
         Dim main As EMMain = Nothing
         Dim view = OpenNode(5, main)
         Dim g = Grid(view)
@@ -235,7 +235,7 @@ Public Class MasterDataTests
     End Sub
 
     <Fact>
-    Public Sub S06_VersorgerAddEditOpenDelete()
+    Public Sub VersorgerAddEditOpenDelete()
         Dim main As EMMain = Nothing
         Dim view = OpenNode(6, main)
         Dim g = Grid(view)
@@ -274,7 +274,7 @@ Public Class MasterDataTests
     End Sub
 
     <Fact>
-    Public Sub S07_EnergietraegerGruppenAddEditOpenDelete()
+    Public Sub EnergietraegerGruppenAddEditOpenDelete()
         Dim main As EMMain = Nothing
         Dim view = OpenNode(29, main)
         Dim g = Grid(view)
@@ -305,7 +305,7 @@ Public Class MasterDataTests
     End Sub
 
     <Fact>
-    Public Sub S08_EnergietraegerGruppenZuweisen()
+    Public Sub EnergietraegerGruppenZuweisen()
         Dim gid = TestData.Insert("t_em_energie_gruppe_def", "id", "name", Unique("Obergruppe"), "beschr", "S08", "kbez", "FW,ST")
         Dim main As EMMain = Nothing
         Dim view = OpenNode(30, main)
@@ -332,7 +332,7 @@ Public Class MasterDataTests
     End Sub
 
     <Fact>
-    Public Sub S09_EnergietraegerEinheitenAddEditOpenDelete()
+    Public Sub EnergietraegerEinheitenAddEditOpenDelete()
         Dim main As EMMain = Nothing
         Dim view = OpenNode(31, main)
         Dim g = Grid(view)
@@ -360,7 +360,7 @@ Public Class MasterDataTests
     End Sub
 
     <Fact>
-    Public Sub S10_EnergietraegerEinheitenZuweisen()
+    Public Sub EnergietraegerEinheitenZuweisen()
         Dim eid = TestData.Insert("t_em_energie_einheiten_def", "id", "name", Unique("Einheit"), "beschr", "S10", "einheit", "kWh,MWh")
         Dim main As EMMain = Nothing
         Dim view = OpenNode(32, main)
@@ -389,7 +389,7 @@ Public Class MasterDataTests
     End Sub
 
     <Fact>
-    Public Sub S11_EmissionenAddEditDelete()
+    Public Sub EmissionenAddEditDelete()
         Dim main As EMMain = Nothing
         Dim view = OpenNode(33, main)
         Dim g = Grid(view)
@@ -415,7 +415,7 @@ Public Class MasterDataTests
     End Sub
 
     <Fact>
-    Public Sub S12a_EmissionsfaktorProTraegerUndJahr()
+    Public Sub EmissionsfaktorProTraegerUndJahr()
         Dim em = TestData.Insert("t_em_emission_def", "id", "name", Unique("Emission"), "beschr", "S12", "einheit", "kg/kWh")
         Dim main As EMMain = Nothing
         Dim view = OpenNode(34, main)
@@ -441,7 +441,7 @@ Public Class MasterDataTests
     End Sub
 
     <Fact>
-    Public Sub S12b_EmissionsjahrKopieren()
+    Public Sub EmissionsjahrKopieren()
         Dim em = TestData.Insert("t_em_emission_def", "id", "name", Unique("Emission"), "beschr", "S12", "einheit", "kg/kWh")
         Dim source = 1996, target = 1997
         TestData.Execute("delete from t_em_emission where jahr in (@p0, @p1)", source, target)
@@ -466,7 +466,7 @@ Public Class MasterDataTests
     End Sub
 
     <Fact>
-    Public Sub S16_LiegenschaftZuEbbAddEditDelete()
+    Public Sub LiegenschaftZuEbbAddEditDelete()
         Dim liegid = NewLiegenschaft()
         Dim ebb = TestData.NewEbb(), other = TestData.NewEbb()
         Dim main As EMMain = Nothing
@@ -505,7 +505,7 @@ Public Class MasterDataTests
     End Sub
 
     <Fact>
-    Public Sub S17_EbbOhneLiegenschaftZuweisen()
+    Public Sub EbbOhneLiegenschaftZuweisen()
         Dim liegid = NewLiegenschaft()
         Dim ebb = TestData.NewEbb()
         Dim main As EMMain = Nothing
@@ -522,7 +522,7 @@ Public Class MasterDataTests
     End Sub
 
     <Fact>
-    Public Sub S18_BeheizteFlaechenUebernehmen()
+    Public Sub BeheizteFlaechenUebernehmen()
         Dim liegid = NewLiegenschaft()
         Dim ebb = TestData.NewEbb(), leer = TestData.NewEbb()
         TestData.Insert("t_em_ebb_rkv", "id", "ebb_id", ebb, "lieg_id", liegid, "obj_id", "001")

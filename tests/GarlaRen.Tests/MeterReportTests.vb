@@ -28,7 +28,7 @@ Public Class MeterReportTests
     End Function
 
     <Fact>
-    Public Sub R1_RecordingYearsInTheGrid()
+    Public Sub RecordingYearsInTheGrid()
         Dim ebb As Integer
         NewReportMeter(ebb)
         ' A second meter that does not count for the key figures.
@@ -57,7 +57,7 @@ Public Class MeterReportTests
 
     ' A water row that follows the electricity rows gets no key figures of its own, and none of theirs.
     <Fact>
-    Public Sub R1_WaterRowsTakeNoKeyFiguresFromTheRowBefore()
+    Public Sub WaterRowsTakeNoKeyFiguresFromTheRowBefore()
         Dim ebb As Integer
         NewReportMeter(ebb)
         Dim wasser = NewTarifMeter(NewPricedTarif(), ebb)
@@ -76,7 +76,7 @@ Public Class MeterReportTests
     End Sub
 
     <Fact>
-    Public Sub R2_KeyFiguresOnlyForCountingMeters()
+    Public Sub KeyFiguresOnlyForCountingMeters()
         Dim ebb As Integer
         NewReportMeter(ebb)
         Dim nebenzaehler = NewTarifMeter(NewPricedTarif(), ebb)
@@ -98,7 +98,7 @@ Public Class MeterReportTests
     End Sub
 
     <Fact>
-    Public Sub R3_KeyFiguresToExcel()
+    Public Sub KeyFiguresToExcel()
         Dim ebb As Integer
         NewReportMeter(ebb)
         Dim list = OpenMeterList(ebb)
@@ -129,7 +129,7 @@ Public Class MeterReportTests
     End Sub
 
     <Fact>
-    Public Sub R4_QuickOverviewOfRecordingYears()
+    Public Sub QuickOverviewOfRecordingYears()
         Dim ebb As Integer
         NewReportMeter(ebb)
         Dim list = OpenMeterList(ebb)
@@ -151,7 +151,7 @@ Public Class MeterReportTests
     End Sub
 
     <Fact>
-    Public Sub R5_MeterReportForOneYear()
+    Public Sub MeterReportForOneYear()
         Dim ebb As Integer
         Dim z = NewReportMeter(ebb)
         Dim list = OpenMeterList(ebb)
@@ -188,7 +188,7 @@ Public Class MeterReportTests
     End Sub
 
     <Fact>
-    Public Sub R5_NoMeterTicked()
+    Public Sub NoMeterTicked()
         Dim ebb As Integer
         NewReportMeter(ebb)
         Dim list = OpenMeterList(ebb)
@@ -208,7 +208,7 @@ Public Class MeterReportTests
     <Theory>
     <InlineData(False)>
     <InlineData(True)>
-    Public Sub R6_CostComparison(successorLeadsBack As Boolean)
+    Public Sub CostComparison(successorLeadsBack As Boolean)
         Dim ebb As Integer
         Dim z = NewReportMeter(ebb)
         If successorLeadsBack Then
@@ -254,7 +254,7 @@ Public Class MeterReportTests
     End Function
 
     <Fact>
-    Public Sub R7_StatisticsNeedAnAdeSource()
+    Public Sub StatisticsNeedAnAdeSource()
         Dim ebb As Integer
         Dim z = NewReportMeter(ebb)
         Dim v = OpenVerbrauch(z)
@@ -267,7 +267,7 @@ Public Class MeterReportTests
     End Sub
 
     <Fact>
-    Public Sub R7_Benchmark()
+    Public Sub Benchmark()
         Dim ade = AddAde()
         Try
             Dim ebb As Integer

@@ -20,7 +20,7 @@ Public Class MeterTests
     End Function
 
     <Fact>
-    Public Sub Z1_ListMetersWithInactiveToggleAndFilter()
+    Public Sub ListMetersWithInactiveToggleAndFilter()
         Dim ebb = NewEbbOnProperty(NewEbbTyp())
         Dim active = NewZaehler(ebb)
         Dim inactive = NewZaehler(ebb)
@@ -50,7 +50,7 @@ Public Class MeterTests
     End Sub
 
     <Fact>
-    Public Sub Z2_QuickAddMeter()
+    Public Sub QuickAddMeter()
         Dim ebb = NewEbbOnProperty(NewEbbTyp())
         Dim meters = OpenMeterList(ebb)
         Dim name = Unique("Hauptzähler")
@@ -67,7 +67,7 @@ Public Class MeterTests
     End Sub
 
     <Fact>
-    Public Sub Z3_EditMeter()
+    Public Sub EditMeter()
         Dim ebb = NewEbbOnProperty(NewEbbTyp())
         Dim z = NewZaehler(ebb)
         Dim tarif = Insert("t_em_tarif", "tarif_id", "gruppe", 10, "bezeichnung", Unique("Tarif"), "tarifabkuerz", Unique("T"))
@@ -100,7 +100,7 @@ Public Class MeterTests
     <Theory>
     <InlineData(False)>
     <InlineData(True)>
-    Public Sub Z4_DeleteMeter(hasConsumption As Boolean)
+    Public Sub DeleteMeter(hasConsumption As Boolean)
         Dim ebb = NewEbbOnProperty(NewEbbTyp())
         Dim z = NewZaehler(ebb)
         If hasConsumption Then NewRecord(z, "202101010000", "202112310000", 1000, 200)
@@ -115,7 +115,7 @@ Public Class MeterTests
     End Sub
 
     <Fact>
-    Public Sub Z5_InitialReadings()
+    Public Sub InitialReadings()
         Dim ebb = NewEbbOnProperty(NewEbbTyp())
         Dim z = NewZaehler(ebb, 10, NewTarifMitZaehlerstand(10))
         Dim meters = OpenMeterList(ebb)
@@ -141,7 +141,7 @@ Public Class MeterTests
     End Sub
 
     <Fact>
-    Public Sub Z6_MeterDocuments()
+    Public Sub MeterDocuments()
         Dim ebb = NewEbbOnProperty(NewEbbTyp())
         Dim z = NewZaehler(ebb)
         Dim file = IO.Path.GetTempFileName()
@@ -160,7 +160,7 @@ Public Class MeterTests
     End Sub
 
     <Fact>
-    Public Sub Z7_JumpToPlantAndDrawing()
+    Public Sub JumpToPlantAndDrawing()
         Dim ebb = NewEbbOnProperty(NewEbbTyp())
         Dim z = NewZaehler(ebb)
         Dim uid = Unique("UID")
@@ -180,7 +180,7 @@ Public Class MeterTests
     End Sub
 
     <Fact>
-    Public Sub Z8_SumMeter()
+    Public Sub SumMeter()
         Dim ebb = NewEbbOnProperty(NewEbbTyp())
         Dim summe = NewZaehler(ebb)
         Dim teil = NewZaehler(ebb)
@@ -207,7 +207,7 @@ Public Class MeterTests
     End Sub
 
     <Fact>
-    Public Sub Z9_SeveralMetersPerReferenceMeter()
+    Public Sub SeveralMetersPerReferenceMeter()
         Dim ebb = NewEbbOnProperty(NewEbbTyp())
         Dim referenz = NewZaehler(ebb)
         Dim other = NewZaehler(NewEbbOnProperty(NewEbbTyp()))
@@ -230,7 +230,7 @@ Public Class MeterTests
     End Sub
 
     <Fact>
-    Public Sub Z10_EnergyMeasuresOfTheBuilding()
+    Public Sub EnergyMeasuresOfTheBuilding()
         Dim ebb = NewEbbOnProperty(NewEbbTyp())
         Dim meters = OpenMeterList(ebb)
         Dim name = Unique("Fenstertausch")

@@ -4,7 +4,7 @@ Imports GarlaRen
 Public Class NavigationTests
 
     <Fact>
-    Public Sub N1_BackAndCloseAll()
+    Public Sub BackAndCloseAll()
         Dim typ = NewEbbTyp()
         Dim ebb = NewEbbOnProperty(typ)
         Dim pool = OpenPool()
@@ -28,7 +28,7 @@ Public Class NavigationTests
     End Sub
 
     <Fact>
-    Public Sub N2_ReloadTree()
+    Public Sub ReloadTree()
         Dim typ = NewEbbTyp()
         Dim pool = OpenPool()
         Dim reload = Field(Of ToolStripButton)(Nav(pool), "ToolStripButtonReload")
@@ -45,7 +45,7 @@ Public Class NavigationTests
     End Sub
 
     <Fact>
-    Public Sub N3_SubViewInPlaceOfTheMeterList()
+    Public Sub SubViewInPlaceOfTheMeterList()
         Dim ebb = NewEbbOnProperty(NewEbbTyp())
         Dim z = NewZaehler(ebb)
         Dim pool = OpenPool()
@@ -63,7 +63,7 @@ Public Class NavigationTests
     End Sub
 
     <Fact>
-    Public Sub N4_DateCellsEditedWithThePicker()
+    Public Sub DateCellsEditedWithThePicker()
         Dim typ = NewEbbTyp()
         Dim ebb = NewEbbOnProperty(typ)
         Dim area = Insert("t_em_zuw_bezgr_ebb", "id", "bezgr_id", 1, "ebb_id", ebb, "menge", 250.0, "datumvon", "202001010000")

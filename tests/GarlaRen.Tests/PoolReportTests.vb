@@ -1,18 +1,18 @@
 Imports GarlaRen
 Imports Excel = Microsoft.Office.Interop.Excel
 
-' The Knotenreport and the Gebäudepool report of the tab "Reports Gebäudepool" (J24, J25) with their year sheets.
+' The Knotenreport and the Gebäudepool report of the tab "Reports Gebäudepool" with their year sheets.
 Public Class PoolReportTests
 
     <Fact>
-    Public Sub J24_Knotenreport()
+    Public Sub Knotenreport()
         Dim p = TraegerPool.Create()
         Dim zweites = p.AddEbb(p.Typ, 500)
         RunReport(p, zweites, "cmdKnotenReport")
     End Sub
 
     <Fact>
-    Public Sub J25_ReportGebaeudepool()
+    Public Sub ReportGebaeudepool()
         Dim p = TraegerPool.Create()
         Dim zweites = p.AddEbb(p.Typ, 500)
         RunReport(p, zweites, "cmdReportGebaudepool")
@@ -53,7 +53,7 @@ Public Class PoolReportTests
 
     ''' <summary>The Knotenreport lists the buildings of the ticked node on its sheet "EBB".</summary>
     <Fact>
-    Public Sub J24_ListsTheNodesBuildings()
+    Public Sub ListsTheNodesBuildings()
         Dim p = TraegerPool.Create()
         Dim report = OpenReport(New Integer() {}, {p.Typ})
         Try

@@ -1,11 +1,11 @@
 Imports GarlaRen
 Imports Excel = Microsoft.Office.Interop.Excel
 
-' The reports of the tab "Standardreports" (J1–J4, J6–J9, J11, J12), run from the pool's report window.
+' The reports of the tab "Standardreports", run from the pool's report window.
 Public Class StandardReportTests
 
     <Fact>
-    Public Sub J1_ReportZaehler()
+    Public Sub ReportZaehler()
         Dim ebb = NewEbb()
         Dim z = NewMeter(ebb, 10)
         Consumption(z, ebb, 2020, 1000, 200)
@@ -20,7 +20,7 @@ Public Class StandardReportTests
     End Sub
 
     <Fact>
-    Public Sub J2_ReportZaehlerJahreNachRechts()
+    Public Sub ReportZaehlerJahreNachRechts()
         Dim ebb = NewEbb()
         Dim z = NewMeter(ebb, 10)
         Consumption(z, ebb, 2020, 1000, 240)
@@ -35,7 +35,7 @@ Public Class StandardReportTests
     End Sub
 
     <Fact>
-    Public Sub J2_PeriodsOfOneYearAddUp()
+    Public Sub PeriodsOfOneYearAddUp()
         Dim ebb = NewEbb()
         Dim z = NewMeter(ebb, 10)
         Consumption(z, ebb, 2020, 1000, 240)
@@ -47,7 +47,7 @@ Public Class StandardReportTests
     End Sub
 
     <Fact>
-    Public Sub J4_ZaehlpunkteLieferant()
+    Public Sub ZaehlpunkteLieferant()
         Dim ebb = NewEbb()
         Dim z = NewMeter(ebb, 10)
         Execute("update t_em_zaehler set zaehlpunkt = 'AT0001' where zaehler_id = @p0", z)
@@ -61,7 +61,7 @@ Public Class StandardReportTests
     End Sub
 
     <Fact>
-    Public Sub J6_AlleRSE()
+    Public Sub AlleRSE()
         Dim ebb = NewEbb()
         Dim z = NewMeter(ebb, 10)
         NewMeter(ebb, 10)
@@ -73,7 +73,7 @@ Public Class StandardReportTests
     End Sub
 
     <Fact>
-    Public Sub J7_Mehrfachzaehler()
+    Public Sub Mehrfachzaehler()
         Dim ebb = NewEbb()
         Dim haupt = NewMeter(ebb, 10)
         Dim sub1 = NewMeter(ebb, 10)
@@ -88,7 +88,7 @@ Public Class StandardReportTests
     End Sub
 
     <Fact>
-    Public Sub J8_StromKostenvergleich()
+    Public Sub StromKostenvergleich()
         Dim ebb = NewEbb()
         Dim z = NewMeter(ebb, 10)
         Consumption(z, ebb, 2020, 1200, 360)
@@ -105,7 +105,7 @@ Public Class StandardReportTests
     End Sub
 
     <Fact>
-    Public Sub J9_EbbAuswertungBezeichnung()
+    Public Sub EbbAuswertungBezeichnung()
         Dim name = Unique("EBB")
         Dim ebb = NewEbb(name:=name)
         Dim z = NewMeter(ebb, 10)
@@ -120,7 +120,7 @@ Public Class StandardReportTests
     End Sub
 
     <Fact>
-    Public Sub J11_Zaehlermassnahmen()
+    Public Sub Zaehlermassnahmen()
         Dim ebb = NewEbb()
         Dim z = NewMeter(ebb, 10)
         Insert("t_em_massnahmen_liegenschaft", "autoid", "ebbid", ebb, "zaehlerid", z, "jahr", 2021, "massnahme", "LED", "kategorie", "Licht", "einsparpotential", 12.5)
@@ -133,7 +133,7 @@ Public Class StandardReportTests
     End Sub
 
     <Fact>
-    Public Sub J3_Verrechnungsdatenreport()
+    Public Sub Verrechnungsdatenreport()
         Dim ebb = NewEbb()
         Dim z = NewMeter(ebb, 10)
         Dim vb = Consumption(z, ebb, 2020, 1000, 240)
@@ -150,7 +150,7 @@ Public Class StandardReportTests
     End Sub
 
     <Fact>
-    Public Sub J12_Zaehlerauswertung()
+    Public Sub Zaehlerauswertung()
         Dim ebb = NewEbb()
         Dim z = NewMeter(ebb, 10)
         Consumption(z, ebb, 2020, 1000, 240)
@@ -181,7 +181,7 @@ Public Class StandardReportTests
     End Sub
 
     <Fact>
-    Public Sub J1_MeterWithoutConsumptionInTheYearsHasARowOfItsOwn()
+    Public Sub MeterWithoutConsumptionInTheYearsHasARowOfItsOwn()
         Dim ebb = NewEbb()
         Dim z = NewMeter(ebb, 10)
         Consumption(z, ebb, 2019, 900, 180)
@@ -192,14 +192,14 @@ Public Class StandardReportTests
     End Sub
 
     <Fact>
-    Public Sub J8_NeedsExactlyOneBuilding()
+    Public Sub NeedsExactlyOneBuilding()
         Dim ebbs = {NewEbb(), NewEbb()}
         Assert.Null(Run(ebbs, "cmdExcelStromKostenVergleich", "Es darf nur ein EBB ausgewählt sein", 2020, 2021))
         Assert.Null(Run({}, "cmdExcelStromKostenVergleich", "Es darf nur ein EBB ausgewählt sein", 2020, 2021))
     End Sub
 
     <Fact>
-    Public Sub J8_MonthlyReadingsAddToTheSpreadYearlyReading()
+    Public Sub MonthlyReadingsAddToTheSpreadYearlyReading()
         Dim ebb = NewEbb()
         Consumption(NewMeter(ebb, 10), ebb, 2020, 1200, 240)
         Dim monatlich = NewMeter(ebb, 10)
@@ -214,7 +214,7 @@ Public Class StandardReportTests
     End Sub
 
     <Fact>
-    Public Sub J9_LeadingNotEqualSelectsTheOtherBuildings()
+    Public Sub LeadingNotEqualSelectsTheOtherBuildings()
         Dim name = Unique("EBB")
         Dim ebb = NewEbb(name:=name)
         Dim andere = NewEbb()
