@@ -763,7 +763,7 @@ Public Class FAddEbbPool
         LoadDaten()
     End Sub
 
-    Private Sub cmdIpaSelect_Click2(sender As Object, e As EventArgs) Handles cmdIpaSelect2.Click
+    Private Sub cmdIpaSelect2_Click(sender As Object, e As EventArgs) Handles cmdIpaSelect2.Click
         Try
             Dim Vorauswahl As String = ""
             ' The selector receives the current PNR followed by ";" as its preselection.
@@ -846,7 +846,7 @@ Public Class FAddEbbPool
         End Try
     End Sub
 
-    Private Sub cmdDatenlieferant_Click2(sender As Object, e As EventArgs) Handles cmdDatenlieferant.Click
+    Private Sub cmdDatenlieferant_Click(sender As Object, e As EventArgs) Handles cmdDatenlieferant.Click
         Try
 
             Dim Vorauswahl As String = ""

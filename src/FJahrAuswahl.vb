@@ -1,7 +1,7 @@
 Imports System.Windows.Forms
 
 Public Class FJahrAuswahl
-  Private Sub Form1_Load(sender As Object, e As System.EventArgs) Handles MyBase.Load
+  Private Sub FJahrAuswahl_Load(sender As Object, e As System.EventArgs) Handles MyBase.Load
     Try
       Dim listeJahre As New List(Of String)
 

@@ -144,7 +144,7 @@ Partial Public Class FReport
     ''' <summary>
     ''' dieser Report beinhaltet : Geschoss, Stockwerk, EBB-Positions-Blatt sowie für jedes Blatt die Energieverbräuche
     ''' </summary>
-    Private Sub cFmdReportEBB_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdReportEBB.Click
+    Private Sub cmdReportEBB_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdReportEBB.Click
         Try
             ' The log entry is written on every click, before the year check.
             TORTERIO.BLL.Trace.WriteLog(m_datasource, TORTERIO.SessionService.Get("UID", 0), "RKV-View", "Energiemanagement", "Report Show", "EBB-Report", String.Empty, True) 'Journal-Eintrag

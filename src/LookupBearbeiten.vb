@@ -14,7 +14,7 @@ Public Class LookupBearbeiten
         dgLookup.AutoGenerateColumns = False
     End Sub
 
-    Private Sub SMZylinder_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub LookupBearbeiten_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         load_lookup()
     End Sub
 

@@ -81,7 +81,7 @@ Public Class ucEBBMain
     ''' LoadKnoten must run before LoadTree. It clears both maps and seeds root node 1, which
     ''' LoadTree attaches types to.
     ''' </summary>
-    Private Sub FOrganMain_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub ucEBBMain_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Try
             LoadKnoten()
             LoadTree()
