@@ -906,9 +906,8 @@ Partial Public Class Energietraeger
 
                     FormatierungGebaeudepool(aExcelApp, WSheet, OZelle, Berichtstyp)
 
-                    ' -4105 is xlCalculationAutomatic, so the template formulas recalculate
-                    ' with the filled data.
-                    aExcelApp.Calculation = -4105
+                    ' The template formulas recalculate with the filled data.
+                    aExcelApp.Calculation = Microsoft.Office.Interop.Excel.XlCalculation.xlCalculationAutomatic
                     If m_Berichtstyp = "G" Then
                         WSheet = aExcelApp.Worksheets("Grunddaten_BRI")
                         WSheet.Select()

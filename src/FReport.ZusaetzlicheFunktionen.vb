@@ -246,7 +246,7 @@ Partial Public Class FReport
                     lbZaehler.Text = "kein Zähler mit dieser Nr. Vorhanden"
                 ElseIf dt.Rows.Count = 1 Then
                     Dim dr As DataRow = dt.Rows(0)
-                    lbZaehler.Text = dr("ebb_id") & " " & dr("typgruppe") & "" & Chr(10) & dr("typbezeichnung") & "" & Chr(10) & dr("bezeichnung")
+                    lbZaehler.Text = dr("ebb_id") & " " & dr("typgruppe") & "" & vbLf & dr("typbezeichnung") & "" & vbLf & dr("bezeichnung")
                 ElseIf dt.Rows.Count > 1 Then
                     Dim out As String = ""
                     For Each dr As DataRow In dt.Rows
@@ -275,7 +275,7 @@ Partial Public Class FReport
             Else
                 ' Only the first row is shown if several match.
                 Dim dr As DataRow = dt.Rows(0)
-                lbEbbID.Text = dr("typBezeichnung") & Chr(10) & dr("bezeichnung")
+                lbEbbID.Text = dr("typBezeichnung") & vbLf & dr("bezeichnung")
             End If
         Catch ex As Exception
 

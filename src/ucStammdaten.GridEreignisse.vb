@@ -118,9 +118,8 @@ Partial Public Class ucStammdaten
                             frmEnergieEdit.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
                             frmEnergieEdit.StartPosition = FormStartPosition.CenterParent
                             frmEnergieEdit.ShowDialog()
-                            ' A DialogResult of 1 is DialogResult.OK; the grid is only reloaded
-                            ' when the dialog confirms.
-                            If frmEnergieEdit.DialogResult = 1 Then
+                            ' The grid is only reloaded when the dialog confirms.
+                            If frmEnergieEdit.DialogResult = DialogResult.OK Then
                                 LoadDG()
                             End If
                             frmEnergieEdit.Dispose()
@@ -130,7 +129,7 @@ Partial Public Class ucStammdaten
                             frmVersorgerEdit.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
                             frmVersorgerEdit.StartPosition = FormStartPosition.CenterParent
                             frmVersorgerEdit.ShowDialog()
-                            If frmVersorgerEdit.DialogResult = 1 Then
+                            If frmVersorgerEdit.DialogResult = DialogResult.OK Then
                                 LoadDG()
                             End If
                             frmVersorgerEdit.Dispose()
@@ -140,7 +139,7 @@ Partial Public Class ucStammdaten
                             fVertragEdit.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
                             fVertragEdit.StartPosition = FormStartPosition.CenterParent
                             fVertragEdit.ShowDialog()
-                            If fVertragEdit.DialogResult = 1 Then
+                            If fVertragEdit.DialogResult = DialogResult.OK Then
                                 LoadDG()
                             End If
                             fVertragEdit.Dispose()
@@ -150,7 +149,7 @@ Partial Public Class ucStammdaten
                             fTarifArtEdit.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
                             fTarifArtEdit.StartPosition = FormStartPosition.CenterParent
                             fTarifArtEdit.ShowDialog()
-                            If fTarifArtEdit.DialogResult = 1 Then
+                            If fTarifArtEdit.DialogResult = DialogResult.OK Then
                                 LoadDG()
                             End If
                             fTarifArtEdit.Dispose()
@@ -160,7 +159,7 @@ Partial Public Class ucStammdaten
                             fTarifArtEdit.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
                             fTarifArtEdit.StartPosition = FormStartPosition.CenterParent
                             fTarifArtEdit.ShowDialog()
-                            If fTarifArtEdit.DialogResult = 1 Then
+                            If fTarifArtEdit.DialogResult = DialogResult.OK Then
                                 LoadDG()
                             End If
                             fTarifArtEdit.Dispose()
@@ -171,7 +170,7 @@ Partial Public Class ucStammdaten
                             frmArtikelPreisEdit.Icon = GetPlugInIcon()
                             frmArtikelPreisEdit.StartPosition = FormStartPosition.CenterParent
                             frmArtikelPreisEdit.ShowDialog()
-                            If frmArtikelPreisEdit.DialogResult = 1 Then
+                            If frmArtikelPreisEdit.DialogResult = DialogResult.OK Then
                                 LoadDG()
                             End If
                             frmArtikelPreisEdit.Dispose()
@@ -181,7 +180,7 @@ Partial Public Class ucStammdaten
                             fTypZuw.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
                             fTypZuw.StartPosition = FormStartPosition.CenterParent
                             fTypZuw.ShowDialog()
-                            If fTypZuw.DialogResult = 1 Then
+                            If fTypZuw.DialogResult = DialogResult.OK Then
                                 LoadDG()
                             End If
                             fTypZuw.Dispose()
@@ -191,7 +190,7 @@ Partial Public Class ucStammdaten
                             fEinheitZuw.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
                             fEinheitZuw.StartPosition = FormStartPosition.CenterParent
                             fEinheitZuw.ShowDialog()
-                            If fEinheitZuw.DialogResult = 1 Then
+                            If fEinheitZuw.DialogResult = DialogResult.OK Then
                                 LoadDG()
                             End If
                             fEinheitZuw.Dispose()
@@ -210,7 +209,7 @@ Partial Public Class ucStammdaten
                             fEmi.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
                             fEmi.StartPosition = FormStartPosition.CenterParent
                             fEmi.ShowDialog()
-                            If fEmi.DialogResult = 1 Then
+                            If fEmi.DialogResult = DialogResult.OK Then
                                 LoadDG()
                             End If
                             fEmi.Dispose()
@@ -227,7 +226,7 @@ Partial Public Class ucStammdaten
                         frmVersorgerEdit.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
                         frmVersorgerEdit.StartPosition = FormStartPosition.CenterParent
                         frmVersorgerEdit.ShowDialog()
-                        If frmVersorgerEdit.DialogResult = 1 Then
+                        If frmVersorgerEdit.DialogResult = DialogResult.OK Then
                             LoadDG()
                         End If
                         frmVersorgerEdit.Dispose()
@@ -249,7 +248,7 @@ Partial Public Class ucStammdaten
                         frmEnergieEdit.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
                         frmEnergieEdit.StartPosition = FormStartPosition.CenterParent
                         frmEnergieEdit.ShowDialog()
-                        If frmEnergieEdit.DialogResult = 1 Then
+                        If frmEnergieEdit.DialogResult = DialogResult.OK Then
                             LoadDG()
                         End If
                         frmEnergieEdit.Dispose()
@@ -448,7 +447,7 @@ Partial Public Class ucStammdaten
 
                         If Me.m_StammdatenLaden = StammdatenLaden.ebb Then
                             If dgStamm.Columns(e.ColumnIndex).Name = "colBez" AndAlso e.FormattedValue.ToString().ToUpper() = value.Cells("colGruppe").Value.ToString().ToUpper Then
-                                MsgBox("Ein Energiebuchaltungsbereich darf nicht identisch lauten wie seine Gruppe!" & Chr(13) & Chr(10) & "Bitte ändern Sie den Namen.", MsgBoxStyle.Exclamation, "EBB...")
+                                MsgBox("Ein Energiebuchaltungsbereich darf nicht identisch lauten wie seine Gruppe!" & vbCrLf & "Bitte ändern Sie den Namen.", MsgBoxStyle.Exclamation, "EBB...")
                                 ' Cancelling keeps the focus in the cell until the name differs
                                 ' from its group. Case is ignored, so "Heizung" and "HEIZUNG"
                                 ' count as identical.
