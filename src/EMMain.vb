@@ -653,8 +653,7 @@ Public Class EMMain
             ' Nothing is returned.
             Dim strSQL As String = "select wirtschaftskoerper,strasse,ort,plz,hausnr from t_liegenschaft where liegid='" & Replace(tliegid, "'", "''") & "'"
 
-            Dim dt_daten As DataTable = ds.RunQuery(strSQL)
-            Return dt_daten
+            Return ds.RunQuery(strSQL)
         Catch ex As Exception
             MsgBox("Fehler beim Auslesen der Daten. " & ex.Message & " " & If(ex.InnerException IsNot Nothing, ex.InnerException.Message, ""))
             Return Nothing
