@@ -23,7 +23,7 @@ Public Class FArtikelAuflistung
 
     End Sub
 
-    Private Sub FEnergietraegerAuflistung_Load(sender As Object, e As EventArgs) Handles Me.Load
+    Private Sub FArtikelAuflistung_Load(sender As Object, e As EventArgs) Handles Me.Load
         Try
             ' Columns must exist before binding, so that their DataPropertyName values match the
             ' query fields.

@@ -35,7 +35,7 @@ Public Class FArtikelPreisEdit
     ''' Order matters here. LoadTarifFilter binds cmbArtikelFilter, whose SelectedIndexChanged fills
     ''' cbArtikel, so the articles exist before LoadDaten selects one.
     ''' </summary>
-    Private Sub FArtikelEdit_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub FArtikelPreisEdit_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
             LoadTarifFilter()
             loadLieferanten()
@@ -387,12 +387,12 @@ Public Class FArtikelPreisEdit
     ''' Despite its name, this handles the picker and copies its value into the text box in the
     ''' format Speichern parses.
     ''' </summary>
-    Private Sub tbDatumAb_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles dtp1.ValueChanged
+    Private Sub dtp1_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles dtp1.ValueChanged
         tbDatumAb.Text = dtp1.Value.ToString(DateTimeFormatStr)
 
     End Sub
 
-    Private Sub DatumBis_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles dtp2.ValueChanged
+    Private Sub dtp2_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles dtp2.ValueChanged
         tbDatumBis.Text = dtp2.Value.ToString(DateTimeFormatStr)
     End Sub
     Private Sub cmbArtikelFilter_SelectedIndexChanged(sender As Object, e As System.EventArgs) Handles cmbArtikelFilter.SelectedIndexChanged

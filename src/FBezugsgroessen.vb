@@ -146,7 +146,7 @@ Public Class FBezugsgroessen
             Return False
         End Try
     End Function
-    Private Sub dgBezugCellChanged(sender As Object, e As DataGridViewCellEventArgs) Handles dgBezug.CellValueChanged
+    Private Sub dgBezug_CellValueChanged(sender As Object, e As DataGridViewCellEventArgs) Handles dgBezug.CellValueChanged
         Try
             If m_secPolicy.AllowWrite() Then
                 cmdSave.Enabled = True
@@ -205,11 +205,11 @@ Public Class FBezugsgroessen
         End Try
     End Sub
 
-    Private Sub tbDatumVon_TextChanged(sender As Object, e As EventArgs) Handles dtp1.ValueChanged
+    Private Sub dtp1_ValueChanged(sender As Object, e As EventArgs) Handles dtp1.ValueChanged
         tbDatumVon.Text = dtp1.Value.ToString("dd-MM-yyyy")
     End Sub
 
-    Private Sub tbDatumVon_KeyDown(sender As Object, e As KeyEventArgs) Handles dtp1.KeyDown
+    Private Sub dtp1_KeyDown(sender As Object, e As KeyEventArgs) Handles dtp1.KeyDown
         If e.KeyData = Keys.Delete Or e.KeyData = Keys.Back Then
             Try
                 tbDatumVon.Text = String.Empty
@@ -222,7 +222,7 @@ Public Class FBezugsgroessen
         Speichern()
     End Sub
 
-    Private Sub cmdClose_Click(sender As Object, e As EventArgs) Handles cmdExit.Click
+    Private Sub cmdExit_Click(sender As Object, e As EventArgs) Handles cmdExit.Click
         Me.DialogResult = DialogResult.OK
         Me.Close()
     End Sub

@@ -191,7 +191,7 @@ Public Class FEmissionVersorger
 
     End Sub
 
-    Private Sub tbSearch_KeyDown(sender As Object, e As KeyEventArgs) Handles txtFilter.KeyDown
+    Private Sub txtFilter_KeyDown(sender As Object, e As KeyEventArgs) Handles txtFilter.KeyDown
         txtFilter.ForeColor = Color.Black
         m_lastKeytime = Now
     End Sub

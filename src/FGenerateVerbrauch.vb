@@ -3,7 +3,7 @@
 ''' </summary>
 Public Class FGenerateVerbrauch
 
-    Private Sub Button1_Click(sender As System.Object, e As System.EventArgs) Handles btnErstellen.Click
+    Private Sub btnErstellen_Click(sender As System.Object, e As System.EventArgs) Handles btnErstellen.Click
         CreateVerbraeuche()
 
 

@@ -26,7 +26,7 @@ Public Class FGenerateVerbrauchEnergie
         GetZaehler(ds, CInt(zaehlerRow("ZAEHLER_ID")))
     End Sub
 
-    Private Sub Button1_Click(sender As System.Object, e As System.EventArgs) Handles btnErstellen.Click
+    Private Sub btnErstellen_Click(sender As System.Object, e As System.EventArgs) Handles btnErstellen.Click
         AddVerbrauch(m_ds)
 
 

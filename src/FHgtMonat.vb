@@ -167,7 +167,7 @@ Public Class FHgtMonat
 
     End Sub
 
-    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles cmdCopyHGT.Click
+    Private Sub cmdCopyHGT_Click(sender As Object, e As EventArgs) Handles cmdCopyHGT.Click
         ' The copy dialog receives the address but not the year.
         Dim frmMonatHGT = New FHgt_Copy(m_datasource, m_adresse)
 

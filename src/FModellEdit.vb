@@ -43,7 +43,7 @@ Public Class FModellEdit
 
     End Sub
 
-    Private Sub FArtikelEdit_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub FModellEdit_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
             LoadCombos()
             LoadDaten()

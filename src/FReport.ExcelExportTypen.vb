@@ -293,7 +293,7 @@ Partial Public Class FReport
         End Try
     End Sub
 
-    Private Sub cmdReport2_Click(sender As Object, e As EventArgs) Handles cmdReportAlleBereiche.Click
+    Private Sub cmdReportAlleBereiche_Click(sender As Object, e As EventArgs) Handles cmdReportAlleBereiche.Click
         ' The report start is logged before the report is generated.
         TORTERIO.BLL.Trace.WriteLog(m_datasource, TORTERIO.SessionService.Get("UID", 0), "RKV-View", "Energiemanagement", "Report Show", "Energieträger Gebäudepool", String.Empty, True)
         Dim bereich As New Energietraeger

@@ -460,13 +460,13 @@ Partial Public Class FVerbrauchEdit
         dgVerbrauch.Font = New Font("Microsoft Sans Serif", CSng(NumericUpDown1.Value))
     End Sub
 
-    Private Sub PictureBox2_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles PicDown.Click
+    Private Sub PicDown_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles PicDown.Click
         SplitContainer1.Panel1Collapsed = False
         PicDown.Visible = False
         PicUp.Visible = True
     End Sub
 
-    Private Sub PictureBox1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles PicUp.Click
+    Private Sub PicUp_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles PicUp.Click
         SplitContainer1.Panel1Collapsed = True
         PicDown.Visible = True
         PicUp.Visible = False

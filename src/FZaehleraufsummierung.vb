@@ -32,7 +32,7 @@ Public Class FZaehleraufsummierung
     ''' LoadStruktur must run before LoadDaten so the bound columns exist when the DataSource is
     ''' set. Each step catches its own errors, so a failure in one does not stop the others.
     ''' </summary>
-    Private Sub FArtikelaufsummierung_Load(sender As Object, e As System.EventArgs) Handles MyBase.Load
+    Private Sub FZaehleraufsummierung_Load(sender As Object, e As System.EventArgs) Handles MyBase.Load
         Try
             LoadCombo()
             LoadStruktur()

@@ -134,7 +134,7 @@ Public Class NavPanel
         RaiseEvent OpenReport(Me, EventArgs.Empty)
     End Sub
 
-    Private Sub ToolStripButton1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButtonReload.Click
+    Private Sub ToolStripButtonReload_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButtonReload.Click
         RaiseEvent RelaodTree()
     End Sub
 End Class

@@ -17,7 +17,7 @@ Public Class ucBezug
         m_ID = ID
     End Sub
 
-    Private Sub ucEbb_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub ucBezug_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Try
             ' Only the designer columns are shown, each bound by its DataPropertyName.
             dgBezug.AutoGenerateColumns = False

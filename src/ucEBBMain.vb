@@ -531,13 +531,13 @@ Public Class ucEBBMain
     ''' The node object itself is the drag payload. Its data format is the full type name checked in
     ''' DragEnter and DragDrop.
     ''' </summary>
-    Sub TreeView1_ItemDrag(ByVal sender As Object, ByVal e As ItemDragEventArgs) Handles trvPool.ItemDrag
+    Sub trvPool_ItemDrag(ByVal sender As Object, ByVal e As ItemDragEventArgs) Handles trvPool.ItemDrag
         ' Set the drag node and initiate the DragDrop
         DoDragDrop(e.Item, DragDropEffects.Move)
     End Sub
 
 
-    Sub TreeView1_DragEnter(ByVal sender As Object, ByVal e As DragEventArgs) Handles trvPool.DragEnter
+    Sub trvPool_DragEnter(ByVal sender As Object, ByVal e As DragEventArgs) Handles trvPool.DragEnter
         ' Check for the custom TreeNode format. 
 
         If e.Data.GetDataPresent("GarlaRen.EbbNode", True) OrElse e.Data.GetDataPresent("GarlaRen.EbbTypNode", True) Then
@@ -547,7 +547,7 @@ Public Class ucEBBMain
         End If
     End Sub
 
-    Sub TreeView1_DragOver(ByVal sender As Object, ByVal e As DragEventArgs) Handles trvPool.DragOver
+    Sub trvPool_DragOver(ByVal sender As Object, ByVal e As DragEventArgs) Handles trvPool.DragOver
         ' Check for the custom TreeNode format. 
         If e.Data.GetDataPresent("GarlaRen.EbbNode", True) OrElse e.Data.GetDataPresent("GarlaRen.EbbTypNode", True) Then
 
@@ -586,7 +586,7 @@ Public Class ucEBBMain
     End Sub
 
 
-    Sub TreeView1_DragDrop(ByVal sender As Object, ByVal e As DragEventArgs) Handles trvPool.DragDrop
+    Sub trvPool_DragDrop(ByVal sender As Object, ByVal e As DragEventArgs) Handles trvPool.DragDrop
         ' check for the custom TreeNode format 
         If MsgBox("Wollen Sie den Ebb-Bereich wirklich verschieben? ", MsgBoxStyle.Question + MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
             If e.Data.GetDataPresent("GarlaRen.EbbNode", True) OrElse e.Data.GetDataPresent("GarlaRen.EbbTypNode", True) Then

@@ -309,7 +309,7 @@ FROM T_EM_EBB left join T_EM_EBBTYP  on T_EM_EBB.TYP_ID=T_EM_EBBTYP.TYP_ID left 
         End Try
 
     End Sub
-    Private Sub dgStamm_CellFormatting(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellFormattingEventArgs) Handles dgEbbPool.CellFormatting
+    Private Sub dgEbbPool_CellFormatting(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellFormattingEventArgs) Handles dgEbbPool.CellFormatting
         Try
             If e.RowIndex >= 0 AndAlso e.ColumnIndex >= 0 Then
                 If dgEbbPool.Columns(e.ColumnIndex).Name = "colDelete" Then

@@ -498,7 +498,7 @@ Partial Public Class ucStammdaten
 
 #Region "Timer (für Filter)"
 
-    Private Sub tbSearch_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtFilter.KeyDown
+    Private Sub txtFilter_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtFilter.KeyDown
 
         ' Typing switches the text from placeholder styling back to normal black.
         txtFilter.ForeColor = Color.Black

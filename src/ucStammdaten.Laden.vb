@@ -31,7 +31,7 @@ Partial Public Class ucStammdaten
 
     End Sub
 
-    Private Sub Stamm_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+    Private Sub ucStammdaten_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
 
         ' Binding a table then adds no columns of its own, so the grid shows only columns that are
         ' defined explicitly.
@@ -191,7 +191,7 @@ Partial Public Class ucStammdaten
             cbGruppe.ValueMember = "id"
             cbGruppe.DisplayMember = "name"
 
-            ' cbGruppe is shared by the group, unit and emission modes. Stamm_Load calls only one
+            ' cbGruppe is shared by the group, unit and emission modes. ucStammdaten_Load calls only one
             ' of these loaders per mode.
             cbGruppe.DataSource = dt
         Catch ex As Exception

@@ -456,7 +456,7 @@ Public Class ucZaehler
         End Try
     End Sub
 
-    Private Sub cmdSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSave2.Click
+    Private Sub cmdSave2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSave2.Click
         Try
             Dim rowstate As DataRowState
             For Each row As DataRow In m_dt.Rows
