@@ -163,7 +163,7 @@ Partial Public Class Energietraeger
                             ' Every later use of row2 typ_id is therefore a building id.
                             Dim filtertyp As String = "select  bezeichnung as typgruppe,ebb_id as typ_id,t_em_ebbtyp.typgruppe as EBBTypGruppe from t_em_ebb left join t_em_ebbtyp on  t_em_ebbtyp.typ_id=t_em_ebb.typ_id" & vbCrLf
                             filtertyp += "where t_em_ebb.BEZEICHNUNG <> ''"
-                            filtertyp += "and t_em_ebb.ebb_id in (" & CStr(m_ebbids & ")" & vbCrLf)
+                            filtertyp += "and t_em_ebb.ebb_id in (" & m_ebbids & ")" & vbCrLf
                             filtertyp += "order by typbezeichnung"
 
                             Dim subebbtypen As DataTable = m_ds.RunQuery(filtertyp)
