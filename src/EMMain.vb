@@ -30,7 +30,6 @@ Public Class EMMain
 
     Private m_pluginmanager As PlugInLib.PlugInManager
 
-    Private Declare Function DestroyIcon Lib "user32.dll" (ByVal hIcon As IntPtr) As Boolean
 
 
     Public Const ProvidedName As String = "Energiemanagement"        'Provided skey
@@ -94,9 +93,7 @@ Public Class EMMain
         ' the failing one do not run.
         Try
             LoadHeader()
-            Dim hIcon As IntPtr = My.Resources.PlugInIcon.GetHicon
-            ContainerForm.Icon = CType(Drawing.Icon.FromHandle(hIcon).Clone(), Drawing.Icon)
-            DestroyIcon(hIcon)
+            ContainerForm.Icon = ucStammdaten.GetPlugInIcon()
 
 
             If m_SecPolicy.AllowWrite Then  'wenn Schreibrecht vorhanden, dann Treestruktur laden

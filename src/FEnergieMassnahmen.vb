@@ -13,8 +13,6 @@ Public Class FEnergieMassnahmen
     Private m_EBBID As Integer
     Private m_SecPol As DRARALIOSecurityPolicy
 
-    Private Declare Function DestroyIcon Lib "user32.dll" (ByVal hIcon As IntPtr) As Boolean
-
     Public Sub New(ByVal ds As TORTERIODataSource, ByVal EBBID As Integer, SecPol As DRARALIOSecurityPolicy)
 
         ' Dieser Aufruf ist für den Designer erforderlich.
@@ -150,35 +148,25 @@ Public Class FEnergieMassnahmen
                     dtSpalten.AddNeueSpalte("colKostenID", "Kosten ID", "id", 80, DataGridViewAutoSizeColumnMode.None)
                     dtSpalten.AddNeueSpalte("colKostenstellle", "Kostenstelle", "name", 180, DataGridViewAutoSizeColumnMode.Fill)
                     Dim dtKostenstellen As DataTable = FMKostenLayer.GetAlleKostenstellen(m_ds, False, True)
-                    Dim hIcon As IntPtr = My.Resources.PlugInIcon.GetHicon
-                    Try
-                        Using frmAuswahl As New FAuswahl(m_ds, "Auswahl Kostenstelle", Icon.FromHandle(hIcon), "Kostenstellenauswahl", dtKostenstellen, dtSpalten, "id")
-                            frmAuswahl.StartPosition = FormStartPosition.CenterParent
-                            frmAuswahl.RueckgabeNumericOrString = EnumRueckgabeNumericOrString.String
-                            frmAuswahl.ShowDialog()
-                            ' Setting the cell raises CellValueChanged, which marks the row Modified and
-                            ' enables saving.
-                            Me.dgMassnahmen.Rows(e.RowIndex).Cells("colKostenID").Value = frmAuswahl.AuswahlString
-                        End Using
-                    Finally
-                        DestroyIcon(hIcon)
-                    End Try
+                    Using frmAuswahl As New FAuswahl(m_ds, "Auswahl Kostenstelle", ucStammdaten.GetPlugInIcon(), "Kostenstellenauswahl", dtKostenstellen, dtSpalten, "id")
+                        frmAuswahl.StartPosition = FormStartPosition.CenterParent
+                        frmAuswahl.RueckgabeNumericOrString = EnumRueckgabeNumericOrString.String
+                        frmAuswahl.ShowDialog()
+                        ' Setting the cell raises CellValueChanged, which marks the row Modified and
+                        ' enables saving.
+                        Me.dgMassnahmen.Rows(e.RowIndex).Cells("colKostenID").Value = frmAuswahl.AuswahlString
+                    End Using
                 ElseIf Me.dgMassnahmen.Columns(e.ColumnIndex).Name = "colImgZaehler" Then
                     Dim dtSpalten As New dtSpalten
                     dtSpalten.AddNeueSpalte("colZaehlerNr", "Zähler Nummer", "zaehler_nr", 100, DataGridViewAutoSizeColumnMode.None)
                     dtSpalten.AddNeueSpalte("colZaehlername", "Zähler_name", "zaehler_name", 180, DataGridViewAutoSizeColumnMode.Fill)
                     Dim dtZaehler As DataTable = FMEnergiemanagement.GetAlleZaehler(m_ds, m_EBBID)
-                    Dim hIcon As IntPtr = My.Resources.PlugInIcon.GetHicon
-                    Try
-                        Using frmAuswahl As New FAuswahl(m_ds, "Auswahl Zähler", Icon.FromHandle(hIcon), "Zählerauswahl", dtZaehler, dtSpalten, "zaehler_id")
-                            frmAuswahl.StartPosition = FormStartPosition.CenterParent
-                            frmAuswahl.RueckgabeNumericOrString = EnumRueckgabeNumericOrString.String
-                            frmAuswahl.ShowDialog()
-                            Me.dgMassnahmen.Rows(e.RowIndex).Cells("colZaehlerID").Value = frmAuswahl.AuswahlString
-                        End Using
-                    Finally
-                        DestroyIcon(hIcon)
-                    End Try
+                    Using frmAuswahl As New FAuswahl(m_ds, "Auswahl Zähler", ucStammdaten.GetPlugInIcon(), "Zählerauswahl", dtZaehler, dtSpalten, "zaehler_id")
+                        frmAuswahl.StartPosition = FormStartPosition.CenterParent
+                        frmAuswahl.RueckgabeNumericOrString = EnumRueckgabeNumericOrString.String
+                        frmAuswahl.ShowDialog()
+                        Me.dgMassnahmen.Rows(e.RowIndex).Cells("colZaehlerID").Value = frmAuswahl.AuswahlString
+                    End Using
                 End If
             End If
         Catch ex As Exception

@@ -19,7 +19,6 @@ Public Class FModellAddArtikel
     Dim m_secPolicyArtikelaufsummierung As DRARALIOSecurityPolicy
     Dim m_listArtikelIDS As New List(Of Integer)
 
-    Private Declare Function DestroyIcon Lib "user32.dll" (ByVal hIcon As IntPtr) As Boolean
     ''' <summary>
     ''' id is the tariff whose articles are shown, grpid the article group that limits every article
     ''' query. The two policies read here are used later for the button rights and for the summing
@@ -518,13 +517,11 @@ Public Class FModellAddArtikel
                 ElseIf Me.dgArtikel.Columns(e.ColumnIndex).Name = "colBezeichnung" Then
 
                     Dim fArtikel As New FArtikelEdit(Me.m_datasource, artikelid, Me.m_grpid)
-                    Dim hIcon As IntPtr = My.Resources.PlugInIcon.GetHicon
-                    fArtikel.Icon = System.Drawing.Icon.FromHandle(hIcon)
+                    fArtikel.Icon = ucStammdaten.GetPlugInIcon()
                     fArtikel.FormBorderStyle = Windows.Forms.FormBorderStyle.FixedDialog
                     fArtikel.StartPosition = FormStartPosition.CenterParent
                     fArtikel.ShowDialog()
                     fArtikel.Dispose()
-                    DestroyIcon(hIcon)
 
                 ElseIf Me.dgArtikel.Columns(e.ColumnIndex).Name = "colArtikelaufsummierung" Then
                     Dim f As New FArtikelaufsummierung(Me.m_datasource, m_TarifID, artikelid)

@@ -12,9 +12,6 @@ Partial Public Class FVerbrauchEdit
 
     Private m_speichernErfolgreich As Boolean
 
-    <System.Runtime.InteropServices.DllImport("user32.dll")> Private Shared Function DestroyIcon(hIcon As IntPtr) As Boolean
-    End Function
-
 
     Private Sub cmdAbschliessen_Click(sender As Object, e As EventArgs) Handles cmdAbschliessen.Click
         Try
@@ -359,8 +356,7 @@ Partial Public Class FVerbrauchEdit
         Dim h_delta = f.Height - f.DisplayRectangle.Height
         f.Size = New Size(ctrlColor.Width + w_delta, ctrlColor.Height + h_delta)
         f.Text = "Farbauswahl"
-        Dim hIcon As IntPtr = My.Resources.PlugInIcon.GetHicon()
-        f.Icon = Icon.FromHandle(hIcon)
+        f.Icon = ucStammdaten.GetPlugInIcon()
         f.MinimumSize = New Size(ctrlColor.MinimumSize.Width + w_delta, ctrlColor.Height + h_delta)
 
         f.Controls.Add(ctrlColor)
@@ -372,7 +368,6 @@ Partial Public Class FVerbrauchEdit
         f.ShowDialog()
         f.Controls.Remove(ctrlColor)
         f.Dispose()
-        DestroyIcon(hIcon)
     End Sub
 
     Private Sub ReloadDaten(sender As Object, e As FormClosedEventArgs)
@@ -441,13 +436,11 @@ Partial Public Class FVerbrauchEdit
         Try
             If m_secPolicy.GroupLevel <= 100 Then
                 Dim dlgTarifAdd As New FModellAddArtikel(m_datasource, m_tarifID, m_GrpID)
-                Dim hIcon As IntPtr = My.Resources.PlugInIcon.GetHicon()
-                dlgTarifAdd.Icon = Icon.FromHandle(hIcon)
+                dlgTarifAdd.Icon = ucStammdaten.GetPlugInIcon()
                 dlgTarifAdd.FormBorderStyle = FormBorderStyle.FixedDialog
                 dlgTarifAdd.StartPosition = FormStartPosition.CenterParent
                 dlgTarifAdd.ShowDialog()
                 dlgTarifAdd.Dispose()
-                DestroyIcon(hIcon)
             End If
 
         Catch ex As Exception

@@ -212,9 +212,8 @@ Public Class FVersorgerEdit
     End Sub
     Private Sub pb1_Click(sender As Object, e As EventArgs) Handles pb1.Click
         Try
-            Dim hIcon As IntPtr = My.Resources.PlugInIcon.GetHicon
             Dim f As New Form With {
-                .Icon = Icon.FromHandle(hIcon),
+                .Icon = ucStammdaten.GetPlugInIcon(),
                 .StartPosition = FormStartPosition.CenterParent
             }
 
@@ -231,12 +230,10 @@ Public Class FVersorgerEdit
                 FEnergieEdit.LoadLookupCombo("Branche", cbBranche, m_datasource, "short", "short")
             End If
             f.Dispose()
-            DestroyIcon(hIcon)
         Catch ex As Exception
 
         End Try
     End Sub
-    Private Declare Function DestroyIcon Lib "user32.dll" (ByVal hIcon As IntPtr) As Boolean
     Private Sub cmdSave_Click(sender As Object, e As EventArgs) Handles cmdSave.Click
         Speichern()
     End Sub

@@ -13,8 +13,6 @@ Public Class FZaehlerMehrfach
     Private m_ZaehlerRefId As Integer
     Private m_dt As DataTable
 
-    Private Declare Function DestroyIcon Lib "user32.dll" (hIcon As IntPtr) As Boolean
-
     Public Sub New(ds As TORTERIODataSource, ZaehlerRefID As Integer)
         InitializeComponent()
         ' Without this, binding the "mzaehl.*" query would add a grid column for every table field
@@ -71,7 +69,6 @@ Public Class FZaehlerMehrfach
         Dim DT As DataTable
         Dim F As FAuswahl = Nothing
         Dim SpAuswahl As dtSpalten
-        Dim hIcon As IntPtr = IntPtr.Zero
 
         Try
             SpAuswahl = New dtSpalten
@@ -81,8 +78,7 @@ Public Class FZaehlerMehrfach
             DT = Dblayer.GetZaehlerdatenToEBB(m_ds, 0, True, "Bitte wählen")
             FMEnergiemanagement.RemoveCurrentZaehler(DT, m_ZaehlerRefId)
 
-            hIcon = My.Resources.PlugInIcon.GetHicon
-            F = New FAuswahl(m_ds, "Auswahl Zähler", Icon.FromHandle(hIcon), "Zählersauswahl", DT, SpAuswahl, "zaehler_id")
+            F = New FAuswahl(m_ds, "Auswahl Zähler", ucStammdaten.GetPlugInIcon(), "Zählersauswahl", DT, SpAuswahl, "zaehler_id")
             F.StartPosition = FormStartPosition.CenterParent
             F.ShowDialog()
 
@@ -92,7 +88,6 @@ Public Class FZaehlerMehrfach
             LogHandler.ShowError(GetType(FZaehlerMehrfach), "Fehler bei der Auswahl " & ex.Message, ex)
         Finally
             If F IsNot Nothing Then F.Dispose()
-            If hIcon <> IntPtr.Zero Then DestroyIcon(hIcon)
         End Try
     End Sub
 

@@ -462,18 +462,14 @@ Public Class ucEBBMain
 
     End Sub
 
-    Private Declare Function DestroyIcon Lib "user32.dll" (ByVal hIcon As IntPtr) As Boolean
-
     Private Sub cmsAdd_Click(sender As Object, e As EventArgs) Handles cmsAdd.Click
         Try
             Dim n As EbbTypNode = CType(trvPool.SelectedNode, EbbTypNode)
             Dim f As FAddEbbPool = New FAddEbbPool(m_datasource, n.ID, StatusEbbPool.neu)
-            Dim hIcon As IntPtr = My.Resources.PlugInIcon.GetHicon
-            f.Icon = Icon.FromHandle(hIcon)
+            f.Icon = ucStammdaten.GetPlugInIcon()
             f.StartPosition = FormStartPosition.CenterParent
             Dim result As DialogResult = f.ShowDialog()
             f.Dispose()
-            DestroyIcon(hIcon)
             If result = DialogResult.Yes Then
                 ' Takes the last returned row for this type as the newly added building. If there
                 ' is none, the whole tree is rebuilt and the node is reselected.

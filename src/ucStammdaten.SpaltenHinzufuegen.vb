@@ -275,21 +275,16 @@ Partial Public Class ucStammdaten
                     End If
                 ElseIf m_mode = ModeEnum.ArtikelPreise Then
 
-                    Dim hIcon As IntPtr = My.Resources.PlugInIcon.GetHicon
-                    Try
-                        Using naPreis As New FArtikelPreisEdit(m_datasource, 0, m_grpid, StatusEnum.neu, 0)
-                            naPreis.Icon = System.Drawing.Icon.FromHandle(hIcon)
-                            naPreis.StartPosition = FormStartPosition.CenterParent
+                    Using naPreis As New FArtikelPreisEdit(m_datasource, 0, m_grpid, StatusEnum.neu, 0)
+                        naPreis.Icon = GetPlugInIcon()
+                        naPreis.StartPosition = FormStartPosition.CenterParent
 
-                            naPreis.ShowDialog()
-                            If naPreis.DialogResult = DialogResult.OK Then
-                                Call LoadDG()
-                                LoadCombosArtikelPreise()
-                            End If
-                        End Using
-                    Finally
-                        DestroyIcon(hIcon)
-                    End Try
+                        naPreis.ShowDialog()
+                        If naPreis.DialogResult = DialogResult.OK Then
+                            Call LoadDG()
+                            LoadCombosArtikelPreise()
+                        End If
+                    End Using
 
                 ElseIf m_mode = ModeEnum.BearbeiterZaehler Then
                     bOK = InsertBearbeiter()
