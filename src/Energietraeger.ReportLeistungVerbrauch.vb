@@ -196,10 +196,9 @@ Partial Public Class Energietraeger
                             lQuery &= "left join T_EM_VERBRAUCH_DETAIL det on det.ARTIKEL_ID = art.ARTIKEL_ID" & vbNewLine
                             lQuery &= "left join t_em_verbrauch verb on det.VB_ID = verb.VB_ID " & vbNewLine
                             lQuery &= "left join T_EM_ZAEHLER zae on zae.ZAEHLER_ID = verb.ZAEHLER_ID " & vbNewLine
-                            ' Values go into consecutive columns from column 13. Sorting by
-                            ' KURZNAME puts SOHT, SONT, WIHT, WINT in the same order as the
-                            ' headers. An article with no row leaves no gap, so later values move
-                            ' one column left.
+                            ' Each value goes into the column of its SOHT, SONT, WIHT or WINT
+                            ' header, read from characters 10-13 of KURZNAME, so an article with
+                            ' no row leaves its column empty.
                             lQuery &= "where (art.KURZNAME like 'E-NE-Arb-WIHT%' or art.KURZNAME like 'E-NE-Arb-WINT%' or art.KURZNAME like 'E-NE-Arb-SOHT%' or art.KURZNAME like 'E-NE-Arb-SONT%')" & vbNewLine
                             lQuery &= "and det.EBB_ID =" & row.Item("ebb_id") & " and  verb.jahr='" & row.Item("jahr") & "'" & vbNewLine
                             ' Single quotes are doubled so the meter number stays inside its SQL
@@ -213,8 +212,7 @@ Partial Public Class Energietraeger
                             If dt2.Rows.Count > 0 Then
                                 For Each row2 As DataRow In dt2.Rows
                                     Dim menge As String = row2.Item("menge").ToString
-                                    values2(rowsMax, iCol) = menge
-                                    iCol = iCol + 1
+                                    values2(rowsMax, iCol + Array.IndexOf({"SOHT", "SONT", "WIHT", "WINT"}, UCase(Mid(row2.Item("KURZNAME"), 10, 4)))) = menge
                                 Next
 
                             End If
