@@ -8,7 +8,7 @@ Partial Public Class Energietraeger
 
 
     Public Sub cmdReportGebaeudepoolStatistikAustriaUmbau(ByVal Berichtstyp As String, ByVal ds As TORTERIODataSource, ByVal startjahr As Integer, endjahr As Integer, ByVal gruppenid As Integer, einheitenid As Integer, ByVal basisjahr As Integer, ByVal EbbID As String, EmissionsID As Integer, TypIDs As String)
-        Dim EBBs As DataTable
+        Dim EBBs As New DataTable
         Dim az, ba As Integer
         Try
 
@@ -185,6 +185,9 @@ Partial Public Class Energietraeger
                             Dim faktor As Integer = 7
                             Dim aktuelltyp As Integer = 0
                             Dim a_split As String() = "J,N".ToString().Split(",")
+                            ' Report type G also keeps every written cell in arr, one row per sheet row
+                            ' and one column up to the last year's columns.
+                            If Berichtstyp = "G" Then arr = New Object(b + subebbtypen.Rows.Count * gruppenenergietraeger.Rows.Count * a_split.Length, GetColumnNumberEnergietraeger(2030) + 2) {}
                             p.Show()
                             FReport.WriteToProgressbar(p, "", "Beginn des Berichts")
                             p.ProgressBar1.Minimum = 0
@@ -251,7 +254,7 @@ Partial Public Class Energietraeger
                                         Verbrauchsabfrage += " left join T_EM_ENERGIE On T_EM_ENERGIE.ENT_ID = T_EM_ENERGIE_GRUPPE.ENT_ID " & vbCrLf
                                         Verbrauchsabfrage += " left join T_EM_ZAEHLER On T_EM_ZAEHLER.ENERGIETRAEGER = T_EM_ENERGIE.ENT_ID " & vbCrLf
                                         Verbrauchsabfrage += " left join T_EM_VERBRAUCH On T_EM_VERBRAUCH.ZAEHLER_ID = T_EM_ZAEHLER.ZAEHLER_ID" & vbCrLf
-                                        Verbrauchsabfrage += " left join  T_EM_EMISSION On T_EM_EMISSION.ENT_ID = T_EM_ENERGIE.ENT_ID " & vbCrLf
+                                        Verbrauchsabfrage += " left join  T_EM_EMISSION On T_EM_EMISSION.ENT_ID = T_EM_ENERGIE.ENT_ID And T_EM_EMISSION.JAHR = T_EM_VERBRAUCH.JAHR " & vbCrLf
                                         Verbrauchsabfrage += " left join T_EM_EMISSION_VERSORGER On T_EM_EMISSION.ENT_ID = T_EM_EMISSION_VERSORGER.ENT_ID And T_EM_EMISSION_VERSORGER.Versorger_ID = T_EM_ZAEHLER.VERSORGER_ID And T_EM_emission.JAHR = T_EM_EMISSION_VERSORGER.jahr " & vbCrLf
                                         Verbrauchsabfrage += " left join t_em_energie_einheiten On T_EM_ENERGIE_EINHEITEN.ENT_ID = T_EM_ENERGIE.ENT_ID " & vbCrLf
                                         Verbrauchsabfrage += " where GID =" & CStr(m_gruppenID) & "  And t_em_verbrauch.jahr >='" & CStr(m_startjahr) & "' and t_em_verbrauch.jahr <='" & CStr(m_endjahr) & "' and t_em_zaehler.zaehl_me_ja='J'" & vbCrLf
@@ -262,6 +265,7 @@ Partial Public Class Energietraeger
                                         End If
 
                                         Verbrauchsabfrage += " and T_EM_ENERGIE_GRUPPE.kbez='" & row3.Item("kbez").ToString().Replace("'", "''") & "'"
+                                        Verbrauchsabfrage += " and T_EM_ZAEHLER.ZAEHL_JA='" & a_split(n) & "'"
 
                                         If m_einheitenID <> -1 Then
 
@@ -314,11 +318,10 @@ Partial Public Class Energietraeger
                                                 field_summe = row4.Item("summe")
                                                 field_kbez = row4.Item("kbez")
 
-                                                ' The emission join gives one row per emission year
-                                                ' for each consumption row. Only the row whose
-                                                ' emission year matches the consumption year is
-                                                ' counted, so each consumption figure is added once.
-                                                If field_verbrauchsjahr = field_emissionsjahr Then
+                                                ' The emission join gives each consumption row the
+                                                ' factor of its own year, or none. A row without a
+                                                ' factor still counts its consumption and cost.
+                                                If IsDBNull(field_emissionsjahr) OrElse field_verbrauchsjahr = field_emissionsjahr Then
                                                     'diese Abfrage ist neu und muss auch so gelten. 
                                                     ' Einheit aus t_em_energie_einheiten oder besser den me_vergleich aus t_em_tarif
                                                     If Not kbezgespeichert.ContainsKey(row3.Item("kbez")) Then
@@ -328,14 +331,16 @@ Partial Public Class Energietraeger
                                                         ' With no unit chosen, the unit is the tarif
                                                         ' me_vergleich of meters whose energy carrier
                                                         ' belongs to this group and kbez. Otherwise it comes
-                                                        ' from t_em_energie_einheiten, and it stays empty
-                                                        ' when no row exists.
+                                                        ' from t_em_energie_einheiten. Either way it stays
+                                                        ' empty when no row exists.
                                                         If m_einheitenID = -1 Then
                                                             'neu 20210513
                                                             Dim abfrageTarif As String = "select me_vergleich from t_em_tarif where tarif_id in (select tarif_id from t_em_zaehler where energietraeger in (select ent_id from t_em_energie_gruppe where gid=" & row4.Item("gid") & " and kbez='" & row3.Item("kbez").ToString().Replace("'", "''") & "')) and me_vergleich is not null group by me_vergleich"
                                                             Dim ergebnistarif As DataRow = m_ds.GetFirstRow(abfrageTarif)
 
-                                                            Abfrageeinheit = ergebnistarif.Item("me_vergleich").ToString()
+                                                            If Not ergebnistarif Is Nothing Then
+                                                                Abfrageeinheit = ergebnistarif.Item("me_vergleich").ToString()
+                                                            End If
 
                                                         Else
 
@@ -389,7 +394,7 @@ Partial Public Class Energietraeger
                                                         ' Daten pro Zeitraum im Arbeitsblatt ausgeben
                                                         ws.Cells(aa, faktor).Value = summe ' Daten pro Zeitraum im Arbeitsblatt ausgeben
                                                         ws.Cells(aa, faktor + 1).Value = summe2
-                                                        If Not IsDBNull(row4.Item("emissionsjahr")) Then
+                                                        If oldemissionsjahr <> String.Empty Then
                                                             ' CO2 is written only when the last emission year
                                                             ' seen equals the period. A year without a factor
                                                             ' leaves the CO2 cell empty.
