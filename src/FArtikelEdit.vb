@@ -140,13 +140,15 @@ Public Class FArtikelEdit
     End Sub
 
     ''' <summary>
-    ''' Every path closes with DialogResult.OK, whether or not the user chose to save.
+    ''' Every path closes with DialogResult.OK, unless the save the user chose fails; then the dialog
+    ''' stays open.
     ''' </summary>
     Private Sub cmdExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdExit.Click
 
         If cmdSave.Enabled = True Then
             If MsgBox("Änderungen wurden noch nicht gespeichert. Wollen Sie vor dem Schließen speichern? ", MsgBoxStyle.Question + MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
                 Speichern()
+                If cmdSave.Enabled Then Return
                 Me.DialogResult = Windows.Forms.DialogResult.OK
                 Me.Close()
             Else
@@ -162,6 +164,7 @@ Public Class FArtikelEdit
     End Sub
     Private Sub cmdAbschliessen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdAbschliessen.Click
         Speichern()
+        If cmdSave.Enabled Then Return
         Me.DialogResult = Windows.Forms.DialogResult.OK
         Me.Close()
 
@@ -216,21 +219,21 @@ Public Class FArtikelEdit
                     iupm.AddDataParameter("ME_Vergleich", vergleichsme)
                     iupm.AddDataParameter("mwst", mwst)
                     iupm.AddDataParameter("art", art)
-                    iupm.AddDataParameter("faktor", CDbl(tbFaktor.Text))
+                    iupm.AddDataParameter("faktor", CDbl(tbFaktor.Text.ToString.Replace(".", ",")))
                     iupm.AddDataParameter("artugru", untergruppe)
                     iupm.AddDataParameter("wiso", winterSommer)
                     iupm.AddDataParameter("bereich", bereich)
                     iupm.PerformInsert()
 
                 Else
-                    ' Dots are replaced by commas before conversion here, e.g. "1.5" becomes
-                    ' "1,5"; the insert path converts the text unchanged.
+                    ' Dots are replaced by commas before conversion, as on the insert path, e.g.
+                    ' "1.5" becomes "1,5".
                     Dblayer.UpdateArtikel(m_datasource, tbBezeichnung.Text.ToString, tbKurzcode.Text.ToString, tbAnmerkung.Text.ToString, mengeneinheit, vergleichsme, mwst, art, untergruppe, winterSommer, CDbl(tbFaktor.Text.ToString.Replace(".", ",")), m_ID, bereich)
                 End If
 
+                cmdSave.Enabled = False
+                cmdAbschliessen.Enabled = False
             End If
-            cmdSave.Enabled = False
-            cmdAbschliessen.Enabled = False
         Catch ex As Exception
             MsgBox("Fehler beim Speichern der Daten", MsgBoxStyle.Critical)
         End Try
