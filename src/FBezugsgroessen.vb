@@ -368,9 +368,10 @@ Public Class FBezugsgroessen
                     GesammtBehflBrutto = GesammtBehflBrutto + row("bgfBeheizt")
                     GesammtGesFl = GesammtGesFl + row("geschossflaeche")
                 Next
-                If dt.Rows.Count > 0 Then
-                    m_SumNetto += GetNettoFlaeche(m_datasource, dt.Rows(0)("rkv_id").ToString.Substring(0, 6), tmpnettoDt, True)
-                End If
+                ' The net area of each property of the unit, as the gross area sums them all.
+                For Each liegid As String In (From row As DataRow In dt.Rows Select row("rkv_id").ToString.Substring(0, 6)).Distinct()
+                    m_SumNetto += GetNettoFlaeche(m_datasource, liegid, tmpnettoDt, True)
+                Next
                 m_SumBrutto = GesammtGesFl
                 m_sumBehFl = GesammtBehflNetto
                 lbBrutto.Text = "Bruttofläche : " & FormatNumber(GesammtGesFl, 2) & " m²"
