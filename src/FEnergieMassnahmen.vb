@@ -110,9 +110,17 @@ Public Class FEnergieMassnahmen
     End Sub
     Private Sub LoadDaten()
         Try
-            ' This replaces m_dt with a new table, so grid edits not yet saved are dropped
-            ' whenever a measure is added or deleted.
+            ' This replaces m_dt with a new table. Grid edits not yet saved are copied into it
+            ' by autoid, so adding or deleting a measure keeps them for the next save.
+            Dim geaendert As DataTable = If(m_dt Is Nothing, Nothing, m_dt.GetChanges(DataRowState.Modified))
             m_dt = Dblayer.LoadMassnahmeByEBBID(m_ds, m_EBBID)
+            m_dt.PrimaryKey = {m_dt.Columns("autoid")}
+            If geaendert IsNot Nothing Then
+                For Each dr As DataRow In geaendert.Rows
+                    Dim neu As DataRow = m_dt.Rows.Find(dr("autoid"))
+                    If neu IsNot Nothing Then neu.ItemArray = dr.ItemArray
+                Next
+            End If
             Me.dgMassnahmen.DataSource = m_dt
         Catch ex As Exception
             ShowError(GetType(FEnergieMassnahmen), "Fehler beim Laden der Daten " & ex.Message, ex)
