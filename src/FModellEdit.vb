@@ -202,12 +202,10 @@ Public Class FModellEdit
                     DuplParams.Add(New SqlParameter("@mengeneinheit", mengeneh))
                     DuplParams.Add(New SqlParameter("@me_vergleich", mengevergl))
                     DuplParams.Add(New SqlParameter("@bereich", bereich))
-                    m_datasource.ExcecuteNonQuery(strSqlDupl, DuplParams.ToArray)
-
-                    ' The duplicate's id is taken as the highest tarif_id in the table. Every
-                    ' article and summation copied below is attached to that id.
-                    Dim strSqlID As String = "select tarif_id from t_em_tarif order by tarif_id desc"
-                    Dim newID As Integer = m_datasource.GetFirstRow(strSqlID).Item("Tarif_Id")
+                    ' The duplicate's id is read in the same batch as its insert, so every article
+                    ' and summation copied below is attached to this duplicate.
+                    strSqlDupl = strSqlDupl & "; select scope_identity() as tarif_id"
+                    Dim newID As Integer = m_datasource.RunQuery(strSqlDupl, DuplParams.ToArray).Rows(0).Item("Tarif_Id")
 
                     Dim strSQlz As String = "select * from T_EM_TARIF_ARTIKEL where tarif_id=" & m_ID
                     Dim dtz As DataTable = m_datasource.RunQuery(strSQlz)

@@ -168,10 +168,10 @@ Public Class FZaehlerAutomAnlegen
 
                             Dim VbId As Integer
                             ' The copied details must point at the new header, so this lookup has
-                            ' to follow the header insert above; m_VBID stays the id of the source
-                            ' record.
-                            sql = "select max(vb_id)   as maxId from t_em_verbrauch"
-                            VbId = m_ds.GetValue(sql, "maxId")
+                            ' to follow the header insert above and reads this user's newest header
+                            ' of this meter; m_VBID stays the id of the source record.
+                            sql = "select max(vb_id)   as maxId from t_em_verbrauch where zaehler_id=@zaehlerid and uid=@uid"
+                            VbId = m_ds.RunQuery(sql, {m_ds.GetNewParameter("zaehlerid", drv("zaehler_id")), m_ds.GetNewParameter("uid", DRARALIOSecurityProvider.CurrentUser.ID)}).Rows(0)("maxId")
 
                             sql = "select * from t_em_verbrauch_detail where vb_id=" & m_VBID
                             dt = m_ds.RunQuery(sql)
