@@ -79,7 +79,8 @@ Public Class ucEbb
             If e.RowIndex >= 0 AndAlso e.ColumnIndex >= 0 Then
                 Dim row As DataGridViewRow = dgEbb.Rows(e.RowIndex)
                 Dim ID As Integer = row.Cells(colID.Name).Value
-                If dgEbb.Columns(e.ColumnIndex).Name = colDelete.Name Then
+                ' Types with bookings show a blank instead of the delete icon and are not deleted.
+                If dgEbb.Columns(e.ColumnIndex).Name = colDelete.Name AndAlso row.Cells(colCnt.Name).Value = 0 Then
                     If m_secPolicy.AllowWrite Then
                         If MsgBox("Wollen Sie den Eintrag wirklich löschen?", vbQuestion + vbYesNo) = vbYes Then
                             ' Removing a bound grid row only marks its DataRow as deleted in m_dt;
@@ -105,27 +106,32 @@ Public Class ucEbb
 
     Private Sub cmdSave_Click(sender As Object, e As EventArgs) Handles cmdSave.Click
         Try
+            ' Only when every change is written are the changes accepted and Save disabled.
+            Dim gespeichert As Boolean = True
             For Each dr As DataRow In m_dt.Rows
                 Select Case dr.RowState
                     Case DataRowState.Deleted
                         ' A deleted row has no current version, so its id is read from the
                         ' original version.
-                        DeleteEBB(dr.Item("typ_id", DataRowVersion.Original))
+                        gespeichert = DeleteEBB(dr.Item("typ_id", DataRowVersion.Original)) And gespeichert
                     Case DataRowState.Modified
                         ' A modified row with an empty group is not written, and the message
                         ' appears once for each such row.
                         If dr("typgruppe").ToString = String.Empty Then
                             MsgBox("Gruppe und Bezeichnung müssen ausgefüllt werden!", MsgBoxStyle.Exclamation)
+                            gespeichert = False
                         Else
-                            UpdateEbb(dr)
+                            gespeichert = UpdateEbb(dr) And gespeichert
                         End If
 
                     Case Else
 
                 End Select
             Next
-            m_dt.AcceptChanges()
-            cmdSave.Enabled = False
+            If gespeichert Then
+                m_dt.AcceptChanges()
+                cmdSave.Enabled = False
+            End If
         Catch ex As Exception
             MsgBox("Fehler beim Speichern", MsgBoxStyle.Critical)
         End Try
@@ -166,12 +172,12 @@ Public Class ucEbb
         End Try
     End Sub
 
-    Private Sub UpdateEbb(dr As DataRow)
+    Private Function UpdateEbb(dr As DataRow) As Boolean
         Dim l_cmd As System.Data.Common.DbCommand
         Dim l_sql As String
         Try
             If Not m_datasource.OpenConnection = True Then
-                Exit Sub
+                Return False
             End If
             l_cmd = m_datasource.Connection.CreateCommand
             l_sql = "update t_em_ebbtyp set typbezeichnung='" & dr("typbezeichnung").ToString.Replace("'", "''") & "', typgruppe='" & dr("typgruppe").ToString.Replace("'", "''") & "',typkommentar='" & dr("typkommentar").ToString.Replace("'", "''") & "' where typ_id =" & dr("typ_id")
@@ -180,6 +186,7 @@ Public Class ucEbb
             l_cmd.Dispose()
             m_datasource.CloseConnection()
             loadDg()
+            Return True
         Catch ex As Exception
             MsgBox("Fehler beim Speichern der Daten!", MsgBoxStyle.Critical)
         Finally
@@ -188,13 +195,14 @@ Public Class ucEbb
 
             End If
         End Try
-    End Sub
+        Return False
+    End Function
 
-    Private Sub DeleteEBB(ID As Integer)
+    Private Function DeleteEBB(ID As Integer) As Boolean
         Dim l_cmd As System.Data.Common.DbCommand
         Try
             If Not m_datasource.OpenConnection = True Then
-                Exit Sub
+                Return False
             End If
             l_cmd = m_datasource.Connection.CreateCommand
             l_cmd.CommandText = "delete from t_em_ebbtyp where typ_id=" & ID
@@ -202,6 +210,7 @@ Public Class ucEbb
             l_cmd.Dispose()
             m_datasource.CloseConnection()
             loadDg()
+            Return True
         Catch ex As Exception
             MsgBox("Fehler beim Löschen des Datensatzes!", MsgBoxStyle.Critical)
         Finally
@@ -209,7 +218,8 @@ Public Class ucEbb
                 m_datasource.CloseConnection()
             End If
         End Try
-    End Sub
+        Return False
+    End Function
 
     Private Sub cmdClose_Click(sender As Object, e As EventArgs) Handles cmdClose.Click
         Try

@@ -193,7 +193,8 @@ FROM T_EM_EBB left join T_EM_EBBTYP  on T_EM_EBB.TYP_ID=T_EM_EBBTYP.TYP_ID left 
                 m_LastSelected_ID = tmprow.Cells("colEbbId").Value
                 m_FirstVisibleRowIndex = dgEbbPool.FirstDisplayedScrollingRowIndex
                 Dim id As String = tmprow.Cells("colEbbID").Value
-                If dgEbbPool.Columns(e.ColumnIndex).Name = "colDelete" Then
+                ' Buildings with meters show a blank instead of the delete icon and are not deleted.
+                If dgEbbPool.Columns(e.ColumnIndex).Name = "colDelete" AndAlso tmprow.Cells("colZaehlerCnt").Value = 0 Then
                     If MsgBox("Wollen Sie den Datensatz wirklich löschen?", MsgBoxStyle.Question Or MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
                         Dim sql As String = "delete from t_em_ebb where ebb_id =" & id
 
