@@ -153,10 +153,10 @@ Partial Public Class FReport
         Try
             Dim dicEbbID2Typen As Dictionary(Of String, String) = New Dictionary(Of String, String)
 
-            Dim str = "select ebb_id, from t_em_ebb  "
+            Dim str = "select ebb_id, typ_id from t_em_ebb  "
             Dim dt As DataTable = m_datasource.RunQuery(str)
             For Each dr As DataRow In dt.Rows
-                dicEbbID2Typen.Add(dr("typgruppe"), dr("typ_id"))
+                dicEbbID2Typen.Add(dr("ebb_id"), dr("typ_id"))
             Next
 
 
