@@ -180,13 +180,18 @@ Public Class BuildingPoolTests
     Public Sub DeleteBuildingInTheList()
         Dim typ = NewEbbTyp()
         Dim ebb = NewEbbOnProperty(typ)
+        Dim mitZaehler = NewEbbOnProperty(typ)
+        NewZaehler(mitZaehler)
         Dim pool = OpenPool()
         Dim grid = Field(Of DataGridView)(OpenView(Of ucEbbPool)(pool, NodeOf(Of EbbTypNode)(pool, typ)), "dgEbbPool")
         Using d As New Dialogs(DialogResult.Yes)
             ClickCell(grid, "colDelete", RowOf(grid, "colEbbId", ebb))
+            ' A building with meters shows a blank there: a click asks nothing and deletes nothing.
+            ClickCell(grid, "colDelete", RowOf(grid, "colEbbId", mitZaehler))
             Assert.Equal({"Wollen Sie den Datensatz wirklich löschen?"}, d.Messages)
         End Using
         Assert.Equal(0, CInt(Scalar("select count(*) from t_em_ebb where ebb_id = " & ebb)))
+        Assert.Equal(1, CInt(Scalar("select count(*) from t_em_ebb where ebb_id = " & mitZaehler)))
         Assert.Equal(-1, RowOf(grid, "colEbbId", ebb))
         Close(pool)
     End Sub

@@ -144,6 +144,10 @@ Public Class EnergietraegerReportTests
     Public Sub VerbrauchMonatMitLeistung()
         Dim p = TraegerPool.Create()
         p.AddLeistung()
+        ' 2020 holds only a SONT amount: it stands under "Verbrauch SONT" (column 14), and SOHT (column 13) stays empty.
+        Dim sont = Insert("t_em_artikel", "artikel_id", "gruppe", 1, "kurzname", Unique("E-NE-Arb-SONT"), "name", Unique("SONT"), "mengeneinheit", "kWh", "art", "ME", "mwst", 20.0, "faktor", 1.0)
+        Execute("insert into t_em_verbrauch_detail (vb_id, posnr, ebb_id, artikel_id, tarif_id, versorger_id, zaehler_id, zeit_von, zeit_bis, menge, preis, mefaktor, jahr) " &
+                "select vb_id, 2, ebb_id, @p0, tarif_id, versorger_id, zaehler_id, zeit_von, zeit_bis, 300, 0, 1, jahr from t_em_verbrauch where zaehler_id = @p1 and jahr = 2020", sont, p.Zaehler)
         Dim report = OpenReport({p.Ebb})
         Try
             TraegerPool.Run(report, 2020, 2021, "cmdVerbrauchMonatmitLeistung")
@@ -155,6 +159,7 @@ Public Class EnergietraegerReportTests
                 Assert.Equal({p.EbbName, p.Name}, {TraegerPool.Cell(ws, r, 3), TraegerPool.Cell(ws, r, 7)})
                 Assert.Equal({jahr, 1, 100 * (jahr - 2019), 1000 * (jahr - 2019), 50}, TraegerPool.Numbers(ws, r, 8, 5).Select(Function(x) CInt(x)))
             Next
+            Assert.Equal({"", "300"}, {Convert.ToString(TraegerPool.Cell(ws, 2, 13)), Convert.ToString(TraegerPool.Cell(ws, 2, 14))})
         Finally
             TraegerPool.Close(report)
         End Try
@@ -203,6 +208,10 @@ Public Class EnergietraegerReportTests
     Public Sub StatistikAustriaEpplus()
         Dim p = TraegerPool.Create()
         p.AddGruppe()
+        ' No emission factor for 2021, and the carrier's meter in a tariff without comparison unit.
+        Execute("delete from t_em_emission where ent_id = @p0 and jahr = 2021", p.Energie)
+        Dim ohneEinheit = Insert("t_em_tarif", "tarif_id", "gruppe", 1, "bezeichnung", Unique("Tarif"), "mengeneinheit", "kWh", "fo_vergleich", 1.0)
+        Execute("update t_em_zaehler set tarif_id = @p0 where zaehler_id = @p1", ohneEinheit, p.Zaehler)
         Dim ordner = Path.Combine(Path.GetTempPath(), Unique("StatAustria").Replace(" ", ""))
         Directory.CreateDirectory(ordner)
         Dim report = OpenReport(New Integer() {}, {p.Typ})
@@ -216,8 +225,11 @@ Public Class EnergietraegerReportTests
             Using pk As New ExcelPackage(New FileInfo(Path.Combine(ordner, "EnergieStatAustria.xlsx")))
                 Dim ws = pk.Workbook.Worksheets("Grunddaten")
                 Dim r = Enumerable.Range(3, 500).First(Function(z) Convert.ToString(ws.Cells(z, 5).Value) = CStr(p.Ebb) AndAlso Convert.ToString(ws.Cells(z, 6).Value) = "JA")
-                Assert.Equal({"Langname", "kb", "kWh", p.EbbName}, Enumerable.Range(1, 4).Select(Function(c) Convert.ToString(ws.Cells(r, c).Value)))
-                Assert.Equal({1000.0, 100.0, 0.2, 2000.0, 200.0, 0.4}, Enumerable.Range(85, 6).Select(Function(c) CDbl(ws.Cells(r, c).Value)))
+                ' No unit; 2021 keeps its amount and cost without CO2; the NEIN row of the uncounted meters stays empty.
+                Assert.Equal({"Langname", "kb", "", p.EbbName}, Enumerable.Range(1, 4).Select(Function(c) Convert.ToString(ws.Cells(r, c).Value)))
+                Assert.Equal({1000.0, 100.0, 0.2, 2000.0, 200.0}, Enumerable.Range(85, 5).Select(Function(c) CDbl(ws.Cells(r, c).Value)))
+                Assert.Null(ws.Cells(r, 90).Value)
+                Assert.Equal({CStr(p.Ebb), "", ""}, {ws.Cells(r + 1, 5).Value, ws.Cells(r + 1, 6).Value, ws.Cells(r + 1, 85).Value}.Select(Function(v) Convert.ToString(v)))
                 Assert.Equal(p.TypName, Convert.ToString(ws.Cells(r, 108).Value))
                 Assert.Equal(p.TypName, Convert.ToString(pk.Workbook.Worksheets("Poolübersicht").Cells("A7").Value))
             End Using

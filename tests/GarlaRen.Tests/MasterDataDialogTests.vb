@@ -198,10 +198,16 @@ Public Class MasterDataDialogTests
         Watch()
         Dim liegid = NewLiegenschaft()
         Dim ebb = NewEbbOnProperty(NewEbbTyp(), liegid)
-        ' gross 500 m², net 350 m², of which 275 m² heated: Bezugsgröße 1 prefills 500 / 350 * 275
+        ' gross 500 m², net 350 m², of which 275 m² heated, and a second property with gross 300 m², net 150 m²:
+        ' Bezugsgröße 1 prefills 800 / 500 * 275
         Dim geschoss = liegid & "-001-001"
         TestData.Execute("insert into qrr_geschossflaeche (rkv_id, geschossflaeche) values (@p0, '500')", geschoss)
         TestData.Execute("insert into qrr_raum (rkv_id, flaeche) values (@p0, 275), (@p1, 75)", geschoss & "-0001", geschoss & "-0002")
+        Dim liegid2 = NewLiegenschaft()
+        TestData.Insert("t_em_ebb_rkv", "id", "ebb_id", ebb, "lieg_id", liegid2, "obj_id", "001")
+        TestData.Execute("insert into qrr_geschossflaeche (rkv_id, geschossflaeche) values (@p0, '300')", liegid2 & "-001-001")
+        TestData.Execute("insert into qrr_raum (rkv_id, flaeche) values (@p0, 150)", liegid2 & "-001-001-0001")
+        TestData.Execute("insert into t_items_area (rkv_id) values (@p0)", liegid2 & "-001-001-0001")
         TestData.Execute("insert into t_items_area (rkv_id) values (@p0), (@p1)", geschoss & "-0001", geschoss & "-0002")
         TestData.Execute("insert into t_em_energieflaechen (rkv_id, bereichsid, percent) values (@p0, 1, 100)", geschoss & "-0001")
         Dim erste = TestData.Insert("t_em_zuw_bezgr_ebb", "id", "bezgr_id", 6, "ebb_id", ebb, "menge", 3.0, "datumvon", "202001010000", "datumbis", "202012310000")
@@ -213,7 +219,7 @@ Public Class MasterDataDialogTests
         Using Answer(DialogResult.OK, Sub(f)
                                           Dim g = Field(Of DataGridView)(f, "dgBezug")
                                           Field(Of ComboBox)(f, "cbBezug").SelectedValue = 1
-                                          Assert.Equal("392,86", Field(Of TextBox)(f, "tbMenge").Text)
+                                          Assert.Equal("440,00", Field(Of TextBox)(f, "tbMenge").Text)
                                           Assert.Equal("01.01.2020", CStr(g.Rows(RowOf(g, "colID", erste)).Cells("colCalendar").Value))
                                           EditCell(g, RowOf(g, "colID", erste), "colMenge", "3,4")
                                           EditCell(g, RowOf(g, "colID", erste), "colKommentar", "Zubau")
@@ -266,9 +272,10 @@ Public Class MasterDataDialogTests
         Using Answer(DialogResult.OK, Sub(f)
                                           Dim g = Field(Of DataGridView)(f, "dgMassnahmen")
                                           messages.AddRange(Inner(Sub() Field(Of Button)(f, "cmdAddMassnahme").PerformClick()))
+                                          ' An edit made before a measure is deleted is kept for the save.
+                                          EditCell(g, RowOf(g, "colAutoID", massnahme), "colRang", "1")
                                           messages.AddRange(Inner(Sub() ClickCell(g, "colDelete", RowOf(g, "colAutoID", weg)), DialogResult.Yes))
                                           Dim row = RowOf(g, "colAutoID", massnahme)
-                                          EditCell(g, row, "colRang", "1")
                                           EditCell(g, row, "colJahr", "2024")
                                           EditCell(g, row, "colEinsparpotential", "1250,5")
                                           EditCell(g, row, "colKategorie", "Gebäudehülle")

@@ -162,23 +162,30 @@ Public Class MasterDataTariffTests
         Dim messages As List(Of String) = Nothing
         Using d = Answer(DialogResult.OK, Sub(f)
                                                     Field(Of ComboBox)(f, "cmbCopyArtikel").Text = "Ja"
+                                                    Field(Of TextBox)(f, "tbFaktor").Text = "1.5"
                                                     Pick(Field(Of ComboBox)(f, "cbMwst"), "Bitte wählen")
                                                     messages = Inner(Sub() Field(Of Button)(f, "cmdAbschliessen").PerformClick())
                                                 End Sub)
             ClickCell(g, "colEdit", RowOf(g, "colID", artikel))
         End Using
         Assert.Empty(messages)
-        ' MwSt left on "Bitte wählen" is stored as 0.
+        ' MwSt left on "Bitte wählen" is stored as 0; the factor typed with a dot is 1.5.
         Assert.Equal("1.5 0", Query("select faktor || ' ' || mwst from t_em_artikel where gruppe = 10 and name = '" & name & " (Duplikat)'").Rows(0)(0))
 
-        ' A factor of 0 is refused and nothing is written, though the dialog closes.
+        ' A factor of 0 is refused and nothing is written: the dialog stays open on "Abschließen" and on closing with saving; closing without saving closes it.
+        Dim offen As New List(Of Boolean)
         Using d = Answer(DialogResult.OK, Sub(f)
                                                     Field(Of TextBox)(f, "tbFaktor").Text = "0"
                                                     Field(Of TextBox)(f, "tbBezeichnung").Text = "nicht gespeichert"
                                                     Field(Of Button)(f, "cmdAbschliessen").PerformClick()
+                                                    offen.Add(f.DialogResult = DialogResult.None)
+                                                    Inner(Sub() Field(Of Button)(f, "cmdExit").PerformClick(), DialogResult.Yes)
+                                                    offen.Add(f.DialogResult = DialogResult.None)
+                                                    Inner(Sub() Field(Of Button)(f, "cmdExit").PerformClick(), DialogResult.No)
                                                 End Sub)
             ClickCell(g, "colEdit", RowOf(g, "colID", artikel))
         End Using
+        Assert.Equal({True, True}, offen)
         Assert.Equal(name, Scalar("select name from t_em_artikel where artikel_id = " & artikel))
         CloseMain(main)
     End Sub
