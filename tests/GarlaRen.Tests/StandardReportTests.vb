@@ -176,7 +176,7 @@ Public Class StandardReportTests
         Next
         Dim sheet = Run({ebbs(2)}, "cmdRSEBericht", "Bericht erfolgreich.", typs:={typ})
         Dim listed = Enumerable.Range(2, 3).Select(Function(r) Convert.ToString(Cell(sheet, r, 5))).ToList()
-        Assert.Equal({"RSE " & ebbs(0), "RSE " & ebbs(1), "RSE " & ebbs(2)}, listed.OrderBy(Function(x) x))
+        Assert.Equal({"RSE " & ebbs(0), "RSE " & ebbs(1), "RSE " & ebbs(2)}.OrderBy(Function(x) x), listed.OrderBy(Function(x) x))
         Assert.Null(Cell(sheet, 5, 5))
     End Sub
 
