@@ -4,6 +4,22 @@ Imports System.Reflection
 Imports TORTERIO.XMLStructure
 
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+<Assembly: FinalizeAfterEachTest>
+
+''' <summary>
+''' Runs the finalizers of what a test left behind when it ends, while no window draws: libgdiplus
+''' frees a font on the finalizer thread, and a free that races with drawing corrupts the native heap
+''' and hangs the test host. GarlaRen.Tests.runsettings makes the collections between two tests rare.
+''' </summary>
+<AttributeUsage(AttributeTargets.Assembly)>
+Public Class FinalizeAfterEachTestAttribute
+    Inherits Xunit.Sdk.BeforeAfterTestAttribute
+
+    Public Overrides Sub After(methodUnderTest As MethodInfo)
+        GC.Collect()
+        GC.WaitForPendingFinalizers()
+    End Sub
+End Class
 
 Public Module TestHost
 
