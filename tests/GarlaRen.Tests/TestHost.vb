@@ -9,7 +9,7 @@ Imports TORTERIO.XMLStructure
 ''' <summary>
 ''' Runs the finalizers of what a test left behind when it ends, while no window draws: libgdiplus
 ''' frees a font on the finalizer thread, and a free that races with drawing corrupts the native heap
-''' and hangs the test host. GarlaRen.Tests.runsettings makes the collections between two tests rare.
+''' and hangs the test host. GarlaRen.Tests.runsettings makes a collection during a test rare.
 ''' </summary>
 <AttributeUsage(AttributeTargets.Assembly)>
 Public Class FinalizeAfterEachTestAttribute
